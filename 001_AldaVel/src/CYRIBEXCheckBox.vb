@@ -9,7 +9,8 @@ Imports System.Windows.Forms
 ''' labels on focus, fills the status labels, draws an optional border, and keeps the listed
 ''' dependent controls enabled only while the box is checked.
 ''' </summary>
-Public Class CYRIBEXCheckBox
+Namespace Global.NSDCtrl
+Public Class NSDCheckBox
 	Implements IDisposable
 	Private Cls_CheckBox As CheckBox = Nothing
 	Private Cls_Label As Label = Nothing
@@ -705,3 +706,4 @@ Public Class CYRIBEXCheckBox
 		DashDotDot = 5
 	End Enum
 End Class
+End Namespace

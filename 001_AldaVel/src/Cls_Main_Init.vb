@@ -1,7 +1,7 @@
 Option Explicit On
 
 Imports System.IO
-Imports CYRIBEXCtrl
+Imports NSDCtrl
 
 ''' <summary>
 ''' Sets up the shared data file objects, registers the tables this tool uses, and adds or removes
@@ -28,7 +28,7 @@ Public Class Cls_Main_Init
     '機能：使用するデータがサーバーにあるときのデータファイル初期設定
     '
     '*********************************************************************************
-    Friend Function InitDataFileInfo(ByVal StrVal_ServerDataPath As String, ByVal StrVal_ClientDataPath As String, Optional ByVal IntVal_PgStyle As CYRIBEX_Program_Style = CYRIBEX_Program_Style.PG_DataWrite) As Boolean
+    Friend Function InitDataFileInfo(ByVal StrVal_ServerDataPath As String, ByVal StrVal_ClientDataPath As String, Optional ByVal IntVal_PgStyle As NSD_Program_Style = NSD_Program_Style.PG_DataWrite) As Boolean
         ' Any exception is caught and ignored, so the caller only ever sees False, with no
         ' message.
         InitDataFileInfo = False
@@ -39,18 +39,18 @@ Public Class Cls_Main_Init
                 ClsPub_DataFile.Dispose()
                 ClsPub_DataFile = Nothing
             End If
-            ClsPub_DataFile = New CYRIBEXDataFile
-            ClsPub_DataFile.RunVersion = CYRIBEXDataFile.CYRIBEX_DATAFILE_RUN_VERSION_STYLE.STYLE_VERSION_1_5_0
+            ClsPub_DataFile = New NSDDataFile
+            ClsPub_DataFile.RunVersion = NSDDataFile.NSD_DATAFILE_RUN_VERSION_STYLE.STYLE_VERSION_1_5_0
             If ClsPub_DataFile.SetDataFolder(StrVal_ServerDataPath, StrVal_ClientDataPath) = False Then
-                CYRIBEXMsgBox("プログラムで使用するデータフォルダーが設定できません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, Nothing)
+                NSDMsgBox("プログラムで使用するデータフォルダーが設定できません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, Nothing)
                 Exit Try
             End If
-            ClsPub_DataFile.OpenStyle = CYRIBEXDataFile.CYRIBEX_DATA_OPEN_STYLE.StartOpen_EndClose
+            ClsPub_DataFile.OpenStyle = NSDDataFile.NSD_DATA_OPEN_STYLE.StartOpen_EndClose
             ' The result of SetFileInfo is not checked, so the return value depends only on the
             ' folder setup and the management file open.
             SetFileInfo(IntVal_PgStyle, 0)
             If ClsPub_DataFile.OpenFile_Management() = False Then
-                CYRIBEXMsgBox("管理ファイルがオープンできません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, Nothing)
+                NSDMsgBox("管理ファイルがオープンできません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, Nothing)
                 Exit Try
             End If
             InitDataFileInfo = True
@@ -66,7 +66,7 @@ Public Class Cls_Main_Init
     '戻値：False=失敗、True=成功
     '備考：
     '*********************************************************************************
-    Private Function SetFileInfo(ByVal IntVal_PgStyle As CYRIBEX_Program_Style, Optional ByVal IntVal_UsedHeaderCount As Integer = 0) As Boolean
+    Private Function SetFileInfo(ByVal IntVal_PgStyle As NSD_Program_Style, Optional ByVal IntVal_UsedHeaderCount As Integer = 0) As Boolean
         SetFileInfo = False
         Try
             ' Without ClsPub_Table no tables are registered and the result is False.
@@ -84,24 +84,24 @@ Public Class Cls_Main_Init
                 ClsPub_Table.ClsPub_OutInfoClassList = New ArrayList
             End If
 
-            ClsPub_DataFile.RunVersion = CYRIBEXDataFile.CYRIBEX_DATAFILE_RUN_VERSION_STYLE.STYLE_VERSION_1_5_0
+            ClsPub_DataFile.RunVersion = NSDDataFile.NSD_DATAFILE_RUN_VERSION_STYLE.STYLE_VERSION_1_5_0
             '1.8.0.2 Moved
             '*******ALL_START*******
 SUB_00:
             ' There is no initializer, so TB_Index starts at 0 and keeps its value each time GoTo
             ' SUB_00 jumps back. Adding "= 0" here would make the loop never end.
-            Dim TB_Index As CYRIBEXSystemTable.TableNo
+            Dim TB_Index As NSDSystemTable.TableNo
             ' The two management tables only get a file number and an empty placeholder in the
             ' output list. They then go straight on to the next index.
             Select Case TB_Index
-                Case CYRIBEXSystemTable.TableNo.Tbl_ServerKanri
-                    ClsPub_Table.IntPub_TableFileNo(0) = CYRIBEXDataFile.CYRIBEX_FILE_NO.File_Management
+                Case NSDSystemTable.TableNo.Tbl_ServerKanri
+                    ClsPub_Table.IntPub_TableFileNo(0) = NSDDataFile.NSD_FILE_NO.File_Management
 
                     ClsPub_Table.ClsPub_OutInfoClassList.Add("")
                     TB_Index += 1
                     GoTo SUB_00
-                Case CYRIBEXSystemTable.TableNo.Tbl_ClientKanri
-                    ClsPub_Table.IntPub_TableFileNo(1) = CYRIBEXDataFile.CYRIBEX_FILE_NO.File_ClientManagement
+                Case NSDSystemTable.TableNo.Tbl_ClientKanri
+                    ClsPub_Table.IntPub_TableFileNo(1) = NSDDataFile.NSD_FILE_NO.File_ClientManagement
 
                     ClsPub_Table.ClsPub_OutInfoClassList.Add("")
                     TB_Index += 1
@@ -110,7 +110,7 @@ SUB_00:
 
             End Select
             '1.8.9.0 Moved
-            Dim DataFileInfo As New CYRIBEXDataFile.CYRIBEX_DataFileInfo
+            Dim DataFileInfo As New NSDDataFile.NSD_DataFileInfo
             Dim ExtensionName As String = Nothing          '拡張子
             Dim UniqueField As String = "CYRIBEX"              '重複データチェック時のフィールド名（暗黙的なフィールド）
             Dim UniqueFieldInfoType(0) As Type             '重複データチェック時のフィールド名（暗黙的なフィールド）
@@ -121,44 +121,44 @@ SUB_00:
             ' 512 is the block size for every table unless a case below changes it.
             DataFileInfo.OneDataBlockSize = 512
             DataFileInfo.LastWriteDayFieldName = StrPub_Field_Name_DataInputLastDay
-            DataFileInfo.InitFolderStyle = CYRIBEXDataFile.CYRIBEX_DataFileInfo.CYRIBEX_DATAFILE_INIT_FOLDER_STYLE.STYLE_Index
+            DataFileInfo.InitFolderStyle = NSDDataFile.NSD_DataFileInfo.NSD_DATAFILE_INIT_FOLDER_STYLE.STYLE_Index
             ' Each pass registers at most one table and then jumps back to SUB_00. This Select is
             ' the only way out of the loop.
             Select Case TB_Index
-                Case CYRIBEXSystemTable.TableNo.Tbl_ZipCode
+                Case NSDSystemTable.TableNo.Tbl_ZipCode
                     ExtensionName = "ZipCode01"
-                    DataFileInfo.Folder = GetSystemInfoFolder(CYRIBEX_SystemInfoFolder_No.Info_Zip)    'データの入っているフォルダ
-                    DataFileInfo.DataTableStyle = CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER
+                    DataFileInfo.Folder = GetSystemInfoFolder(NSD_SystemInfoFolder_No.Info_Zip)    'データの入っているフォルダ
+                    DataFileInfo.DataTableStyle = NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER
                     DataFileInfo.CountSpecifyFieldName = ""
                     DataFileInfo.CountSpecifyFieldDispName = ""
 
                     '1.8.7.0 Changed
-                    DataFileInfo.FileNo = CYRIBEXDataFile.CYRIBEX_FILE_NO.File_ZipCode01
+                    DataFileInfo.FileNo = NSDDataFile.NSD_FILE_NO.File_ZipCode01
                     DataFileInfo.SetMasterDefaltFileNo()  'マスタのみ設定
 
 
-                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(CYRIBEXSystemTable.CYRIBEXTbl_ZipCode)
+                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(NSDSystemTable.NSDTbl_ZipCode)
                     DataFileInfo.FileType = UniqueFieldInfoType
-                    DataFileInfo.FileClass = New CYRIBEXSystemTable.CYRIBEXTbl_ZipCode
+                    DataFileInfo.FileClass = New NSDSystemTable.NSDTbl_ZipCode
 
                     ' The postal-code table gets no duplicate check, so UniqueDataFieldInfo is set
                     ' to Nothing for it.
                     SetUniqueInfoSw = False
                     '1.8.7.0 End
-                Case CYRIBEXSystemTable.TableNo.Tbl_MessageInfo
+                Case NSDSystemTable.TableNo.Tbl_MessageInfo
                     ExtensionName = "MessageInfo01"
-                    DataFileInfo.Folder = GetSystemInfoFolder(CYRIBEX_SystemInfoFolder_No.Info_Message)    'データの入っているフォルダ
-                    DataFileInfo.DataTableStyle = CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER_SOURCE
+                    DataFileInfo.Folder = GetSystemInfoFolder(NSD_SystemInfoFolder_No.Info_Message)    'データの入っているフォルダ
+                    DataFileInfo.DataTableStyle = NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER_SOURCE
                     DataFileInfo.CountSpecifyFieldName = StrPub_Field_Name_No
                     DataFileInfo.CountSpecifyFieldDispName = "スケジュール№"
 
                     '1.8.7.0 Changed
-                    DataFileInfo.FileNo = CYRIBEXDataFile.CYRIBEX_FILE_NO.File_Master_03
+                    DataFileInfo.FileNo = NSDDataFile.NSD_FILE_NO.File_Master_03
                     DataFileInfo.SetMasterDefaltFileNo()  'マスタのテーブルのみ設定
 
-                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(CYRIBEXSystemTable.CYRIBEXTbl_MessageInfo)
+                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(NSDSystemTable.NSDTbl_MessageInfo)
                     DataFileInfo.FileType = UniqueFieldInfoType
-                    DataFileInfo.FileClass = New CYRIBEXSystemTable.CYRIBEXTbl_MessageInfo
+                    DataFileInfo.FileClass = New NSDSystemTable.NSDTbl_MessageInfo
 
                     ' The message text field may hold line breaks, and records use a larger block
                     ' of 2048.
@@ -182,10 +182,10 @@ SUB_00:
             DataFileInfo.SearchManagementFileName = ExtensionName & "_SManagement" & StrTemp & UniqueField
 
             'Get User Command and Help Information
-            Dim ClientSearchInfo As CYRIBEXSystemTable.CYRIBEXSearch_ItemName() = ClsPub_Table.GetSearchInfoNameItem(CType(TB_Index, CYRIBEXSystemTable.TableNo), UniqueFieldInfoTypeIndex)
+            Dim ClientSearchInfo As NSDSystemTable.NSDSearch_ItemName() = ClsPub_Table.GetSearchInfoNameItem(CType(TB_Index, NSDSystemTable.TableNo), UniqueFieldInfoTypeIndex)
 
-            Dim ClientMemorySearchInfo As CYRIBEXDataFile.CYRIBEX_MEMORY_SEARCH_INFO = New CYRIBEXDataFile.CYRIBEX_MEMORY_SEARCH_INFO
-            Dim UniqueDataFieldInfo As New CYRIBEXDataFile.CYRIBEX_UNIQUEDATA_FIELD_INFO
+            Dim ClientMemorySearchInfo As NSDDataFile.NSD_MEMORY_SEARCH_INFO = New NSDDataFile.NSD_MEMORY_SEARCH_INFO
+            Dim UniqueDataFieldInfo As New NSDDataFile.NSD_UNIQUEDATA_FIELD_INFO
             SetSearchAndHelpInfo(DataFileInfo, ExtensionName, ClientSearchInfo, ClientMemorySearchInfo)
 
             DataFileInfo.SearchInfo = ClientMemorySearchInfo.SearchNameInfo
@@ -207,18 +207,18 @@ SUB_00:
             End If
 
             '1.9.0.0 Moved
-            If (IntVal_PgStyle And Cls_Main_Init.CYRIBEX_Program_Style.PG_DataOut) <> 0 Then
+            If (IntVal_PgStyle And Cls_Main_Init.NSD_Program_Style.PG_DataOut) <> 0 Then
                 '出力情報設定（計上/Table）
                 '1.8.7.0
                 If DataFileInfo.FileType.Length = 1 Then
                     ' FileType always holds one Type here (the array is declared with bound 0), so
                     ' this single-entry branch is the one taken.
-                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, CYRIBEXSystemTable.TableNo), 0))
+                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, NSDSystemTable.TableNo), 0))
                 Else
                     Dim IndexFileType As Integer
                     Dim ClsPub_OutInfoClass As New ArrayList
                     For IndexFileType = 0 To DataFileInfo.FileType.Length - 1
-                        ClsPub_OutInfoClass.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, CYRIBEXSystemTable.TableNo), IndexFileType))
+                        ClsPub_OutInfoClass.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, NSDSystemTable.TableNo), IndexFileType))
                     Next
                     ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_OutInfoClass)
                     '1.8.7.0 End
@@ -234,7 +234,7 @@ SUB_00:
 ' This runs only after every table has been registered.
 SUB_OUTINFO:
             '出力パターンファイルの初期作成
-            If IsFolder(ClsPub_PgInfo.Str_SystemClientDataFolder) AndAlso (IntVal_PgStyle And Cls_Main_Init.CYRIBEX_Program_Style.PG_DataOut) <> 0 Then
+            If IsFolder(ClsPub_PgInfo.Str_SystemClientDataFolder) AndAlso (IntVal_PgStyle And Cls_Main_Init.NSD_Program_Style.PG_DataOut) <> 0 Then
                 ' A separator is added when missing, so "C:\Data" and "C:\Data\" both give
                 ' "C:\Data\" plus the folder name.
                 Dim StrOutFolder As String = ClsPub_PgInfo.Str_SystemClientDataFolder
@@ -245,30 +245,30 @@ SUB_OUTINFO:
                 ' Entry IndexTable of ClsPub_OutInfoClassList must belong to the same table as
                 ' UseTableName(IndexTable). A length mismatch throws and ends with False.
                 For IndexTable As Integer = 0 To ClsPub_DataFile.UseTableName.Count - 1
-                    Dim IntFileNo As Integer = CInt(CType(ClsPub_DataFile.UseTableName(IndexTable), CYRIBEXDataFile.CYRIBEX_DataFileInfoName).FileNo)
+                    Dim IntFileNo As Integer = CInt(CType(ClsPub_DataFile.UseTableName(IndexTable), NSDDataFile.NSD_DataFileInfoName).FileNo)
                     ' The empty cases fall through to pattern creation. Any other table style gets
                     ' no pattern files.
-                    Select Case ClsPub_DataFile(CType(IntFileNo, CYRIBEXDataFile.CYRIBEX_FILE_NO)).DataTableStyle
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_DENPYOU
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER_Sub
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_LINK_MASTER
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER_SOURCE
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_DENPYOU_MEISAI
-                        Case CYRIBEXDataFile.CYRIBEX_DATA_TABLE_STYLE.STYLE_MASTER_Sub_List
+                    Select Case ClsPub_DataFile(CType(IntFileNo, NSDDataFile.NSD_FILE_NO)).DataTableStyle
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_DENPYOU
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER_Sub
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_LINK_MASTER
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER_SOURCE
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_DENPYOU_MEISAI
+                        Case NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER_Sub_List
                         Case Else
                             Continue For
                     End Select
-                    Dim IntMaxFileType As Integer = ClsPub_DataFile(CType(IntFileNo, CYRIBEXDataFile.CYRIBEX_FILE_NO)).FileType.Length - 1
+                    Dim IntMaxFileType As Integer = ClsPub_DataFile(CType(IntFileNo, NSDDataFile.NSD_FILE_NO)).FileType.Length - 1
                     For IndexType As Integer = 0 To IntMaxFileType
                         Dim StrPatternFile As String = ClsPub_Table.GetPattenFileName(IntFileNo, IndexType, Nothing, True)
                         ' Existing pattern files are never overwritten, so only missing ones get
                         ' defaults.
                         If Not IsFile(StrPatternFile) Then
-                            Using ClsOutPattern As New CYRIBEXClass.CYRIBEX_OutPatternInfo
+                            Using ClsOutPattern As New NSDClass.NSD_OutPatternInfo
                                 Dim StrOutFileName As String = ClsPub_Table.CstClsStr_OutInfo_FileName & "0001"
                                 Dim IntOnCount As Integer = 0
-                                Dim ClsOutItem As CYRIBEXSystemTable.CYRIBEXOut_ItemName() = Nothing
+                                Dim ClsOutItem As NSDSystemTable.NSDOut_ItemName() = Nothing
                                 ' Entries are used late-bound. An ArrayList holds one entry per
                                 ' file type, and any other entry must expose Items itself.
                                 If TypeOf ClsPub_Table.ClsPub_OutInfoClassList(IndexTable) Is ArrayList Then
@@ -284,7 +284,7 @@ SUB_OUTINFO:
                                         IntOnCount += 1
                                     End If
                                 Next
-                                Dim ClsOutItemNames As New CYRIBEXSystemTable.CYRIBEXOut_ItemNames
+                                Dim ClsOutItemNames As New NSDSystemTable.NSDOut_ItemNames
                                 ' With no default-on items this becomes ReDim (-1), which is an
                                 ' empty array. For example, 5 items with 3 on gives Items(0) to
                                 ' Items(2).
@@ -292,7 +292,7 @@ SUB_OUTINFO:
                                 IntOnCount = 0
                                 For IndexItem As Integer = 0 To ClsOutItem.Length - 1
                                     If ClsOutItem(IndexItem).DefaultOnOff Then
-                                        ClsOutItemNames.Items(IntOnCount) = New CYRIBEXSystemTable.CYRIBEXOut_ItemName
+                                        ClsOutItemNames.Items(IntOnCount) = New NSDSystemTable.NSDOut_ItemName
                                         ClsOutItemNames.Items(IntOnCount) = ClsOutItem(IndexItem)
                                         IntOnCount += 1
                                     End If
@@ -317,7 +317,7 @@ SUB_OUTINFO:
     ''' One key entry and one display entry are added per search item. ByRef lets the additions
     ''' reach the caller even if the type is a structure.
     ''' </summary>
-    Private Function SetSearchAndHelpInfo(ByVal ClsVal_DataFileInfo As CYRIBEXDataFile.CYRIBEX_DataFileInfo, ByVal StrVal_FileName As String, ByVal ClsVal_Item() As CYRIBEXSystemTable.CYRIBEXSearch_ItemName, ByRef ClsRef_MemorySearchInfo As CYRIBEXDataFile.CYRIBEX_MEMORY_SEARCH_INFO) As Boolean
+    Private Function SetSearchAndHelpInfo(ByVal ClsVal_DataFileInfo As NSDDataFile.NSD_DataFileInfo, ByVal StrVal_FileName As String, ByVal ClsVal_Item() As NSDSystemTable.NSDSearch_ItemName, ByRef ClsRef_MemorySearchInfo As NSDDataFile.NSD_MEMORY_SEARCH_INFO) As Boolean
         SetSearchAndHelpInfo = False
         Dim StrAry_FieldName() As String = Nothing
 
@@ -328,8 +328,8 @@ SUB_OUTINFO:
             If ClsVal_Item IsNot Nothing Then
                 For Ind = 0 To ClsVal_Item.Length - 1
 
-                    Dim ClsTemp_KeyInfo As New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_SETTING_INFO
-                    Dim ClsTemp_DispInfo As New CYRIBEXDataFile.CYRIBEX_SEARCH_DATA_DISPLAY_NAME_INFO
+                    Dim ClsTemp_KeyInfo As New NSDDataFile.NSD_SEARCH_KEY_SETTING_INFO
+                    Dim ClsTemp_DispInfo As New NSDDataFile.NSD_SEARCH_DATA_DISPLAY_NAME_INFO
 
                     '更新前、引数は検索ヘルプ管理用フィールドNOを検索キータブル№として使用しないテーブルにて行っている
                     With ClsTemp_KeyInfo
@@ -364,7 +364,7 @@ SUB_OUTINFO:
                         ' For example, "MessageInfo01" with item 2 gives
                         ' "MessageInfo01_Key2.CYRIBEX".
                         .SearchKeyFileName = StrVal_FileName & "_Key" & CStr(Ind) & ".CYRIBEX"
-                        .SearchOption = New CYRIBEXDataFile.CYRIBEX_ADD_SEARCH_KEY_ARGUMENT_OPTION
+                        .SearchOption = New NSDDataFile.NSD_ADD_SEARCH_KEY_ARGUMENT_OPTION
                         ' Key matching ignores case under the current culture.
                         .SearchOption.Int_ComparisonType = StringComparison.CurrentCultureIgnoreCase
                     End With
@@ -497,7 +497,7 @@ SUB_OUTINFO:
     ''' <summary>
     ''' 現在使用されているプログラム状態　多重ネットからの呼出し禁止
     ''' </summary>
-    Enum CYRIBEX_Program_Style
+    Enum NSD_Program_Style
         ''' <summary>
         ''' These are bit flags to be combined with Or and tested with And. For example, 3 means
         ''' PG_DataWrite plus PG_DataOut. Output pattern files are written only when PG_DataOut is

@@ -10,7 +10,7 @@ Public Class Dialog_Calender
 
 #Region "列挙体"
     '日付選択の列挙体
-    Public Enum CYRIBEX_CALENDER_MONTH_COUNT As Integer
+    Public Enum NSD_CALENDER_MONTH_COUNT As Integer
         ''' <summary>
         ''' Each value equals an item index in Cmb_DispMonth, so the item order in Load and the
         ''' Select Case in Cmb_DispMonth_SelectedIndexChanged must stay in step with it.
@@ -94,15 +94,17 @@ Public Class Dialog_Calender
             DateCls_SelectionEnd = Value
         End Set
     End Property
+    '呼び出し元フォーム
+    Public Property MyParentForm As Form
     '表示月数
-    Public Property DispMonthCount() As CYRIBEX_CALENDER_MONTH_COUNT
+    Public Property DispMonthCount() As NSD_CALENDER_MONTH_COUNT
         Get
             ' The value is read back from the combo box, which is filled only in Load, and it
             ' replaces the stored field.
             IntCls_DispMonthCount = Cmb_DispMonth.SelectedIndex
             Return IntCls_DispMonthCount
         End Get
-        Set(ByVal Value As CYRIBEX_CALENDER_MONTH_COUNT)
+        Set(ByVal Value As NSD_CALENDER_MONTH_COUNT)
             ' The stored value becomes the combo box index in Load, so it must be set before the
             ' dialog is shown.
             IntCls_DispMonthCount = Value

@@ -1,5 +1,5 @@
 Imports NSDCtrl
-Imports NSDCtrl.NSDDataFile
+Imports NSDDataFile
 Imports NSDCtrl.NSDSystemTable
 
 ''' <summary>

@@ -168,9 +168,8 @@ Public Class NSD_PG_Main
                                     ' in May.
                                     If BlnLoc_LastDaySet Then 'ラストデーをセットする必要性があれば
                                         '日付作成（BaseDate+差分年、月を加味）
-                                        Dim DtmLoc_DateWork As Date = DtmLoc_BaseDate.AddYears(IntLoc_Year_Cnt)
+                                        Dim DtmLoc_DateWork As Date = DtmLoc_BaseDate.AddYears(IntLoc_Year_Cnt).AddMonths(IntLoc_Month_Cnt)
                                         Dim IntLoc_WorkYear As Integer = DtmLoc_DateWork.Year
-                                        DtmLoc_DateWork = DtmLoc_BaseDate.AddYears(IntLoc_Year_Cnt).AddMonths(IntLoc_Month_Cnt)
                                         Dim DtmLoc_CellWork As Date = New Date(IntLoc_WorkYear, DtmLoc_DateWork.Month, 1)
                                         DtmLoc_CellWork = ClsLoc_NSDDate.GetLastDate(DtmLoc_CellWork)
                                         DtmLoc_WorkDate = DtmLoc_CellWork.AddDays(IntLoc_DispSender * -1)

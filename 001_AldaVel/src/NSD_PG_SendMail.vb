@@ -95,9 +95,9 @@ Public Class NSD_PG_SendMail
                     For EnumLoc_SmtpRecipientType As NSDSmtp.MAIL_SMTP_RECIPIENTTYPE = NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpTo To NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpBcc
                         Dim StrLoc_SetAddress As String = Nothing
                         Select Case EnumLoc_SmtpRecipientType
-                            Case NSDCtrl.NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpTo : StrLoc_SetAddress = StrVal_ToAddress
-                            Case NSDCtrl.NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpCc : StrLoc_SetAddress = StrVal_CcAddress
-                            Case NSDCtrl.NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpBcc : StrLoc_SetAddress = StrVal_BccAddress
+                            Case NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpTo : StrLoc_SetAddress = StrVal_ToAddress
+                            Case NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpCc : StrLoc_SetAddress = StrVal_CcAddress
+                            Case NSDSmtp.MAIL_SMTP_RECIPIENTTYPE.SmtpBcc : StrLoc_SetAddress = StrVal_BccAddress
                         End Select
                         If StrLoc_SetAddress IsNot Nothing Then
                             Cls_Smtp.GetDivisionAddress(StrLoc_SetAddress, StrLoc_AddressArray, StrLoc_NameArray)

@@ -2,12 +2,12 @@ Option Explicit On
 
 Imports System.Security.Permissions
 
-Imports CYRIBEXBaseClass
-Imports CYRIBEXClass
-Imports CYRIBEXCtrl
-Imports CYRIBEXSetControlInfoClass
-Imports CYRIBEXDataFile
-Imports CYRIBEXLogFile
+Imports NSDBaseClass
+Imports NSDClass
+Imports NSDCtrl
+Imports NSDSetControlInfoClass
+Imports NSDDataFile
+Imports NSDLogFile
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form
@@ -29,7 +29,7 @@ Partial Public Class SFrm_MessageMain
             '--------------------------------------------
             If (Me.Int64Cls_ReadDataID(0) = 0) Then
                 '削除するデータがない
-                CYRIBEXMsgBox("削除するデータがありません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1, Nothing)
+                NSDMsgBox("削除するデータがありません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1, Nothing)
                 Me.Refresh()
                 ' This exit comes before any colour has changed, so there is nothing to restore.
                 Exit Sub
@@ -91,7 +91,7 @@ Partial Public Class SFrm_MessageMain
                     ' red. The restore loop in Finally uses the same type test, so it never writes
                     ' back a colour that was not saved. The elements are typed Object, so these
                     ' members are bound at run time.
-                    If (TypeOf Obj_DispGrp_InfoX(IntCnt) Is CYRIBEXGroupBox) Then
+                    If (TypeOf Obj_DispGrp_InfoX(IntCnt) Is NSDGroupBox) Then
                         With Obj_DispGrp_InfoX(IntCnt)
                             Cls_DispGrp_Color_InBack(IntCnt) = .GBBackColor
                             .GBBackColor = Color.Red
@@ -117,7 +117,7 @@ Partial Public Class SFrm_MessageMain
 
                         If (B_Flag = True) Then
                             '色情報を記録する
-                            Dim ObjX As New CYRIBEX_PG_Ctrl_Color_Info
+                            Dim ObjX As New NSD_PG_Ctrl_Color_Info
                             ObjX.ObjCls_Ctrl = Obj_DispGrp_InfoX(IntCnt).Controls(IntCnt2)
                             ObjX.Cls_Color = ObjX.ObjCls_Ctrl.BackColor
                             Obj_DispGrp_CtrlColorX(IntCnt).Add(ObjX)
@@ -133,7 +133,7 @@ Partial Public Class SFrm_MessageMain
                 '--------------------------------------------
                 'メッセージ確認
                 '--------------------------------------------
-                If (CYRIBEXMsgBox(StrMsg, MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.No) Then
+                If (NSDMsgBox(StrMsg, MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.No) Then
                     'キャンセル
                     Me.Refresh()
                     ' Leaving here still runs the Finally below, so a cancelled delete also
@@ -155,7 +155,7 @@ Partial Public Class SFrm_MessageMain
                     '削除に失敗しました。
                     StrMsg = "削除に失敗しました。"
                 End If
-                Call CYRIBEXMsgBox(StrMsg, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+                Call NSDMsgBox(StrMsg, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
 
                 Me.Refresh()
 
@@ -171,18 +171,18 @@ Partial Public Class SFrm_MessageMain
                         '現データクリア
                         Call ClearData(True, False)
                         '登録データ数
-                        SetLbl_MaxDataCount(ClsPub_DataFile.GetDataCount(Me.Cls_FileInfo, CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND.USE_UNKNOWN))
+                        SetLbl_MaxDataCount(ClsPub_DataFile.GetDataCount(Me.Cls_FileInfo, NSDDataFile.NSD_DATA_USE_KIND.USE_UNKNOWN))
                     ElseIf (Me.Cls_SearchKeyList.Length <= 1) Then
                         'データは無い
                         Me.Int64Cls_ReadDataID(0) = Nothing
                         '現データクリア
                         Call ClearData(True, False)
                         '登録データ数
-                        SetLbl_MaxDataCount(ClsPub_DataFile.GetDataCount(Me.Cls_FileInfo, CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND.USE_UNKNOWN))
+                        SetLbl_MaxDataCount(ClsPub_DataFile.GetDataCount(Me.Cls_FileInfo, NSDDataFile.NSD_DATA_USE_KIND.USE_UNKNOWN))
                     Else
                         '-2)Cls_SearchKeyListから現在表示部分を削除
                         'コピー用
-                        Dim ClsSearchKeyX() As CYRIBEXDataFile.CYRIBEX_DATA_SearchKeyInfo = Nothing
+                        Dim ClsSearchKeyX() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
                         'ひとつ少なくする
                         ReDim ClsSearchKeyX(Me.Cls_SearchKeyList.Length - 2)
                         ' NUD_DispData counts from 1 and the list from 0. For example, a shown
@@ -215,7 +215,7 @@ Partial Public Class SFrm_MessageMain
                 ' This mirrors the highlighting loop index for index, using the colours saved
                 ' there.
                 For IntCnt = 0 To Obj_DispGrp_InfoX.Length - 1
-                    If (TypeOf Obj_DispGrp_InfoX(IntCnt) Is CYRIBEXGroupBox) Then
+                    If (TypeOf Obj_DispGrp_InfoX(IntCnt) Is NSDGroupBox) Then
                         With Obj_DispGrp_InfoX(IntCnt)
                             .GBBackColor = Cls_DispGrp_Color_InBack(IntCnt)
                             .BackColor = Cls_DispGrp_Color_Save(IntCnt)
@@ -223,7 +223,7 @@ Partial Public Class SFrm_MessageMain
                     End If
                     Dim IntCnt2 As Integer = 0
                     For IntCnt2 = 0 To Obj_DispGrp_CtrlColorX(IntCnt).Count - 1
-                        Dim ObjX As CYRIBEX_PG_Ctrl_Color_Info = CType(Obj_DispGrp_CtrlColorX(IntCnt)(IntCnt2), CYRIBEX_PG_Ctrl_Color_Info)
+                        Dim ObjX As NSD_PG_Ctrl_Color_Info = CType(Obj_DispGrp_CtrlColorX(IntCnt)(IntCnt2), NSD_PG_Ctrl_Color_Info)
                         ObjX.ObjCls_Ctrl.BackColor = ObjX.Cls_Color
                         ObjX.Cls_Color = Nothing
                         ObjX.ObjCls_Ctrl = Nothing
@@ -290,13 +290,13 @@ Partial Public Class SFrm_MessageMain
             ' screen size value of 3 or more leaves all three unchecked.
             Dim B_ChkFlag(3) As Boolean
 
-            Dim CYRIBEX_DispSizeInfo As CYRIBEXClass.CYRIBEX_ControlStateInfo.CYRIBEX_CONTROL_STATE_STYLE = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize
+            Dim NSD_DispSizeInfo As NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize
             '初期化
             ReDim B_ChkFlag(3)
             ' The enum value is compared as a plain index. A screen size value of 1, for example,
             ' checks only TSMI_Size_Middle.
             For IntCnt = 0 To B_ChkFlag.Length - 1
-                If (CType(CYRIBEX_DispSizeInfo, Integer) = IntCnt) Then
+                If (CType(NSD_DispSizeInfo, Integer) = IntCnt) Then
                     B_ChkFlag(IntCnt) = True
                 End If
             Next
@@ -307,14 +307,14 @@ Partial Public Class SFrm_MessageMain
             '--------------------------
             '入力文字サイズ
             '--------------------------
-            Dim CYRIBEX_TextSizeInfo As CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize
+            Dim NSD_TextSizeInfo As NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize
 
             '初期化
             ReDim B_ChkFlag(5)
             ' ReDim B_ChkFlag(5) gives six fresh False elements, one per text size item. A value
             ' of 0 to 5 checks the matching item, and any other value checks none.
             For IntCnt = 0 To B_ChkFlag.Length - 1
-                If (CType(CYRIBEX_TextSizeInfo, Integer) = IntCnt) Then
+                If (CType(NSD_TextSizeInfo, Integer) = IntCnt) Then
                     B_ChkFlag(IntCnt) = True
                 End If
             Next
@@ -322,11 +322,11 @@ Partial Public Class SFrm_MessageMain
             TSMI_InputTxtSize_01.Text = "標準"
             ' The point labels depend on the current screen size, so they are rebuilt every time
             ' this runs. Item 01 always shows the fixed word.
-            TSMI_InputTxtSize_02.Text = GetTextFontSize(CYRIBEX_DispSizeInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_01).ToString & "Point"
-            TSMI_InputTxtSize_03.Text = GetTextFontSize(CYRIBEX_DispSizeInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_02).ToString & "Point"
-            TSMI_InputTxtSize_04.Text = GetTextFontSize(CYRIBEX_DispSizeInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_03).ToString & "Point"
-            TSMI_InputTxtSize_05.Text = GetTextFontSize(CYRIBEX_DispSizeInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_04).ToString & "Point"
-            TSMI_InputTxtSize_06.Text = GetTextFontSize(CYRIBEX_DispSizeInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_05).ToString & "Point"
+            TSMI_InputTxtSize_02.Text = GetTextFontSize(NSD_DispSizeInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_01).ToString & "Point"
+            TSMI_InputTxtSize_03.Text = GetTextFontSize(NSD_DispSizeInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_02).ToString & "Point"
+            TSMI_InputTxtSize_04.Text = GetTextFontSize(NSD_DispSizeInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_03).ToString & "Point"
+            TSMI_InputTxtSize_05.Text = GetTextFontSize(NSD_DispSizeInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_04).ToString & "Point"
+            TSMI_InputTxtSize_06.Text = GetTextFontSize(NSD_DispSizeInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_05).ToString & "Point"
 
             TSMI_InputTxtSize_01.Checked = B_ChkFlag(0)
             TSMI_InputTxtSize_02.Checked = B_ChkFlag(1)
@@ -357,7 +357,7 @@ Partial Public Class SFrm_MessageMain
             Call ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
 
             '最新のプログラム設定数値を変更する
-            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize = CType(CType(sender, ToolStripMenuItem).Tag, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE)
+            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize = CType(CType(sender, ToolStripMenuItem).Tag, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE)
             '画面情報をプログラムiniに書き込む
             Call WriteProgramIni(ClsPub_PgInfo, StrPub_ProgramIniFileName, StrPub_SystemIniFileName, True)
             '画面の文字のフォントサイズを変更する
@@ -374,7 +374,7 @@ Partial Public Class SFrm_MessageMain
     Private Sub ChangeDispFontSize()
         Try
             ' One size is computed once and applied to every text box below.
-            Dim SngFontSize As Single = GetTextFontSize(CType(-1, CYRIBEXClass.CYRIBEX_ControlStateInfo.CYRIBEX_CONTROL_STATE_STYLE), CType(-1, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE))
+            Dim SngFontSize As Single = GetTextFontSize(CType(-1, NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE), CType(-1, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))
             ' The table entry, each text box entry and its SetTextBox may each be Nothing.
             ' InputTextSize is still set when only SetTextBox is missing.
             If (Not (Me.Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo) Is Nothing)) Then
@@ -443,19 +443,19 @@ Partial Public Class SFrm_MessageMain
         ' keeps the new size stored, and it takes effect at the next start.
         Try
             'メッセージする
-            If (CYRIBEXMsgBox("画面サイズを変更する場合は、プログラムの再起動が必要になります。" & vbCrLf & _
+            If (NSDMsgBox("画面サイズを変更する場合は、プログラムの再起動が必要になります。" & vbCrLf & _
                           "画面サイズを変更します。よろしいですか？", MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.Yes) Then
 
                 'プログラム・システムiniを取得
                 ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
                 '最新のプログラム設定数値を変更する
-                ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize = CType(CType(sender, ToolStripMenuItem).Tag, CYRIBEXClass.CYRIBEX_ControlStateInfo.CYRIBEX_CONTROL_STATE_STYLE)
+                ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize = CType(CType(sender, ToolStripMenuItem).Tag, NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE)
                 '画面情報をプログラムiniに書き込む
                 Call WriteProgramIni(ClsPub_PgInfo, StrPub_ProgramIniFileName, StrPub_SystemIniFileName, True)
 
                 ' Application.Restart closes this instance and starts a new one. BlnCls_Restart is
                 ' therefore set before the call.
-                If (CYRIBEXMsgBox("プログラムを再起動します。" & vbCrLf & _
+                If (NSDMsgBox("プログラムを再起動します。" & vbCrLf & _
                               "よろしいですか？", MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.Yes) Then
 
                     'プログラム終了時再起動を行う
@@ -484,7 +484,7 @@ Partial Public Class SFrm_MessageMain
             'ログファイルを開くを使用可・不可にする
             Dim B_Enabled As Boolean = False
             If (Not String.IsNullOrEmpty(ClsPub_PgInfo.Cls_SystemInfo.Str_LogFileName)) Then
-                Using ClsFile As New CYRIBEXFile
+                Using ClsFile As New NSDFile
                     If (ClsFile.IsFile(ClsPub_PgInfo.Cls_SystemInfo.Str_LogFileName)) Then
                         B_Enabled = True
                     End If
@@ -565,7 +565,7 @@ Partial Public Class SFrm_MessageMain
             ' The check is repeated because the file can disappear after the menu opened.
             ' Process.Start opens the file with its associated program.
             If (Not String.IsNullOrEmpty(StrLogFile)) Then
-                Using ClsFile As New CYRIBEXFile
+                Using ClsFile As New NSDFile
                     If (ClsFile.IsFile(StrLogFile)) Then
                         System.Diagnostics.Process.Start(StrLogFile)
                     End If
@@ -652,11 +652,11 @@ Partial Public Class SFrm_MessageMain
                     .RecodeNoS = Me.Int64Cls_ReadDataID
                     .RecodeNo = Me.Int64Cls_ReadDataID(0)
                     .TableNo = Me.IntCls_MainTableNo
-                    Dim ClsPub_InputCtrlInfo_XX As New CYRIBEX_PG_DataReadWriteInfo
+                    Dim ClsPub_InputCtrlInfo_XX As New NSD_PG_DataReadWriteInfo
                     Call Me.Init_DataReadWriteInfo(ClsPub_InputCtrlInfo_XX)
                     .FileNoS = ClsPub_InputCtrlInfo_XX.Int_TableFileNoList
                     .FileInfo = Me.Cls_FileInfo
-                    .ChangeDataStyle = Dialog_ChangeNo.CYRIBEX_ChangeDataStyle.Style_OneTableData
+                    .ChangeDataStyle = Dialog_ChangeNo.NSD_ChangeDataStyle.Style_OneTableData
                     If (.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                         '更新しました
 
@@ -703,7 +703,7 @@ Partial Public Class SFrm_MessageMain
     ''' <remarks></remarks>
     Private Sub TSMI_HELP_HP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSMI_HELP_HP.Click
         Try
-            System.Diagnostics.Process.Start(StrPub_CYRIBEX_WebAddress)
+            System.Diagnostics.Process.Start(StrPub_NSD_WebAddress)
         Catch ex As Exception
 
         End Try
@@ -740,7 +740,7 @@ Partial Public Class SFrm_MessageMain
                 With FrmMemo
                     ' The memo control is found by its special index and cast to CYRIBEXTextBox.
                     ' If the cast fails, the dialog never opens and no message is shown.
-                    Dim NSDTBX As CYRIBEXTextBox = CType(Me.Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo).Cls_CtrlList(Cls_SpeciallyIndexInfo.IntCls_TextIndex_Memo), CYRIBEXTextBox)
+                    Dim NSDTBX As NSDTextBox = CType(Me.Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo).Cls_CtrlList(Cls_SpeciallyIndexInfo.IntCls_TextIndex_Memo), NSDTextBox)
                     .MemoText = NSDTBX.SetTextBox.Text
                     If (.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                         '入力があったので戻す

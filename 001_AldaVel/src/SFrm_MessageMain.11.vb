@@ -1,7 +1,7 @@
 Imports NSDInputCommon
 Imports NSDCtrl.NSD_BasePageClass
 Imports NSD_DenpyoDataInfo
-Imports AldaVel.NSDClass
+Imports NSDClass
 Imports AldaVel.Mdl_WebDAV
 
 Partial Public Class SFrm_MessageMain

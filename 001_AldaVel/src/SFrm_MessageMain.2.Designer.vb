@@ -59,7 +59,7 @@ Partial Class SFrm_MessageMain
         Me.Lbl_LastWriteDay = New System.Windows.Forms.Label()
         Me.Lbl_Memo = New System.Windows.Forms.Label()
         Me.Txt_LastWriteDay = New System.Windows.Forms.TextBox()
-        Me.GB_Main = New CYRIBEXCtrl.CYRIBEXGroupBox()
+        Me.GB_Main = New NSDCtrl.NSDGroupBox()
         Me.Btn_LineColor = New System.Windows.Forms.Button()
         Me.Lbl_ListColor = New System.Windows.Forms.Label()
         Me.Lbl_Text_Help_Msg = New System.Windows.Forms.Label()
@@ -75,7 +75,7 @@ Partial Class SFrm_MessageMain
         Me.Lbl_SenderAddress = New System.Windows.Forms.Label()
         Me.Txt_Next_SenderYMD = New System.Windows.Forms.TextBox()
         Me.Lbl_Next_SenderYMD = New System.Windows.Forms.Label()
-        Me.GB_SenderDay = New CYRIBEXCtrl.CYRIBEXGroupBox()
+        Me.GB_SenderDay = New NSDCtrl.NSDGroupBox()
         Me.Chk_SenderDay02 = New System.Windows.Forms.CheckBox()
         Me.Chk_SenderDay01 = New System.Windows.Forms.CheckBox()
         Me.Lbl_SenderDay03 = New System.Windows.Forms.Label()
@@ -85,7 +85,7 @@ Partial Class SFrm_MessageMain
         Me.Chk_SenderDay03 = New System.Windows.Forms.CheckBox()
         Me.NUD_SenderDay02 = New System.Windows.Forms.NumericUpDown()
         Me.Lbl_SenderDay02 = New System.Windows.Forms.Label()
-        Me.GB_Deadline = New CYRIBEXCtrl.CYRIBEXGroupBox()
+        Me.GB_Deadline = New NSDCtrl.NSDGroupBox()
         Me.P_Day02 = New System.Windows.Forms.Panel()
         Me.Lbl_Day02_Month = New System.Windows.Forms.Label()
         Me.Txt_Day02_Month = New System.Windows.Forms.TextBox()
@@ -107,7 +107,7 @@ Partial Class SFrm_MessageMain
         Me.Txt_No = New System.Windows.Forms.TextBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Lbl_WriteCount = New System.Windows.Forms.Label()
-        Me.GB_Search = New CYRIBEXCtrl.CYRIBEXGroupBox()
+        Me.GB_Search = New NSDCtrl.NSDGroupBox()
         Me.P_Search = New System.Windows.Forms.Panel()
         Me.P_NUD = New System.Windows.Forms.Panel()
         Me.NUD_DispData = New System.Windows.Forms.NumericUpDown()
@@ -413,7 +413,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Main.Border3D = False
         Me.GB_Main.Border3DStyle = System.Windows.Forms.Border3DStyle.Adjust
         Me.GB_Main.BorderColor = System.Drawing.Color.White
-        Me.GB_Main.BorderFourSides = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_BorderFourSides.Left_Top_Right_Bottom
+        Me.GB_Main.BorderFourSides = NSDCtrl.NSDGroupBox.NSDGroupBox_BorderFourSides.Left_Top_Right_Bottom
         Me.GB_Main.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.GB_Main.BorderWidth = 1
         Me.GB_Main.Controls.Add(Me.Btn_LineColor)
@@ -451,7 +451,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Main.Size = New System.Drawing.Size(548, 400)
         Me.GB_Main.TabIndex = 0
         Me.GB_Main.TabStop = False
-        Me.GB_Main.TextBackStyle = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_TextBackStyle.NO_Header
+        Me.GB_Main.TextBackStyle = NSDCtrl.NSDGroupBox.NSDGroupBox_TextBackStyle.NO_Header
         'Btn_LineColor
         Me.Btn_LineColor.FlatStyle = System.Windows.Forms.FlatStyle.Popup
         Me.Btn_LineColor.Location = New System.Drawing.Point(482, 23)
@@ -577,7 +577,7 @@ Partial Class SFrm_MessageMain
         Me.GB_SenderDay.Border3D = False
         Me.GB_SenderDay.Border3DStyle = System.Windows.Forms.Border3DStyle.Adjust
         Me.GB_SenderDay.BorderColor = System.Drawing.Color.White
-        Me.GB_SenderDay.BorderFourSides = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_BorderFourSides.Left_Top_Right_Bottom
+        Me.GB_SenderDay.BorderFourSides = NSDCtrl.NSDGroupBox.NSDGroupBox_BorderFourSides.Left_Top_Right_Bottom
         Me.GB_SenderDay.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.GB_SenderDay.BorderWidth = 1
         Me.GB_SenderDay.Controls.Add(Me.Chk_SenderDay02)
@@ -596,7 +596,7 @@ Partial Class SFrm_MessageMain
         Me.GB_SenderDay.TabIndex = 13
         Me.GB_SenderDay.TabStop = False
         Me.GB_SenderDay.Text = "送信設定"
-        Me.GB_SenderDay.TextBackStyle = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_TextBackStyle.NO_Header
+        Me.GB_SenderDay.TextBackStyle = NSDCtrl.NSDGroupBox.NSDGroupBox_TextBackStyle.NO_Header
         'Chk_SenderDay02
         Me.Chk_SenderDay02.AutoSize = True
         Me.Chk_SenderDay02.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
@@ -677,7 +677,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Deadline.Border3D = False
         Me.GB_Deadline.Border3DStyle = System.Windows.Forms.Border3DStyle.Adjust
         Me.GB_Deadline.BorderColor = System.Drawing.Color.White
-        Me.GB_Deadline.BorderFourSides = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_BorderFourSides.Left_Top_Right_Bottom
+        Me.GB_Deadline.BorderFourSides = NSDCtrl.NSDGroupBox.NSDGroupBox_BorderFourSides.Left_Top_Right_Bottom
         Me.GB_Deadline.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.GB_Deadline.BorderWidth = 1
         Me.GB_Deadline.Controls.Add(Me.P_Day02)
@@ -692,7 +692,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Deadline.TabIndex = 12
         Me.GB_Deadline.TabStop = False
         Me.GB_Deadline.Text = "期日設定"
-        Me.GB_Deadline.TextBackStyle = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_TextBackStyle.NO_Header
+        Me.GB_Deadline.TextBackStyle = NSDCtrl.NSDGroupBox.NSDGroupBox_TextBackStyle.NO_Header
         'P_Day02
         Me.P_Day02.Controls.Add(Me.Lbl_Day02_Month)
         Me.P_Day02.Controls.Add(Me.Txt_Day02_Month)
@@ -859,7 +859,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Search.Border3D = False
         Me.GB_Search.Border3DStyle = System.Windows.Forms.Border3DStyle.Adjust
         Me.GB_Search.BorderColor = System.Drawing.Color.White
-        Me.GB_Search.BorderFourSides = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_BorderFourSides.Left_Top_Right_Bottom
+        Me.GB_Search.BorderFourSides = NSDCtrl.NSDGroupBox.NSDGroupBox_BorderFourSides.Left_Top_Right_Bottom
         Me.GB_Search.BorderStyle = System.Windows.Forms.ButtonBorderStyle.Solid
         Me.GB_Search.BorderWidth = 1
         Me.GB_Search.Controls.Add(Me.P_Search)
@@ -876,7 +876,7 @@ Partial Class SFrm_MessageMain
         Me.GB_Search.Size = New System.Drawing.Size(548, 45)
         Me.GB_Search.TabIndex = 1
         Me.GB_Search.TabStop = False
-        Me.GB_Search.TextBackStyle = CYRIBEXCtrl.CYRIBEXGroupBox.CYRIBEXGroupBox_TextBackStyle.NO_Header
+        Me.GB_Search.TextBackStyle = NSDCtrl.NSDGroupBox.NSDGroupBox_TextBackStyle.NO_Header
         Me.GB_Search.Visible = False
         'P_Search
         Me.P_Search.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))

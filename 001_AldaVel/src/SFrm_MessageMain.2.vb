@@ -1,7 +1,7 @@
-Imports NSDCommon.NSDSystemTable
+Imports AldaVel.NSDSystemTable
 Imports NSDCommon.ClsSystemMain
-Imports NSDCommon.NSDDataFile
-Imports NSDCommon.NSDSearchDataInfo
+Imports NSDDataFile
+Imports NSDSearchDataInfo
 Imports NSDCommon.ClsSendConf
 
 Partial Public Class SFrm_MessageMain
@@ -158,7 +158,7 @@ Partial Public Class SFrm_MessageMain
             End If
 
             If ClsPub_Table Is Nothing Then
-                ClsPub_Table = New NSDCommon.NSDSystemTable
+                ClsPub_Table = New NSDSystemTable
             End If
             With ClsPub_Table
                 .SetUsedDispName(True, NSDDataFile.NSD_DATA_USE_KIND.KIND_INCOME, "ON")
@@ -491,7 +491,7 @@ Partial Public Class SFrm_MessageMain
                 KCount = 0
                 For ii = 0 To .SearchInfo.Length - 1
                     'ヘルプ項目とするか
-                    If (.SearchInfo(ii).SearchHelpDispInfo.DispListStyle(0) And NSD_HelpDisp_Style.Style_HelpList) <> 0 Then
+                    If (.SearchInfo(ii).SearchHelpDispInfo.DispListStyle(0) And NSDSystemTable.NSDSearch_ItemName.NSDDispListStyle.Style_HelpList) <> 0 Then
                         ' The array is indexed by position in SearchInfo, not by position in the
                         ' combo. Keys that are not help keys leave Nothing gaps. Int_Index keeps
                         ' the SearchInfo position for items taken from the combo.

@@ -1,6 +1,6 @@
 Imports NSDDataFile
 Imports NSDClass
-Imports NSDSystemTable
+Imports AldaVel.NSDSystemTable
 
 #Region " データクラス "
 
@@ -43,7 +43,7 @@ Partial Public Class SFrm_MessageMain
                     Dim Cls_InputInfo As NSDSystemTableWrite.NSDTableItemInputInfo_Entry
                     For IntRow As Integer = 0 To Int_TableMaxCount
                         ' 初期設定の確認
-                        Cls_InputInfo = Cls_SystemTableWrite.Item(IntTableNo, IntCls_DataStyleNo).Items(IntRow)
+                        Cls_InputInfo = Cls_SystemTableWrite(IntTableNo, IntCls_DataStyleNo).Items(IntRow)
 
                         If Cls_InputInfo.Int_ControlKind = NSDSystemTableWrite.NSD_INPUT_CONTROL_KIND.Kind_TextBox Then
                             Dim IntIndexNo As Integer
@@ -177,7 +177,7 @@ Partial Public Class SFrm_MessageMain
                         Dim Cls_InputInfo As NSDSystemTableWrite.NSDTableItemInputInfo_Entry
                         For IntRow As Integer = 0 To Int_TableMaxCount
                             ' 初期設定の確認
-                            Cls_InputInfo = Cls_SystemTableWrite.Item(IntTableNo, IntCls_DataStyleNo).Items(IntRow)
+                            Cls_InputInfo = Cls_SystemTableWrite(IntTableNo, IntCls_DataStyleNo).Items(IntRow)
                             Dim IntIndexNo As Integer
                             ' コントロールのインデックスを取得
                             IntIndexNo = Cls_IndexInfo.Items(IntRow)
@@ -306,8 +306,8 @@ Partial Public Class SFrm_MessageMain
 
             ' 書込みバッファの設定
             With CType(Cls_DataReadWrite.Obj_ClsData(0), NSDTbl_MessageInfo)
-                .Str_ListColor() = Cls_LineColorInfo.NowColor
-                .Color_ListColor() = Cls_LineColorInfo.Cls_NowColor
+                .Str_ListColor = Cls_LineColorInfo.NowColor
+                .Color_ListColor = Cls_LineColorInfo.Cls_NowColor
             End With
 
             '■試用状態下でのデータの登録内容を制限する
@@ -628,9 +628,9 @@ Partial Public Class SFrm_MessageMain
                             Dim Cls_MessageInfo As NSDTbl_MessageInfo = CType(Cls_DataReadWrite.Obj_ClsData(0), NSDTbl_MessageInfo)
                             ' Start and current colour both take the default from the cleared
                             ' buffer, so WriteData does not count the colour as changed.
-                            Cls_LineColorInfo.NowColor() = Cls_MessageInfo.Str_ListColor()
-                            Cls_LineColorInfo.StartColor() = Cls_MessageInfo.Str_ListColor()
-                            Btn_LineColor.BackColor() = Cls_LineColorInfo.Cls_NowColor()
+                            Cls_LineColorInfo.NowColor() = Cls_MessageInfo.Str_ListColor
+                            Cls_LineColorInfo.StartColor() = Cls_MessageInfo.Str_ListColor
+                            Btn_LineColor.BackColor() = Cls_LineColorInfo.Cls_NowColor
                             Cls_MessageInfo = Nothing
 
                         End If

@@ -1,8 +1,8 @@
 Imports NSD_DenpyoDataInfo
-Imports NSDSystemTable
-Imports NSDSystemTableWrite
+Imports AldaVel.NSDSystemTable
+Imports AldaVel.NSDSystemTableWrite
 Imports NSDControlMove
-Imports NSD_PG_CtrlInfo
+Imports AldaVel.NSD_PG_CtrlInfo
 Imports NSDClass
 Imports NSDDataFile
 
@@ -208,7 +208,7 @@ Partial Public Class SFrm_MessageMain
                 If .LabelCtrlList Is Nothing = False Then
                     Dim IntLoopCounter As Integer
                     For IntLoopCounter = 0 To .LabelCtrlList.Count - 1
-                        .Item(IntLoopCounter).ForeColor = Color.Black
+                        .LabelCtrl(IntLoopCounter).ForeColor = Color.Black
                     Next
                 End If
                 'フォーカスイベント

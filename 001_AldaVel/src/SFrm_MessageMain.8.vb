@@ -783,9 +783,9 @@ Partial Public Class SFrm_MessageMain
 			With CtrlRef_TextBox
 				.MyParentForm = Me
 				.SetButton = ClsVal_DateButton
-				.SetDialogForm = New NSDCtrl.Dialog_Calender
-				With DirectCast(.SetDialogForm, NSDCtrl.Dialog_Calender)
-					.DispMonthCount = CType(Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_DispMonthCount, NSDCtrl.Dialog_Calender.NSD_CALENDER_MONTH_COUNT)
+				.SetDialogForm = New Dialog_Calender
+				With DirectCast(.SetDialogForm, Dialog_Calender)
+					.DispMonthCount = CType(Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_DispMonthCount, Dialog_Calender.NSD_CALENDER_MONTH_COUNT)
 					.MyParentForm = Me
 
 				End With

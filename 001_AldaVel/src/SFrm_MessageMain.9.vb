@@ -572,7 +572,7 @@ Partial Public Class SFrm_MessageMain
                     ' Only this table gets the OK/STOP used-kind style. Every other table keeps
                     ' the dialog's default.
                     Select Case Cls_FileInfo.TableNo
-                        Case NSDSystemTable.TableNo.Tbl_KeiyakuKanri
+                        Case NSDSystemTable.TableNo.Tbl_MessageInfo
                             .UsedKindStyle = SFrm_HelpList.NSD_HELP_USEDKIND_STYLE.STYLE_OK_STOP
                         Case Else
                     End Select

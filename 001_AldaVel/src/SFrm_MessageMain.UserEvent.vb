@@ -232,9 +232,9 @@ Partial Public Class SFrm_MessageMain
 
 										If (Not .Cls_TextBox(n).SetDialogForm Is Nothing) Then
 
-											If (TypeOf .Cls_TextBox(n).SetDialogForm Is NSDCtrl.Dialog_Calender) Then
+											If (TypeOf .Cls_TextBox(n).SetDialogForm Is Dialog_Calender) Then
 
-												Dim objInfo As NSDCtrl.Dialog_Calender = DirectCast(.Cls_TextBox(n).SetDialogForm, NSDCtrl.Dialog_Calender)
+												Dim objInfo As Dialog_Calender = DirectCast(.Cls_TextBox(n).SetDialogForm, Dialog_Calender)
 												' The calendar's month count is copied back to the
 												' client settings before Dispose, so the next
 												' calendar opens with the same number of months.

@@ -1,4 +1,4 @@
-Imports NSDSystemTable
+Imports AldaVel.NSDSystemTable
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

@@ -12,7 +12,7 @@ Module Mdl_Main
     ''*      変数設定(データベースFileInfo)
     ''*******************************************************************************
     ''メッセージデータファイル用
-    Private Cls_FileInfo As CYRIBEXDataFile.CYRIBEX_DataFileInfo = Nothing
+    Private Cls_FileInfo As NSDDataFile.NSD_DataFileInfo = Nothing
 
     ''' <summary>
     ''' Stays -1 until GetSearchDataList sets it to 5.
@@ -22,13 +22,13 @@ Module Mdl_Main
     ''' Nothing means no schedule was found or the search failed. Send_AllMessage treats both cases
     ''' the same way.
     ''' </summary>
-    Private Cls_SearchKeyList As CYRIBEXDataFile.CYRIBEX_DATA_SearchKeyInfo() = Nothing
+    Private Cls_SearchKeyList As NSDDataFile.NSD_DATA_SearchKeyInfo() = Nothing
 
     ''メインファイルのSystemTableNo
-    Private IntCls_MainTableNo As CYRIBEXSystemTable.TableNo = CYRIBEXSystemTable.TableNo.Tbl_MessageInfo
+    Private IntCls_MainTableNo As NSDSystemTable.TableNo = NSDSystemTable.TableNo.Tbl_MessageInfo
 
     ''日付クラス
-    Private Cls_Date As CYRIBEXDate = Nothing
+    Private Cls_Date As NSDDate = Nothing
 
     ''メインプログラム
 
@@ -43,7 +43,7 @@ Module Mdl_Main
         Try
             ''日付クラス
             If Cls_Date Is Nothing Then
-                Cls_Date = New CYRIBEXDate
+                Cls_Date = New NSDDate
             End If
 
             ''ユーザーコントロールの一括変換(表示リセット)フラグをセット
@@ -58,13 +58,13 @@ Module Mdl_Main
             Dim Frm_Form As Form = Nothing
 
             ''プログラムイニシャライズ処理
-            Call Pg_Initialize(Frm_Form, Cls_Main_Init.CYRIBEX_Program_Style.PG_DataWrite)
+            Call Pg_Initialize(Frm_Form, Cls_Main_Init.NSD_Program_Style.PG_DataWrite)
 
             ''プログラム情報イニシャライズ処理
             Call SetDefaultPgInfo(ClsPub_PgInfo)
 
             ''共通フォルダのOKチェック
-            If IsSetOkMainDataFolder(ClsPub_PgInfo, False, NSDPGName.CYRIBEX_ANY_CLIENT.CYRIBEX_OK_CLIENT_STYLE.STYLE_NoCheck) = False Then
+            If IsSetOkMainDataFolder(ClsPub_PgInfo, False, NSDPGName.NSD_ANY_CLIENT.NSD_OK_CLIENT_STYLE.STYLE_NoCheck) = False Then
                 ''データフォルダがセットされていない
                 Exit Sub
             End If
@@ -72,7 +72,7 @@ Module Mdl_Main
             ''プログラム終了時にdisposeすること
             If ClsPub_Table Is Nothing Then
                 ' Must exist before GetFileInfo below, which reads ClsPub_Table.TableName.
-                ClsPub_Table = New CYRIBEXSystemTable
+                ClsPub_Table = New NSDSystemTable
             End If
 
             ''初期処理クラスを呼ぶ
@@ -81,7 +81,7 @@ Module Mdl_Main
                 With ClsMain_Init
 
                     ''フォルダ情報と初期処理クラスのセット処理
-                    .InitDataFileInfo(ClsPub_PgInfo.Str_SystemDataFolder, ClsPub_PgInfo.Str_SystemClientDataFolder, Cls_Main_Init.CYRIBEX_Program_Style.PG_DataWrite)
+                    .InitDataFileInfo(ClsPub_PgInfo.Str_SystemDataFolder, ClsPub_PgInfo.Str_SystemClientDataFolder, Cls_Main_Init.NSD_Program_Style.PG_DataWrite)
 
                 End With
 
@@ -206,20 +206,20 @@ Module Mdl_Main
                 ' The upper bound ends at today, so schedules dated today are included.
                 Dim StrVal_NowYMD As String = Cls_Date.DateFormat(Now, "yyyy/MM/dd")
 
-                Dim CYRIBEX_SearchInfo As CYRIBEXDataFile.CYRIBEX_SEARCH_DATA_NAME_INFO = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo)
+                Dim CYRIBEX_SearchInfo As NSDDataFile.NSD_SEARCH_DATA_NAME_INFO = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo)
 
                 ''項目数を取得
                 IntVal_KeyColumCount = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames.Length
 
-                Dim AryVal_CompareStyleGThan() As CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE = New CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
-                Dim AryVal_CompareStyleLThan() As CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE = New CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
+                Dim AryVal_CompareStyleGThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
+                Dim AryVal_CompareStyleLThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
                 Dim IntCnt As Integer
                 ' Every field is compared greater-than at the lower bound and less-than-or-equal
                 ' at the upper bound, so the range is (lower, upper].
                 For IntCnt = 0 To AryVal_CompareStyleGThan.Length - 1
                     ''項目に対し初期値を設定
-                    AryVal_CompareStyleGThan(IntCnt) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_GT
-                    AryVal_CompareStyleLThan(IntCnt) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_LT_EQUAL
+                    AryVal_CompareStyleGThan(IntCnt) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT
+                    AryVal_CompareStyleLThan(IntCnt) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_LT_EQUAL
                 Next
 
                 ''検索設定
@@ -227,7 +227,7 @@ Module Mdl_Main
 
                 ' Index 0 is the lower bound and index 1 is the upper bound. They are passed in
                 ' that order below.
-                Dim Cls_SearchKeyInfo() As CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELDS_INFO = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELDS_INFO(1) {}
+                Dim Cls_SearchKeyInfo() As NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO(1) {}
 
                 Dim IntCntKey As Integer
                 Dim IntCntColum As Integer
@@ -236,12 +236,12 @@ Module Mdl_Main
                     ''2段階の範囲指定で読み込むため、初期値は二組用意する必要がある。
 
                     ''CYRIBEX_SEARCH_KEY_FIELDS_INFO 項目
-                    Cls_SearchKeyInfo(IntCntKey) = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELDS_INFO
-                    Cls_SearchKeyInfo(IntCntKey).Item = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELD_INFO(IntVal_KeyColumCount - 1) {}
+                    Cls_SearchKeyInfo(IntCntKey) = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
+                    Cls_SearchKeyInfo(IntCntKey).Item = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO(IntVal_KeyColumCount - 1) {}
 
                     ' Every key column gets the same combined string.
                     For IntCntColum = 0 To IntVal_KeyColumCount - 1
-                        Cls_SearchKeyInfo(IntCntKey).Item(IntCntColum) = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELD_INFO
+                        Cls_SearchKeyInfo(IntCntKey).Item(IntCntColum) = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO
                         With Cls_SearchKeyInfo(IntCntKey).Item(IntCntColum)
 
                             .FieldName = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames(IntCntColum).Clone
@@ -266,7 +266,7 @@ Module Mdl_Main
                 AryObj_SearchStartEndDate(1) = ClsPub_DataFile.SetDataClassSearchKeyData(Cls_FileInfo, Cls_SearchKeyInfo(1))
 
                 ''検索用引数クラス
-                Dim SearchArgument As CYRIBEXDataFile.CYRIBEX_SEARCH_ARGUMENT_INFO = New CYRIBEXDataFile.CYRIBEX_SEARCH_ARGUMENT_INFO
+                Dim SearchArgument As NSDDataFile.NSD_SEARCH_ARGUMENT_INFO = New NSDDataFile.NSD_SEARCH_ARGUMENT_INFO
 
                 SearchArgument = ClsPub_DataFile.GetArgumentInfo(Cls_FileInfo, _
                                                                            IntCls_SearchInfoNo, _
@@ -287,7 +287,7 @@ Module Mdl_Main
                                                                                                           IntCls_SearchInfoNo, _
                                                                                                           Cls_SearchKeyList, _
                                                                                                           IntVal_LoadRecodeNO, _
-                                                                                                          CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, _
+                                                                                                          NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, _
                                                                                                           False)
 
                 ' A True result that comes with no list is treated as "no schedule".
@@ -322,25 +322,25 @@ Module Mdl_Main
         Send_AllMessage = False
 
         ''送信先情報クラス
-        Dim Cls_Account As CYRIBEXSystemTable.NSDSTbl_Account = Nothing
+        Dim Cls_Account As NSDSystemTable.NSDSTbl_Account = Nothing
 
         ''ファイル操作クラス
-        Dim Cls_InfoFile As CYRIBEXInfoFile = Nothing
+        Dim Cls_InfoFile As NSDInfoFile = Nothing
 
         ''メール送信クラス
-        Dim Cls_PG_Main As CYRIBEX_PG_Main = Nothing
+        Dim Cls_PG_Main As NSD_PG_Main = Nothing
 
         Try
             If Cls_Account Is Nothing Then
-                Cls_Account = New CYRIBEXSystemTable.NSDSTbl_Account
+                Cls_Account = New NSDSystemTable.NSDSTbl_Account
             End If
 
             If Cls_InfoFile Is Nothing Then
-                Cls_InfoFile = New CYRIBEXInfoFile
+                Cls_InfoFile = New NSDInfoFile
             End If
 
             If Cls_PG_Main Is Nothing Then
-                Cls_PG_Main = New CYRIBEX_PG_Main
+                Cls_PG_Main = New NSD_PG_Main
             End If
 
             Dim StrVal_MailLog As String = Nothing
@@ -364,7 +364,7 @@ Module Mdl_Main
                 ' called.
                 Cls_InfoFile.Cryptography = True
 
-                Cls_InfoFile.ReadInfo(Cls_Account, GetType(CYRIBEXSystemTable.NSDSTbl_Account), Nothing)
+                Cls_InfoFile.ReadInfo(Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
 
                 Dim BlnVal_CheckOK As Boolean = False
 
@@ -399,7 +399,7 @@ Module Mdl_Main
                         With Cls_SearchKeyList(IntVal_Cnt)
                             Dim ObjVal_ReadData As Object = Nothing
                             ''データ読込用メッセージテーブル()
-                            Dim ObjVal_ReadTable As CYRIBEXSystemTable.CYRIBEXTbl_MessageInfo
+                            Dim ObjVal_ReadTable As NSDSystemTable.NSDTbl_MessageInfo
                             Dim IntVal_DataSize As Integer = 0
 
                             If ClsPub_DataFile.Read_DataFile(ObjVal_ReadData, _
@@ -443,7 +443,7 @@ Module Mdl_Main
                                         End If
 
                                         ''送信先情報クラス
-                                        Using Cls_Send As New CYRIBEX_PG_SendMail
+                                        Using Cls_Send As New NSD_PG_SendMail
 
                                             With Cls_Send
 
@@ -454,7 +454,7 @@ Module Mdl_Main
                                                 Call .SetSenderAddress(Cls_Account.EMailAddress, Cls_Account.UserName)
 
                                                 ''メール送信
-                                                If .SendMail(ObjVal_ReadTable.Str_Subject, ObjVal_ReadTable.Str_Text, ObjVal_ReadTable.Str_SenderAddress, Nothing, Nothing, CYRIBEX_PG_SendMail.EmailSendDataStyle.Regular_Data) = True Then
+                                                If .SendMail(ObjVal_ReadTable.Str_Subject, ObjVal_ReadTable.Str_Text, ObjVal_ReadTable.Str_SenderAddress, Nothing, Nothing, NSD_PG_SendMail.EmailSendDataStyle.Regular_Data) = True Then
                                                     ''例外発生時・処理中断時は前回送信日時について更新を行わない
                                                     ''データ再送のため
 
@@ -466,7 +466,7 @@ Module Mdl_Main
                                                     Call Cls_PG_Main.SetNextSenderDay(ObjVal_ReadTable)
 
                                                     ''データセット クラス
-                                                    Dim Cls_FileNo() As CYRIBEXDataFile.CYRIBEX_FILE_NO = Nothing
+                                                    Dim Cls_FileNo() As NSDDataFile.NSD_FILE_NO = Nothing
                                                     ' These are one-element arrays. The size and record
                                                     ' number come from the read, so the same record is
                                                     ' overwritten in place.
@@ -540,7 +540,7 @@ Module Mdl_Main
                 Dim Lng64Val_WriteResult As Long = 0
 
                 ''ログ情報がある場合のみ書き込み
-                Using Cls_File As New CYRIBEXFile.CYRIBEXTextFile
+                Using Cls_File As New NSDFile.NSDTextFile
 
                     ''改行を行い出力 書込結果の確認
                     Lng64Val_WriteResult = _
@@ -601,11 +601,11 @@ Module Mdl_Main
         ' stored, when the stored date does not parse, when a day or more has passed, or when the
         ' log file is missing.
         IsLogDataNothingMsg = True
-        Dim Cls_DateDiff As CYRIBEXDate.CYRIBEXDateDiff = Nothing
+        Dim Cls_DateDiff As NSDDate.NSDDateDiff = Nothing
 
         Try
             If Cls_DateDiff Is Nothing Then
-                Cls_DateDiff = New CYRIBEXDate.CYRIBEXDateDiff
+                Cls_DateDiff = New NSDDate.NSDDateDiff
             End If
 
             ''特定の条件が満たされないと書き込まない。
@@ -625,7 +625,7 @@ Module Mdl_Main
                             ' written. A difference of 0, or a stored date in the future,
                             ' suppresses the note only if the log file still exists.
                             If IntVal_DateDiff <= 0 Then
-                                Using Cls_File As New CYRIBEXFile
+                                Using Cls_File As New NSDFile
 
                                     If Cls_File.IsFile(ClsPub_PgInfo.Cls_SystemInfo.Str_LogFileName) = True Then
                                         ''ファイルI存在する場合 = データなし動作済み

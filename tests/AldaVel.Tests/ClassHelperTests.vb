@@ -1,0 +1,183 @@
+Imports System.Reflection
+
+''' <summary>画面の土台：機能キーパネル、コントロール⇔レコード転送、Enterでの項目移動</summary>
+Public Class ClassHelperTests
+
+    ''' <summary>キー処理を記録するフォーム（SFrm_MessageMainと同じくProcessCmdKeyで機能キーを受ける）</summary>
+    Private Class KeyForm
+        Inherits Form
+        Public Keys As New List(Of Keys)
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+            If keyData = System.Windows.Forms.Keys.F2 OrElse keyData = System.Windows.Forms.Keys.F10 Then
+                Keys.Add(keyData)
+                Return True
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+    End Class
+
+    Private Shared Sub RaiseProtected(ByVal Ctrl As Control, ByVal StrMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(StrMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Ctrl, New Object() {e})
+    End Sub
+
+    <Fact>
+    Public Sub FKeyPanel_EnabledStatePerKey_AndClickReachesFormKeyHandling()
+        Using Frm As New KeyForm, Pnl As New Panel With {.Size = New Size(548, 38)}, Txt As New TextBox
+            Frm.Controls.Add(Pnl)
+            Frm.Controls.Add(Txt)
+            Frm.Show()
+            Txt.Focus()
+            Dim KeysPreviewed As New List(Of Keys)
+            AddHandler Txt.PreviewKeyDown, Sub(s, e) KeysPreviewed.Add(e.KeyData)
+            Using Info As New NSDClass.NSD_ControlFKeyInfo
+                Info.ParentForm = Frm
+                Info.KeyPanel = Pnl
+                Info.SeyKeyInfo(Keys.F1, "支援")
+                Info.SeyKeyInfo(Keys.F2, "新規")
+                Info.SeyKeyInfo(Keys.F10, "終了")
+                Info.SetKeyPanel()
+                Info.SetEnabled(Keys.F1) = False
+
+                Assert.Equal(3, Pnl.Controls.Count)
+                Dim BtnHelp As Control = Pnl.Controls(0), BtnNew As Control = Pnl.Controls(1)
+                Assert.Equal("新規" & vbCrLf & "[F2]", BtnNew.Text)
+                Assert.False(Info(Keys.F1))
+                Assert.False(BtnHelp.Enabled)
+                Assert.True(Info.Item(Keys.F2))
+                Assert.False(Info(Keys.F5))   ' not registered
+
+                ' A click goes to the focused control first, then to the form, and leaves focus where it was.
+                RaiseProtected(BtnNew, "OnClick", EventArgs.Empty)
+                Assert.Equal({Keys.F2}, Frm.Keys.ToArray())
+                Assert.Equal({Keys.F2}, KeysPreviewed.ToArray())
+                Assert.False(BtnNew.CanSelect)
+                ' A disabled key does nothing.
+                Info(Keys.F2) = False
+                RaiseProtected(BtnNew, "OnClick", EventArgs.Empty)
+                Assert.Equal({Keys.F2}, Frm.Keys.ToArray())
+
+                ' A text box's own keys are enabled while it has focus and put back when it is left.
+                Using ClsText As New NSDTextBox
+                    ClsText.FKeyInfo = New NSDClass.NSD_ControlFKeyInfo.NSD_ControlFKeyInfo_EnabledInfo With {.Cls_Enabled_True_List = New ArrayList From {Keys.F1}}
+                    Info.SetKeyEnabled(ClsText, True, True)
+                    Assert.True(Info(Keys.F1))
+                    Assert.True(BtnHelp.Enabled)
+                    Info.SetKeyEnabled(ClsText, True, False)
+                    Assert.False(Info(Keys.F1))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControlToBuffer_CopiesRecordToControlsAndBackByFieldName()
+        ' The message table's input layout as the program builds it (record store set up, then Init_InputInfo).
+        Dim StrFolder As String = Path.Combine(Path.GetTempPath(), "ClassHelperTests_" & Guid.NewGuid.ToString("N"))
+        Dim ClsOldInfo As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
+        Dim ClsOldTable As NSDSystemTable = Mdl_Common.ClsPub_Table
+        Dim Layout As New NSDSystemTableWrite
+        Try
+            Mdl_Common.ClsPub_Table = New NSDSystemTable
+            Using ClsInit As New Cls_Main_Init
+                Assert.True(ClsInit.InitDataFileInfo(StrFolder, Path.Combine(StrFolder, "Client"), Cls_Main_Init.NSD_Program_Style.PG_DataWrite))
+            End Using
+            Mdl_Common.ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo With {.Str_SystemDataFolder = StrFolder}
+            Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
+        Finally
+            Mdl_Common.ClsPub_DataFile.Dispose()
+            Mdl_Common.ClsPub_DataFile = Nothing
+            Mdl_Common.ClsPub_PgInfo = ClsOldInfo
+            Mdl_Common.ClsPub_Table = ClsOldTable
+            Directory.Delete(StrFolder, True)
+        End Try
+        Dim CtrlIndexOf = Function(F As NSDSystemTableWrite.NSD_MessageInfo_TextIndex) Layout.TableCtrlIndex(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(F)
+        Dim CtrlInfo As New NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo
+        ReDim CtrlInfo.Cls_TextBox(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.TextBoxCount - 1)
+        ReDim CtrlInfo.Cls_CheckBox(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.CheckBoxCount - 1)
+        Dim Bind = Function(F As NSDSystemTableWrite.NSD_MessageInfo_TextIndex) As NSDTextBox
+                       Dim T As New NSDTextBox
+                       CtrlInfo.Cls_TextBox(CtrlIndexOf(F)) = T
+                       Return T
+                   End Function
+        Dim TxtNo As New TextBox, TxtSubject As New TextBox, TxtDay01 As New TextBox, TxtUseKind As New TextBox
+        Dim CmbUseKind As New ComboBox, Nud As New NumericUpDown With {.Minimum = 1, .Maximum = 99}, Chk As New CheckBox
+        CmbUseKind.Items.AddRange({"ON", "OFF"})
+        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_No).SetTextBox = TxtNo
+        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Subject).SetTextBox = TxtSubject
+        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Day01).SetTextBox = TxtDay01
+        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_SenderDay01).SetNumericUpDown = Nud
+        With Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_UseKind)
+            .SetTextBox = TxtUseKind
+            .SetComboBox = CmbUseKind
+        End With
+        CtrlInfo.Cls_CheckBox(CtrlIndexOf(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Chk_SenderDay01)) = New NSDCheckBox With {.SetCheckBox = Chk}
+
+        Using Buff As New NSDClass.NSD_ControlToBuffer_Info With {
+                .SetTableNo = NSDSystemTable.TableNo.Tbl_MessageInfo, .DataStyleNo = 0, .CtrlInfo = CtrlInfo, .SystemTableWrite = Layout}
+            Dim Rec As Object = New NSDSystemTable.NSDTbl_MessageInfo With {
+                .Str_No = "00007", .Str_Subject = "請求書", .Date_Day01 = New Date(2026, 12, 24),
+                .Int_SenderDay01 = 5, .Bln_SenderDay01 = True, .Int_UseKind = 30}
+            Assert.True(Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.BufferToCtrl, Rec, 1))
+            Assert.Equal("00007", TxtNo.Text)
+            Assert.Equal("請求書", TxtSubject.Text)
+            Assert.Equal("2026/12/24", TxtDay01.Text)
+            Assert.Equal(5D, Nud.Value)
+            Assert.True(Chk.Checked)
+            ' The use kind is stored as its code (30 = OFF) and shown as the combo position.
+            Assert.Equal(1, CmbUseKind.SelectedIndex)
+
+            TxtSubject.Text = "見積書"
+            TxtDay01.Text = ""
+            CmbUseKind.SelectedIndex = 0
+            Chk.Checked = False
+            Dim Back As Object = New NSDSystemTable.NSDTbl_MessageInfo
+            Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, Back, 0)
+            With DirectCast(Back, NSDSystemTable.NSDTbl_MessageInfo)
+                Assert.Equal("00007", .Str_No)
+                Assert.Equal("見積書", .Str_Subject)
+                Assert.Equal(Date.MinValue, .Date_Day01)
+                Assert.Equal(5, .Int_SenderDay01)
+                Assert.False(.Bln_SenderDay01)
+                Assert.Equal(10, .Int_UseKind)
+            End With
+
+            ' Clearing shows a new record with the definition's initial values.
+            Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.ClearCtrl, New NSDSystemTable.NSDTbl_MessageInfo, 0)
+            Assert.Equal("", TxtSubject.Text)
+            Assert.Equal(1D, Nud.Value)
+            Assert.Equal(0, CmbUseKind.SelectedIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControlMove_EnterMovesToNextShownControl_ShiftEnterBack_UpLeavesMultilineFromFirstLine()
+        Using Frm As New Form
+            Dim T1 As New TextBox, T2 As New TextBox With {.Visible = False}, T3 As New TextBox With {.Multiline = True}
+            Frm.Controls.AddRange({T1, T2, T3})
+            Frm.Show()
+            Dim Move As New NSDControlMove.NSD_C_MoveInfo With {.MultilineMoveUpDown = True}
+            Dim IntNo As Integer = 0
+            For Each T As TextBox In {T3, T2, T1}   ' registered out of order; moved by index
+                Move.AddControl(New NSDControlMove.NSD_CM_ItemInfo(T, NSDControlMove.NSD_CM_Ctrl_Style.Style_TextBox, 2 - IntNo, True, False, Nothing))
+                IntNo += 1
+            Next
+            Move.SetSkipList()
+            T1.Focus()
+            Assert.Same(T1, Frm.ActiveControl)
+
+            RaiseProtected(T1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.Same(T3, Frm.ActiveControl)
+            RaiseProtected(T3, "OnKeyDown", New KeyEventArgs(Keys.Enter Or Keys.Shift))
+            Assert.Same(T1, Frm.ActiveControl)
+            ' ↑ leaves a multi-line box only from its first line.
+            T3.Focus()
+            T3.Text = "1行目" & vbCrLf & "2行目"
+            T3.SelectionStart = T3.TextLength
+            RaiseProtected(T3, "OnKeyDown", New KeyEventArgs(Keys.Up))
+            Assert.Same(T3, Frm.ActiveControl)
+            T3.SelectionStart = 1
+            RaiseProtected(T3, "OnKeyDown", New KeyEventArgs(Keys.Up))
+            Assert.Same(T1, Frm.ActiveControl)
+        End Using
+    End Sub
+End Class

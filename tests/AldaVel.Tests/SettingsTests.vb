@@ -1,0 +1,195 @@
+Imports System.Globalization
+Imports System.Threading
+
+''' <summary>起動・設定レイヤー：設定ファイル・暗号化情報ファイル・データフォルダー・日付書式</summary>
+<Collection("ProgramSettings")>
+Public Class SettingsTests
+
+    Private Shared Function NewTempFolder() As String
+        Dim StrDir As String = Path.Combine(Path.GetTempPath(), "settest_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(StrDir)
+        Return StrDir
+    End Function
+
+    Private Shared Function ToXml(ByVal Obj As Object) As String
+        Using ClsSw As New StringWriter
+            Call New Xml.Serialization.XmlSerializer(Obj.GetType()).Serialize(ClsSw, Obj)
+            Return ClsSw.ToString()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub WriteProgramIni_ThenReadProgramIni_GivesBackEverySetting()
+        Dim StrDir As String = NewTempFolder()
+        Dim ClsKeep As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
+        Try
+            Dim ClsPg As New ClsSystemMain.NSDPgInfo
+            Mdl_Common.ClsPub_PgInfo = ClsPg
+            ClsPg.Str_SystemDataFolder = Path.Combine(StrDir, "data")
+            ClsPg.Str_SystemClientDataFolder = Path.Combine(StrDir, "client")
+            ClsPg.Str_SystemPrinterInfoFolder = Path.Combine(StrDir, "printer")
+            With ClsPg.Cls_SystemInfo
+                .Int_MasterTable_MasterCountNo = {0, 0, 5, 7}
+                .Bln_MasterTable_MasterCountNo = {False, True, True, False}
+                .Bln_LogFileName = True
+                .Str_LogFileName = Path.Combine(StrDir, "ログ", "送信.LOG")
+                .Str_BeforeLogFileWriteYMD = "2024/05/01"
+                .Bln_PgEndMsg = False
+                .Bln_LastDataInputWrite = True
+                .Cls_SystemKeyInfo.Int_Key_Write = Keys.F9
+                With .Cls_SystemCliantInfo
+                    .Int_Help_SearchKeyNo = {2, 0, 1, 3}
+                    .Str_Help_SearchStringNo = {"4", "x", Nothing, "6"}
+                    .Bln_Help_AutoStringCheck = {True, False, True, True}
+                    .Str_Help_ColumnsWidth = {"40;200", ";", ";", ";"}
+                    .Str_Help_FormSize = {"1,2,3", ",,", ",,", ",,"}
+                    .Int_DispMonthCount = 2
+                    .Cls_DispSize.Int_DispSize = NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_LARGE
+                    .Cls_DispSize.Int_InputTextSize = NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_03
+                    .Cls_SystemColorInfo.Str_TitleForColor = "Red"
+                End With
+            End With
+            Dim StrBefore As String = ToXml(ClsPg)
+            Dim StrIni As String = Path.Combine(StrDir, "user", "App.In2")
+
+            Mdl_SystemMain.WriteProgramIni(ClsPg, StrIni, "App.NSD", False)
+
+            ' Read as the program does: into the shared object, passed ByRef.
+            Mdl_Common.ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo
+            Mdl_SystemMain.ReadProgramIni(StrIni, "App.NSD", Mdl_Common.ClsPub_PgInfo)
+            Dim ClsRead As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
+
+            Assert.True(File.Exists(Path.Combine(StrDir, "data", "App.NSD")))
+            Assert.True(File.Exists(Path.Combine(StrDir, "client", "ClientInfo.NSD")))
+            Assert.Equal(StrBefore, ToXml(ClsRead))
+            Assert.Equal(Color.Red.ToArgb(), ClsRead.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_TitleForColor.ToArgb())
+        Finally
+            Mdl_Common.ClsPub_PgInfo = ClsKeep
+            Directory.Delete(StrDir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedInfoFile_HoldsNoPlainText_AndReadsBack()
+        Dim StrDir As String = NewTempFolder()
+        Try
+            Dim StrFile As String = Path.Combine(StrDir, "Mail", "Account.NSD")
+            Dim ClsAccount As New NSDSystemTable.NSDSTbl_Account
+            ClsAccount.EMailAddress = "sender@example.test"
+            ClsAccount.PassWord = "pass-ワード-123"
+            ClsAccount.MailServer = "127.0.0.1"
+            Using ClsWrite As New NSDInfoFile
+                ClsWrite.Cryptography = True
+                Assert.True(ClsWrite.WriteInfo(StrFile, ClsAccount, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
+            End Using
+
+            Dim BytFile As Byte() = File.ReadAllBytes(StrFile)
+            For Each ClsEnc As Text.Encoding In {Text.Encoding.UTF8, Text.Encoding.Unicode}
+                Dim StrRaw As String = ClsEnc.GetString(BytFile)
+                Assert.DoesNotContain("sender@example.test", StrRaw)
+                Assert.DoesNotContain("pass", StrRaw)
+                Assert.DoesNotContain("xml", StrRaw)
+            Next
+
+            ' A fresh reader (the other program) reads it back.
+            Dim ClsRead As New NSDSystemTable.NSDSTbl_Account
+            Using ClsInfo As New NSDInfoFile
+                ClsInfo.FilePath = StrFile
+                ClsInfo.Cryptography = True
+                Assert.True(ClsInfo.ReadInfo(ClsRead, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
+            End Using
+            Assert.Equal(ToXml(ClsAccount), ToXml(ClsRead))
+
+            ' A damaged or missing file leaves the caller's object as it was, without an exception.
+            BytFile(BytFile.Length - 1) = BytFile(BytFile.Length - 1) Xor CByte(&HFF)
+            File.WriteAllBytes(StrFile, BytFile)
+            For Each StrPath As String In {StrFile, Path.Combine(StrDir, "none.NSD")}
+                Dim ClsKeep As New NSDSystemTable.NSDSTbl_Account
+                Dim ClsObj As Object = ClsKeep
+                Using ClsInfo As New NSDInfoFile
+                    ClsInfo.FilePath = StrPath
+                    ClsInfo.Cryptography = True
+                    Assert.False(ClsInfo.ReadInfo(ClsObj, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
+                End Using
+                Assert.Same(ClsKeep, ClsObj)
+            Next
+        Finally
+            Directory.Delete(StrDir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SecondStart_FindsTheDataFolderTheFirstStartChose()
+        Dim ClsKeep As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
+        Dim StrKeepName As String = Mdl_NSDSystemCommonInformation.StrPub_LicenseFileName
+        ' A name of its own keeps the settings files apart from any other run under this HOME.
+        Dim StrName As String = "SettingsTest_" & Guid.NewGuid().ToString("N")
+        Try
+            ' First start: no settings yet, so the default per-user data folder is chosen,
+            ' created and saved.
+            SetSystemLProgramName(StrName)
+            Mdl_Common.ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo
+            Assert.True(SetDefaultPgInfo(Mdl_Common.ClsPub_PgInfo))
+            Assert.True(String.IsNullOrEmpty(Mdl_Common.ClsPub_PgInfo.Str_SystemDataFolder))
+            Assert.True(IsSetOkMainDataFolder(Mdl_Common.ClsPub_PgInfo, False, NSDPGName.NSD_ANY_CLIENT.NSD_OK_CLIENT_STYLE.STYLE_NoCheck))
+            Dim StrData As String = Mdl_Common.ClsPub_PgInfo.Str_SystemDataFolder
+            Dim StrClient As String = Mdl_Common.ClsPub_PgInfo.Str_SystemClientDataFolder
+            Assert.Equal(GetSystemServerDataFolder(), StrData)
+            Assert.True(Directory.Exists(StrData))
+            Assert.Equal(GetMySystemFolder() & StrName & ".In2", StrPub_ProgramIniFileName)
+            Assert.True(File.Exists(StrPub_ProgramIniFileName))
+            Assert.True(File.Exists(Path.Combine(StrData, StrName & ".NSD")))
+
+            ' Second start (either program): the saved folders are read before the check.
+            Mdl_Common.ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo
+            Assert.True(SetDefaultPgInfo(Mdl_Common.ClsPub_PgInfo))
+            Assert.Equal(StrData, Mdl_Common.ClsPub_PgInfo.Str_SystemDataFolder)
+            Assert.Equal(StrClient, Mdl_Common.ClsPub_PgInfo.Str_SystemClientDataFolder)
+            Assert.True(IsSetOkMainDataFolder(Mdl_Common.ClsPub_PgInfo, False, NSDPGName.NSD_ANY_CLIENT.NSD_OK_CLIENT_STYLE.STYLE_NoCheck))
+            Assert.Equal(StrData, Mdl_Common.ClsPub_PgInfo.Str_SystemDataFolder)
+        Finally
+            For Each StrFile As String In {StrPub_ProgramIniFileName, Path.Combine(If(Mdl_Common.ClsPub_PgInfo.Str_SystemDataFolder, ""), StrName & ".NSD")}
+                If File.Exists(StrFile) Then File.Delete(StrFile)
+            Next
+            SetSystemLProgramName(StrKeepName)
+            Mdl_Common.ClsPub_PgInfo = ClsKeep
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Search key 5 compares "10"+DateFormat(today) with the stored next send day, and DDSender
+    ''' reads back the stored log date: both must keep '/' under any culture.
+    ''' </summary>
+    <Fact>
+    Public Sub DateText_KeepsSlash_UnderAnotherCulture()
+        Dim ClsKeep As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Try
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+            Dim ClsDate As New NSDDate
+            Assert.Equal("2024/05/01", ClsDate.DateFormat(New Date(2024, 5, 1), "yyyy/MM/dd"))
+            Assert.Equal("2024/05/01 09:05", ClsDate.DateFormat(New Date(2024, 5, 1, 9, 5, 0), "yyyy/MM/dd HH:mm"))
+            Assert.True(ClsDate.IsDateData("2024/05/01"))
+            Assert.Equal(New Date(2024, 5, 1), ClsDate.GetDateTime("2024/05/01"))
+            Assert.False(ClsDate.IsDateData("9999/99/99"))
+        Finally
+            Thread.CurrentThread.CurrentCulture = ClsKeep
+        End Try
+    End Sub
+
+    ''' <summary>DDSender's send log: the folder may not exist yet, and a non-zero result means written.</summary>
+    <Fact>
+    Public Sub AppendNLine_CreatesFolderAndFile_ThenAppends()
+        Dim StrDir As String = NewTempFolder()
+        Try
+            Dim StrLog As String = Path.Combine(StrDir, "new", "Send.LOG")
+            Using ClsText As New NSDFile.NSDTextFile
+                Assert.NotEqual(0L, ClsText.AppendNLine(StrLog, "2024/05/01 10:00" & vbTab & "送信しました。", Text.Encoding.UTF8, vbCrLf, False))
+                Assert.NotEqual(0L, ClsText.AppendNLine(StrLog, "second", Text.Encoding.UTF8, vbCrLf, False))
+                Assert.Equal(0L, ClsText.AppendNLine(Path.Combine(StrLog, "x.LOG"), "into a file as folder", Text.Encoding.UTF8, vbCrLf, False))
+            End Using
+            Assert.Equal("2024/05/01 10:00" & vbTab & "送信しました。" & vbCrLf & "second" & vbCrLf, File.ReadAllText(StrLog, Text.Encoding.UTF8))
+        Finally
+            Directory.Delete(StrDir, True)
+        End Try
+    End Sub
+End Class
