@@ -185,9 +185,10 @@ Partial Public Class SFrm_MessageMain
                         Dim ClsSearchKeyX() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
                         'ひとつ少なくする
                         ReDim ClsSearchKeyX(Me.Cls_SearchKeyList.Length - 2)
-                        ' NUD_DispData counts from 1 and the list from 0. For example, a shown
-                        ' position of 3 removes index 2, and a list of 5 keys becomes 4.
-                        Dim IntDispPos As Integer = Convert.ToInt32(Me.NUD_DispData.Value - 1)
+                        ' NUD_DispData is not kept at the shown position, so the shown (deleted)
+                        ' entry is found by its record number. Not in the list: nothing is removed.
+                        Dim IntDispPos As Integer = Array.FindIndex(Me.Cls_SearchKeyList, Function(ClsKey) ClsKey.Int64_RecodeNo = Me.Int64Cls_ReadDataID(0))
+                        If (IntDispPos < 0) Then ReDim ClsSearchKeyX(Me.Cls_SearchKeyList.Length - 1)
                         Dim IntCntTo As Integer = 0
                         Dim IntCnt3 As Integer = 0
                         ' The copy array was sized one shorter, so exactly one index, the
@@ -200,9 +201,9 @@ Partial Public Class SFrm_MessageMain
                                 IntCntTo += 1
                             End If
                         Next
-                        ' Only the key list is replaced here. Int64Cls_ReadDataID keeps the
-                        ' deleted ID.
+                        ' The deleted record leaves the screen: the entry now at its place is shown.
                         Me.Cls_SearchKeyList = ClsSearchKeyX
+                        Call Disp_SearchData(NSDClass.NSD_PG_SearchDataNoStyle.Data_First, Math.Max(0, Math.Min(IntDispPos, ClsSearchKeyX.Length - 1)))
                     End If
                 End If
 

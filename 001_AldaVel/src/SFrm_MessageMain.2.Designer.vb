@@ -821,6 +821,8 @@ Partial Class SFrm_MessageMain
         Me.Lbl_EditKind.TabIndex = 0
         Me.Lbl_EditKind.Text = "Label1"
         Me.Lbl_EditKind.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        ' GDI+ text: under Mono the GDI text path draws no bold Japanese (新規/編集 stayed blank)
+        Me.Lbl_EditKind.UseCompatibleTextRendering = True
         'Lbl_No
         Me.Lbl_No.AutoSize = True
         Me.Lbl_No.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))

@@ -734,7 +734,7 @@ Partial Public Class SFrm_MessageMain
 
             'コードのテキストボックスにフォーカスが入った時の処理
 
-            If Cls_MainCtrlInfo.Cls_OneTableInfo(0).Cls_TextBox(Cls_SpeciallyIndexInfo.IntCls_TextIndex_NoInput).SetTextBox.Equals(sender) = True Then
+            If Cls_MainCtrlInfo.Cls_OneTableInfo(0).Cls_TextBox(Cls_SpeciallyIndexInfo.IntCls_TextIndex_NoInput).Equals(sender) = True Then
                 StrCls_NoInputTextBoxGotFocusText = Cls_MainCtrlInfo.Cls_OneTableInfo(0).Cls_TextBox(Cls_SpeciallyIndexInfo.IntCls_TextIndex_NoInput).SetTextBox.Text
             End If
 
