@@ -72,24 +72,11 @@ Public Class ClassHelperTests
     <Fact>
     Public Sub ControlToBuffer_CopiesRecordToControlsAndBackByFieldName()
         ' The message table's input layout as the program builds it (record store set up, then Init_InputInfo).
-        Dim StrFolder As String = Path.Combine(Path.GetTempPath(), "ClassHelperTests_" & Guid.NewGuid.ToString("N"))
-        Dim ClsOldInfo As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
-        Dim ClsOldTable As NSDSystemTable = Mdl_Common.ClsPub_Table
         Dim Layout As New NSDSystemTableWrite
-        Try
-            Mdl_Common.ClsPub_Table = New NSDSystemTable
-            Using ClsInit As New Cls_Main_Init
-                Assert.True(ClsInit.InitDataFileInfo(StrFolder, Path.Combine(StrFolder, "Client"), Cls_Main_Init.NSD_Program_Style.PG_DataWrite))
-            End Using
-            Mdl_Common.ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo With {.Str_SystemDataFolder = StrFolder}
+        Using Data As New TempData
+            Data.OpenStore()
             Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
-        Finally
-            Mdl_Common.ClsPub_DataFile.Dispose()
-            Mdl_Common.ClsPub_DataFile = Nothing
-            Mdl_Common.ClsPub_PgInfo = ClsOldInfo
-            Mdl_Common.ClsPub_Table = ClsOldTable
-            Directory.Delete(StrFolder, True)
-        End Try
+        End Using
         Dim CtrlIndexOf = Function(F As NSDSystemTableWrite.NSD_MessageInfo_TextIndex) Layout.TableCtrlIndex(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(F)
         Dim CtrlInfo As New NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo
         ReDim CtrlInfo.Cls_TextBox(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.TextBoxCount - 1)

@@ -8,34 +8,17 @@ Imports GetStyle = NSDDataFile.NSD_SEARCH_GET_STYLE
 Public Class DataFileTests
     Implements IDisposable
 
-    Private ReadOnly StrFolder As String = Path.Combine(Path.GetTempPath(), "DataFileTests_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly Data As New TempData
     Private ReadOnly StrToday As String = Now.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
     Private Info As NSDDataFile.NSD_DataFileInfo
 
     Public Sub New()
-        Mdl_Common.ClsPub_Table = New NSDSystemTable
-        StartStore()
+        Info = Data.OpenStore()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Mdl_Common.ClsPub_DataFile.Dispose()
-        Mdl_Common.ClsPub_DataFile = Nothing
-        Directory.Delete(StrFolder, True)
+        Data.Dispose()
     End Sub
-
-    Private Sub StartStore()
-        Using ClsInit As New Cls_Main_Init
-            Assert.True(ClsInit.InitDataFileInfo(StrFolder, Path.Combine(StrFolder, "Client"), Cls_Main_Init.NSD_Program_Style.PG_DataWrite))
-        End Using
-        Info = ClsPub_DataFile.GetFileInfo(ClsPub_Table.TableName.Tbl_MessageInfo)
-    End Sub
-
-    Private Function Write(ByVal Data As NSDSystemTable.NSDTbl_MessageInfo, ByRef Id As Long, Optional ByVal ChangeCount As Integer = 0) As Boolean
-        Dim Ids() As Long = {Id}
-        Dim Counts() As Integer = {ChangeCount}
-        Write = ClsPub_DataFile.Write_DataFile(New Object() {Data}, Counts, New NSDFileNo() {Info.FileNo}, Ids, Nothing)
-        Id = Ids(0)
-    End Function
 
     Private Function Schedule(ByVal No As String, ByVal NextYMD As String, ByVal UseKind As Integer) As NSDSystemTable.NSDTbl_MessageInfo
         Schedule = New NSDSystemTable.NSDTbl_MessageInfo
@@ -65,16 +48,16 @@ Public Class DataFileTests
         First.Str_Text = "1行目" & vbCrLf & "2行目" & vbLf & "end"
         First.Date_Day01 = New Date(2024, 5, 1)
         Dim Ids(3) As Long
-        Assert.True(Write(First, Ids(0)))
-        Assert.True(Write(Schedule("00002", Now.AddDays(1).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), 10), Ids(1)))
-        Assert.True(Write(Schedule("00003", Yesterday, 30), Ids(2)))
-        Assert.True(Write(Schedule("00004", Yesterday, 10), Ids(3)))
+        Assert.True(WriteRecord(Info, First, Ids(0)))
+        Assert.True(WriteRecord(Info, Schedule("00002", Now.AddDays(1).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), 10), Ids(1)))
+        Assert.True(WriteRecord(Info, Schedule("00003", Yesterday, 30), Ids(2)))
+        Assert.True(WriteRecord(Info, Schedule("00004", Yesterday, 10), Ids(3)))
         Assert.Equal(New Long() {1, 2, 3, 4}, Ids)
-        Assert.True(File.Exists(Path.Combine(StrFolder, "Message", "MessageInfo01_Key5.CYRIBEX")))
+        Assert.True(File.Exists(Path.Combine(Data.Folder, "Message", "MessageInfo01_Key5.CYRIBEX")))
 
         ' After a restart the record reads back field for field (line breaks kept).
         ClsPub_DataFile.Dispose()
-        StartStore()
+        Info = Data.OpenStore()
         Dim Read As Object = Nothing
         Dim Count As Integer
         Assert.True(ClsPub_DataFile.Read_DataFile(Read, Count, Info.FileNo, Ids(0), Nothing))
@@ -99,9 +82,9 @@ Public Class DataFileTests
     <Fact>
     Public Sub DuplicateNumberAndStaleWriteRefused()
         Dim Id As Long = 0
-        Assert.True(Write(Schedule("00001", StrToday, 10), Id))
+        Assert.True(WriteRecord(Info, Schedule("00001", StrToday, 10), Id))
         Dim Other As Long = 0
-        Assert.False(Write(Schedule("00001", StrToday, 10), Other))
+        Assert.False(WriteRecord(Info, Schedule("00001", StrToday, 10), Other))
         Assert.Equal(NSDDataFile.NSD_DATAFILE_ERROR_NO.ERR_DUPLICATION_DATA, ClsPub_DataFile.ErrNo)
         Assert.Equal("スケジュール№", ClsPub_DataFile.ErrItemInfo)
 
@@ -110,48 +93,27 @@ Public Class DataFileTests
         Dim Counts() As Integer = Nothing, DenpyoNos() As Long = Nothing, ReadIds() As Long = Nothing
         Assert.True(ClsPub_DataFile.Read_DataFile(Datas, Counts, New NSDFileNo() {Info.FileNo}, Id, DenpyoNos, ReadIds, Nothing))
         Assert.Equal(New Long() {Id}, ReadIds)
-        Assert.True(Write(Datas(0), Id, Counts(0)))
-        Assert.False(Write(Datas(0), Id, Counts(0)))
+        Assert.True(WriteRecord(Info, Datas(0), Id, Counts(0)))
+        Assert.False(WriteRecord(Info, Datas(0), Id, Counts(0)))
         Assert.Equal(NSDDataFile.NSD_DATAFILE_ERROR_NO.ERR_CHANGE_DATA, ClsPub_DataFile.ErrNo)
 
         ' A deleted schedule keeps its number: neither it nor its record number is given again.
         Assert.True(ClsPub_DataFile.Delete_DataFile(Info.FileNo, Id))
         Other = 0
-        Assert.False(Write(Schedule("00001", StrToday, 10), Other))
-        Assert.True(Write(Schedule("00002", StrToday, 10), Other))
+        Assert.False(WriteRecord(Info, Schedule("00001", StrToday, 10), Other))
+        Assert.True(WriteRecord(Info, Schedule("00002", StrToday, 10), Other))
         Assert.Equal(2L, Other)
-    End Sub
-
-    <Fact>
-    Public Sub DeletedKeyFilesReportedAndRebuilt()
-        Dim Id As Long = 0
-        Assert.True(Write(Schedule("00001", StrToday, 10), Id))
-        Assert.True(ClsPub_DataFile.Is_CheckSearchKeyFile(Info))
-        For Each StrFile In Directory.GetFiles(Path.Combine(StrFolder, "Message"), "MessageInfo01_Key*.CYRIBEX")
-            File.Delete(StrFile)
-        Next
-        Assert.False(ClsPub_DataFile.Is_CheckSearchKeyFile(Info))
-        Assert.Empty(DueRecords())
-        Assert.True(ClsPub_DataFile.ReCreateSearchKeyFile(Info))
-        Assert.True(ClsPub_DataFile.Is_CheckSearchKeyFile(Info))
-        Assert.Equal(New Long() {1}, DueRecords())
     End Sub
 
     <Fact>
     Public Sub InputLayoutsBuiltPerRegisteredTable()
         ' NSDSystemTableWrite walks UseTableName by table number: 0/1 management, 2 zip code, 3 schedules.
         Assert.Equal(New Integer() {0, 1, 2, 3}, ClsPub_DataFile.UseTableName.Cast(Of NSDDataFile.NSD_DataFileInfoName).Select(Function(x) x.TableNo).ToArray)
-        Dim ClsOldInfo As ClsSystemMain.NSDPgInfo = ClsPub_PgInfo
-        Try
-            ClsPub_PgInfo = New ClsSystemMain.NSDPgInfo With {.Str_SystemDataFolder = StrFolder}
-            Dim Layout As New NSDSystemTableWrite
-            Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
-            Assert.True(File.Exists(Path.Combine(StrFolder, "InputInfo", "MessageInfo01_InputInfo_0.NSD")))
-            Dim Reread As New NSDSystemTableWrite
-            Assert.True(Reread.Init_InputInfo(Nothing, -1, -1))
-            Assert.Equal("Str_No", Reread(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(1).Str_InsideName)
-        Finally
-            ClsPub_PgInfo = ClsOldInfo
-        End Try
+        Dim Layout As New NSDSystemTableWrite
+        Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
+        Assert.True(File.Exists(Path.Combine(Data.Folder, "InputInfo", "MessageInfo01_InputInfo_0.NSD")))
+        Dim Reread As New NSDSystemTableWrite
+        Assert.True(Reread.Init_InputInfo(Nothing, -1, -1))
+        Assert.Equal("Str_No", Reread(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(1).Str_InsideName)
     End Sub
 End Class

@@ -8,8 +8,6 @@ Public Class MainFormTests
     Implements IDisposable
 
     Private F As SFrm_MessageMain
-    ' Text of every message box (or type name of every other modal window) seen by Run.
-    Private ReadOnly Seen As New List(Of String)
 
     Public Sub New()
         ' no settings, no data and the module state of a fresh process
@@ -40,51 +38,6 @@ Public Class MainFormTests
         ClsPub_PgInfo.Cls_SystemInfo.Bln_PgEndMsg = False
         Run(Sub() F.Close())
     End Sub
-
-    ' Runs a user step; each modal window that opens meanwhile (nested ones too) is handed to
-    ' Answer and closed with the result it returns (None: Answer closed it). By default message
-    ' boxes are answered Yes and other windows Cancel.
-    Private Function Run(Act As Action, Optional Answer As Func(Of Form, DialogResult) = Nothing) As List(Of String)
-        Dim N0 As Integer = Seen.Count
-        Dim Busy As New HashSet(Of Form)
-        Dim Timers As New List(Of Timer)
-        Dim Arm As Action = Nothing
-        Arm = Sub()
-                  Dim T As New Timer With {.Interval = 30}
-                  Timers.Add(T)
-                  AddHandler T.Tick, Sub()
-                                         Dim Dlg = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(X) X IsNot F AndAlso X.Modal AndAlso X.Visible AndAlso Not Busy.Contains(X))
-                                         If Dlg Is Nothing Then Exit Sub
-                                         Busy.Add(Dlg) : T.Stop() : Arm()
-                                         Dim Fld = Dlg.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                         Seen.Add(If(Fld Is Nothing, Dlg.GetType().Name, CStr(Fld.GetValue(Dlg)).TrimEnd("　"c)))
-                                         Dim R = If(Fld IsNot Nothing, If(Answer Is Nothing, DialogResult.Yes, Answer(Dlg)), If(Answer Is Nothing, DialogResult.Cancel, Answer(Dlg)))
-                                         If R <> DialogResult.None AndAlso Not Dlg.IsDisposed Then Dlg.DialogResult = R
-                                     End Sub
-                  T.Start()
-              End Sub
-        Arm()
-        Try
-            Act()
-            Application.DoEvents()
-        Finally
-            Timers.ForEach(Sub(X) X.Dispose())
-        End Try
-        Return Seen.Skip(N0).ToList()
-    End Function
-
-    Private Shared Function IsMsg(D As Form) As Boolean
-        Return D.GetType().Name = "MessageBoxForm"
-    End Function
-
-    Private Shared Function Ctl(Of T As Control)(Frm As Form, Name As String) As T
-        Return CType(Frm.Controls.Find(Name, True)(0), T)
-    End Function
-
-    Private Shared Function Click(Frm As Form, Name As String) As DialogResult
-        Ctl(Of Button)(Frm, Name).PerformClick()
-        Return DialogResult.None
-    End Function
 
     ' Types into a box as a user does: focus in, text, focus out.
     Private Sub Type(Box As Control, Text As String)
@@ -263,31 +216,42 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub J10_NumberChangeRenumbersShownSchedule()
-        Fill("番号変更") : Write()
-        Run(Sub() Type(F.Txt_No, "1"))
+        TwoStoredFirstShown()
         Assert.True(F.TSMI_ChangeNo.Enabled)
+        ' the number typed is padded on leaving the box; a stored one is refused
         Dim Msgs = Run(Sub() F.TSMI_ChangeNo.PerformClick(), Function(D)
                                                                  Select Case D.GetType().Name
                                                                      Case "Dialog_ChangeNo"
+                                                                         Assert.Equal("00001", Ctl(Of TextBox)(D, "Txt_NowNo").Text)
                                                                          Return Click(D, "OK_Button")
                                                                      Case "Dialog_InputCode"
-                                                                         Ctl(Of TextBox)(D, "Txt_Code").Text = "00050"
-                                                                         Return Click(D, "OK_Button")
+                                                                         For Each No In {"2", "50"}
+                                                                             Ctl(Of TextBox)(D, "Txt_Code").Focus()
+                                                                             Ctl(Of TextBox)(D, "Txt_Code").Text = No
+                                                                             Ctl(Of Button)(D, "OK_Button").Focus()
+                                                                             Click(D, "OK_Button")
+                                                                         Next
+                                                                         Return DialogResult.None
                                                                  End Select
                                                                  Return DialogResult.Yes
                                                              End Function)
-        Assert.Equal({"Dialog_ChangeNo", "Dialog_InputCode", "スケジュール№を変更しました。"}, Msgs)
+        Assert.Equal({"Dialog_ChangeNo", "Dialog_InputCode", "既に同一内容のスケジュール№が存在します。", "スケジュール№を変更しました。"}, Msgs)
         Assert.Equal("00050", F.Txt_No.Text)
+        Assert.Equal("一件目", F.Txt_Subject.Text)
         Run(Sub() F.TSMI_New.PerformClick())
+        Run(Sub() Type(F.Txt_No, "2"))
+        Assert.Equal("二件目", F.Txt_Subject.Text)
         Run(Sub() Type(F.Txt_No, "50"))
-        Assert.Equal("番号変更", F.Txt_Subject.Text)
+        Assert.Equal("一件目", F.Txt_Subject.Text)
     End Sub
 
     <Fact>
     Public Sub J11_J13_J14_J18_BodyAddressBookAndLineColour()
         ' J11: 編集 opens the body editor; its text comes back to 本文
+        ' (its title is the box's; the text comes back trimmed at the end)
         Run(Sub() F.Btn_Text.PerformClick(), Function(D)
-                                                  Ctl(Of TextBox)(D, "Txt_Memo").Text = "本文一行目" & vbCrLf & "二行目"
+                                                  Assert.Equal("本文", D.Text)
+                                                  Ctl(Of TextBox)(D, "Txt_Memo").Text = "本文一行目" & vbCrLf & "二行目" & vbCrLf & "  "
                                                   Return Click(D, "OK_Button")
                                               End Function)
         Assert.Equal("本文一行目" & vbCrLf & "二行目", F.Txt_Text.Text)
@@ -310,20 +274,21 @@ Public Class MainFormTests
                                                             End Function)
         Assert.Equal("first@127.0.0.1;宛先 <book@127.0.0.1>", F.Txt_SenderAddress.Text)
         Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(GetServerAccountInfoFileName()), "EAddress.NSD")))
-        ' J18: a line colour is chosen
+        ' J18: a line colour is chosen; the dialog opens on the current one
         Run(Sub() F.Btn_LineColor.PerformClick(), Function(D)
                                                        Dim Cmb = Ctl(Of ComboBox)(D, "Cmb_ListColor")
-                                                       Cmb.SelectedIndex = Cmb.Items.Count - 1
+                                                       Assert.Equal("White", Cmb.Text)
+                                                       Cmb.SelectedItem = Cmb.Items.Cast(Of Object)().First(Function(O) O.ToString() = "Red")
                                                        Return Click(D, "OK_Button")
                                                    End Function)
-        Assert.NotEqual(Color.White.ToArgb(), F.Btn_LineColor.BackColor.ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), F.Btn_LineColor.BackColor.ToArgb())
         Type(F.Txt_Subject, "色付き")
         F.Chk_SenderDay01.Checked = True
         Type(F.Txt_Day01, Today.AddDays(3).ToString("yyyy/MM/dd"))
         Assert.Contains("登録しました。", Write())
         Run(Sub() Type(F.Txt_No, "1"))
         Assert.Equal("本文一行目" & vbCrLf & "二行目", F.Txt_Text.Text)
-        Assert.NotEqual(Color.White.ToArgb(), F.Btn_LineColor.BackColor.ToArgb())
+        Assert.Equal(Color.Red.ToArgb(), F.Btn_LineColor.BackColor.ToArgb())
     End Sub
 
     <Fact>
@@ -339,15 +304,21 @@ Public Class MainFormTests
         ' monthly on Day's day, 20 days before: the next send day is today at the latest in a month
         Dim Shown As Date = CDate(F.Lbl_Next_SenderYMD_Value.Text)
         Assert.InRange(Shown, Today, Today.AddMonths(1).AddDays(1))
-        ' fixed date picked with the calendar button
+        ' fixed date picked with the calendar button, which opens at the box's date; leaving the
+        ' box counts the picked date as a change
         F.Cmb_DeadlineStyle.SelectedIndex = 0
         Assert.True(F.P_Day01.Visible)
+        Type(F.Txt_Day01, Today.AddDays(40).ToString("yyyy/MM/dd"))
+        Assert.Equal(Today.AddDays(20), CDate(F.Lbl_Next_SenderYMD_Value.Text))
         Run(Sub() F.Btn_Day01_Help.PerformClick(), Function(D)
+                                                        Assert.Equal(Today.AddDays(40), Ctl(Of MonthCalendar)(D, "MC_1").SelectionStart)
                                                         Ctl(Of MonthCalendar)(D, "MC_1").SetDate(Today.AddDays(30))
                                                         Return Click(D, "OK_Button")
                                                     End Function)
         F.Txt_Day01.Focus() : F.Txt_Text.Focus()
         Assert.Equal(Today.AddDays(30), CDate(F.Txt_Day01.Text))
+        Assert.True(CType(GetType(SFrm_MessageMain).GetField("Cls_Day01_TextBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), NSDTextBox).GotLostTextChange)
+        Assert.Equal(Today.AddDays(10), CDate(F.Lbl_Next_SenderYMD_Value.Text))
         F.Chk_SenderDay02.Checked = True
         F.NUD_SenderDay02.Value = 5
         Assert.Equal(Today.AddDays(10), CDate(F.Lbl_Next_SenderYMD_Value.Text))
@@ -359,6 +330,7 @@ Public Class MainFormTests
                                                       If IsMsg(D) Then Return DialogResult.Yes
                                                       If D.GetType().Name = "Account_Server" Then
                                                           Ctl(Of TextBox)(D, "Txt_TimeOut").Text = "30"
+                                                          Ctl(Of CheckBox)(D, "Chk_SSL").Checked = True
                                                           Return Click(D, "OK_Button")
                                                       End If
                                                       Ctl(Of TextBox)(D, "Txt_UserName").Text = "送信者"
@@ -371,6 +343,11 @@ Public Class MainFormTests
                                                       Return Click(D, "OK_Button")
                                                   End Function)
         Assert.Equal({"Account", "Account_Server"}, Opened)
+        ' the six fields and the server settings, in the encrypted account file
+        Dim Acc = ReadAccount(GetServerAccountInfoFileName())
+        Assert.Equal({"送信者", "me@127.0.0.1", "127.0.0.1", "2525", "me", "pw", "30000", "30000", "True"},
+                     {Acc.UserName, Acc.EMailAddress, Acc.MailServer, Acc.PortNo, Acc.AccountName, Acc.PassWord, Acc.TimeOut, Acc.TcpClientSendTimeout, CStr(Acc.TcpClientSSL)})
+        Assert.DoesNotContain("me@127.0.0.1", File.ReadAllText(GetServerAccountInfoFileName()))
         ' reopened, the dialog shows what was saved
         Dim Got As String = Nothing
         Run(Sub() F.TSMI_Account.PerformClick(), Function(D)
@@ -381,12 +358,15 @@ Public Class MainFormTests
         ' J21: the send log setting
         Dim LogFile As String = Path.Combine(ClsPub_PgInfo.Str_SystemDataFolder, "send.LOG")
         Run(Sub() F.TSMI_Option.PerformClick(), Function(D)
+                                                     Assert.False(Ctl(Of TextBox)(D, "Txt_Log").Enabled)
                                                      Ctl(Of CheckBox)(D, "Chk_Log").Checked = True
                                                      Ctl(Of TextBox)(D, "Txt_Log").Text = LogFile
                                                      Return Click(D, "OK_Button")
                                                  End Function)
-        ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
-        Assert.Equal(LogFile, ClsPub_PgInfo.Cls_SystemInfo.Str_LogFileName)
+        Dim Saved As New ClsSystemMain.NSDPgInfo
+        ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, Saved)
+        Assert.True(Saved.Cls_SystemInfo.Bln_LogFileName)
+        Assert.Equal(LogFile, Saved.Cls_SystemInfo.Str_LogFileName)
         ' J22: 送信ログ表示 is offered once the log file exists
         F.TSMI_Tool.PerformClick()
         Assert.False(F.TSMI_OpenLogFile.Enabled)
@@ -396,24 +376,80 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J23_J24_J25_J26_ToolsDisplayHelpAndEnd()
-        Assert.Contains("Dialog_KeyRefresh", Run(Sub() F.SearchKeyRefresh_TSMI.PerformClick()))
-        ' J23 automatic: a spoilt key file is rebuilt when the next start activates the window
+    Public Sub J23_SearchKeysRebuiltFromMenuAndAtStart()
+        Fill("鍵") : Write()
+        ' menu: deleted key files are reported and rebuilt, and the schedule is found again
+        Dim Info = ClsPub_DataFile.GetFileInfo(ClsPub_Table.TableName.Tbl_MessageInfo)
+        Dim KeyFiles = Function() Directory.GetFiles(GetSystemServerDataFolder(), "MessageInfo01_Key*.CYRIBEX", SearchOption.AllDirectories)
+        For Each StrFile In KeyFiles() : File.Delete(StrFile) : Next
+        Assert.False(ClsPub_DataFile.Is_CheckSearchKeyFile(Info))
+        Run(Sub() F.TSMI_New.PerformClick())
+        Run(Sub() Type(F.Txt_No, "1"))
+        Assert.Equal("", F.Txt_Subject.Text)
+        Dim Msgs = Run(Sub() F.SearchKeyRefresh_TSMI.PerformClick(), Function(D)
+                                                                     If IsMsg(D) Then Return DialogResult.OK
+                                                                     Assert.Contains("スケジュール台帳", Ctl(Of CheckedListBox)(D, "CLB_Table").Items.Cast(Of String))
+                                                                     Return Click(D, "OK_Button")
+                                                                 End Function)
+        Assert.Equal("Dialog_KeyRefresh", Msgs(0))
+        Assert.True(ClsPub_DataFile.Is_CheckSearchKeyFile(Info))
+        Assert.Equal(9, KeyFiles().Length)
+        Run(Sub() F.TSMI_New.PerformClick())
+        Run(Sub() Type(F.Txt_No, "1"))
+        Assert.Equal("鍵", F.Txt_Subject.Text)
+        ' automatic: a spoilt key file is rebuilt when the next start activates the window
         Run(Sub() F.Close())
-        Dim Key0 As String = Directory.GetFiles(GetSystemServerDataFolder(), "MessageInfo01_Key0*", SearchOption.AllDirectories).Single()
+        Dim Key0 As String = KeyFiles().Single(Function(X) Path.GetFileName(X).StartsWith("MessageInfo01_Key0"))
         File.WriteAllText(Key0, "x")
         Start()
         Assert.NotEqual("x", File.ReadAllText(Key0))
+        Assert.True(ClsPub_DataFile.Is_CheckSearchKeyFile(ClsPub_DataFile.GetFileInfo(ClsPub_Table.TableName.Tbl_MessageInfo)))
+    End Sub
+
+    <Fact>
+    Public Sub J24_J25_J26_DisplayHelpAndEnd()
+        ' J25 version: 1.0.0 without Version.xml, else what the next start reads from it
+        Assert.Equal("スケジュール自動メール送信ツール バージョン 1.0.0", About())
+        Dim StrVersion As String = Path.Combine(New NSDFile().GetMyPath(), "Version.xml")
+        Try
+            File.WriteAllText(StrVersion, "<?xml version=""1.0""?><NSDSystemCommon><VersionMajorNo>2</VersionMajorNo><VersionMinorNo>3</VersionMinorNo><VersionRevisionNo>4</VersionRevisionNo></NSDSystemCommon>")
+            Run(Sub() F.Close())
+            Start()
+            Assert.Equal("スケジュール自動メール送信ツール バージョン 2.3.4", About())
+        Finally
+            File.Delete(StrVersion)
+        End Try
+        ' J24: the display menu, and the colours chosen are written to ClientInfo.NSD
         F.TSMI_Visible.PerformClick()
-        Assert.Contains("Dialog_Color", Run(Sub() F.TSMI_DispColor.PerformClick()))
-        Assert.Contains("SFrm_About", Run(Sub() F.TSMI_HELP_Version.PerformClick()))
+        Dim Client As String = Directory.GetFiles(ClsPub_PgInfo.Str_SystemClientDataFolder, "ClientInfo.NSD", SearchOption.AllDirectories).Single()
+        Assert.Equal({"Dialog_Color"}, Run(Sub() F.TSMI_DispColor.PerformClick(), Function(D)
+                                                                                      Ctl(Of ComboBox)(D, "Cmb_TitleForColor").SelectedItem = "Red"
+                                                                                      Ctl(Of ComboBox)(D, "Cmb_ChangeBackColor").SelectedItem = "LightYellow"
+                                                                                      Return Click(D, "OK_Button")
+                                                                                  End Function))
+        Assert.Equal(Color.Red.ToArgb(), ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_TitleForColor.ToArgb())
+        Assert.Contains("Red", File.ReadAllText(Client))
+        Dim Saved As New ClsSystemMain.NSDPgInfo
+        ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, Saved)
+        With Saved.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo
+            Assert.Equal({"Red", "LightYellow"}, {.Str_TitleForColor, .Str_ChangeBackColor})
+        End With
         F.TSMI_HELP_Contents.PerformClick()
         ' J26: END with confirmation; the settings are written at close
-        Dim Client As String = Directory.GetFiles(ClsPub_PgInfo.Str_SystemClientDataFolder, "ClientInfo.NSD", SearchOption.AllDirectories).Single()
         File.Delete(Client)
         ClsPub_PgInfo.Cls_SystemInfo.Bln_PgEndMsg = True
         Assert.Contains("プログラムを終了します。" & vbCrLf & "よろしいですか？", Run(Sub() F.TSMI_End.PerformClick()))
         Assert.True(F.IsDisposed OrElse Not F.Visible)
         Assert.True(File.Exists(Client))
     End Sub
+
+    ' The version box from the help menu: product name and version.
+    Private Function About() As String
+        Dim Got As String = Nothing
+        Assert.Equal({"SFrm_About"}, Run(Sub() F.TSMI_HELP_Version.PerformClick(), Function(D)
+                                                                                       Got = Ctl(Of Label)(D, "Lbl_ProductName").Text & " " & Ctl(Of Label)(D, "Lbl_Version").Text
+                                                                                       Return DialogResult.Cancel
+                                                                                   End Function))
+        Return Got
+    End Function
 End Class

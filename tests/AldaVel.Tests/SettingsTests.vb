@@ -5,12 +5,6 @@ Imports System.Threading
 <Collection("ProgramSettings")>
 Public Class SettingsTests
 
-    Private Shared Function NewTempFolder() As String
-        Dim StrDir As String = Path.Combine(Path.GetTempPath(), "settest_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(StrDir)
-        Return StrDir
-    End Function
-
     Private Shared Function ToXml(ByVal Obj As Object) As String
         Using ClsSw As New StringWriter
             Call New Xml.Serialization.XmlSerializer(Obj.GetType()).Serialize(ClsSw, Obj)
@@ -20,9 +14,8 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub WriteProgramIni_ThenReadProgramIni_GivesBackEverySetting()
-        Dim StrDir As String = NewTempFolder()
-        Dim ClsKeep As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
-        Try
+        Using Data As New TempData
+            Dim StrDir As String = Data.Folder
             Dim ClsPg As New ClsSystemMain.NSDPgInfo
             Mdl_Common.ClsPub_PgInfo = ClsPg
             ClsPg.Str_SystemDataFolder = Path.Combine(StrDir, "data")
@@ -63,10 +56,7 @@ Public Class SettingsTests
             Assert.True(File.Exists(Path.Combine(StrDir, "client", "ClientInfo.NSD")))
             Assert.Equal(StrBefore, ToXml(ClsRead))
             Assert.Equal(Color.Red.ToArgb(), ClsRead.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_TitleForColor.ToArgb())
-        Finally
-            Mdl_Common.ClsPub_PgInfo = ClsKeep
-            Directory.Delete(StrDir, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
@@ -78,10 +68,7 @@ Public Class SettingsTests
             ClsAccount.EMailAddress = "sender@example.test"
             ClsAccount.PassWord = "pass-ワード-123"
             ClsAccount.MailServer = "127.0.0.1"
-            Using ClsWrite As New NSDInfoFile
-                ClsWrite.Cryptography = True
-                Assert.True(ClsWrite.WriteInfo(StrFile, ClsAccount, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
-            End Using
+            WriteAccount(StrFile, ClsAccount)
 
             Dim BytFile As Byte() = File.ReadAllBytes(StrFile)
             For Each ClsEnc As Text.Encoding In {Text.Encoding.UTF8, Text.Encoding.Unicode}
