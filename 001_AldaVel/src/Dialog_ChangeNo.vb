@@ -1,7 +1,7 @@
 Option Explicit On
 
 ''' <summary>
-''' Changes the number of the record shown on the calling form (J10). The new number is entered
+''' Changes the number of the record shown on the calling form. The new number is entered
 ''' in Dialog_InputCode, which rejects a number that any record (also stopped or deleted) holds;
 ''' the record is then read, given the new number and written back under the same ID.
 ''' </summary>
@@ -118,7 +118,7 @@ Public Class Dialog_ChangeNo
     '   [戻値]     True:書込成功
     '   [注意点]   同じIDのまま書き込むので、呼び出し元はそのIDで読み直せる
     '========================================================================================
-    Friend Function ChangeRecodeNo(ByVal StrVal_NewNo As String) As Boolean
+    Private Function ChangeRecodeNo(ByVal StrVal_NewNo As String) As Boolean
         ChangeRecodeNo = False
         Dim ObjData As Object = Nothing
         Dim IntChangeCount As Integer = 0
@@ -132,8 +132,6 @@ Public Class Dialog_ChangeNo
         Dim IntChangeCounts() As Integer = {IntChangeCount}
         Dim IntFileNos() As NSDDataFile.NSD_FILE_NO = {Me.GetFileNo()}
         Dim LngReadDataIDs() As Long = {Me.RecodeNo}
-        ClsPub_DataFile.NOTSET_ERR_SUCCESS = True
-        ClsPub_DataFile.ErrNo = NSDDataFile.NSD_DATAFILE_ERROR_NO.ERR_SUCCESS
         ChangeRecodeNo = ClsPub_DataFile.Write_DataFile(ObjDatas, IntChangeCounts, IntFileNos, LngReadDataIDs, Nothing)
     End Function
 End Class

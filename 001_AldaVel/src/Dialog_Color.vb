@@ -34,7 +34,7 @@ Public Class Dialog_Color
     '   [  機能 ]   OKボタンクリック後処理
     '   [注意点]   設定を読み直してから、色だけを変えて書き込む
     '========================================================================================
-    Friend Sub OK_Button_Click_Sub()
+    Private Sub OK_Button_Click_Sub()
         'プログラム情報Readのみ
         Call Mdl_SystemMain.ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
 

@@ -12,42 +12,13 @@ Public Class Dialog_KeyRefresh
     '   備　考  ：
     ' **********************************************************************************
 
-    '=======================================
-    'プロパティー用変数
-    '=======================================
     '自動で再構築するか
-    Private BlnCls_AutoRefresh As Boolean = False
+    Public Property AutoRefresh As Boolean
     '自動で再構築するファイル情報
-    Private Cls_AutoRefreshFileInfo As NSDDataFile.NSD_DataFileInfo = Nothing
+    Public Property AutoRefreshFileInfo As NSDDataFile.NSD_DataFileInfo
 
     '一覧に表示している台帳のファイル情報（CLB_Tableと同じ順）
     Private Cls_FileInfoList As New List(Of NSDDataFile.NSD_DataFileInfo)
-
-    '========================================================================================
-    '   [  機能 ]   プロパティー　自動で再構築する
-    '   [注意点]
-    '========================================================================================
-    Public Property AutoRefresh() As Boolean
-        Get
-            Return Me.BlnCls_AutoRefresh
-        End Get
-        Set(ByVal value As Boolean)
-            Me.BlnCls_AutoRefresh = value
-        End Set
-    End Property
-
-    '========================================================================================
-    '   [  機能 ]   プロパティー　自動で再構築するファイル情報
-    '   [注意点]
-    '========================================================================================
-    Public Property AutoRefreshFileInfo() As NSDDataFile.NSD_DataFileInfo
-        Get
-            Return Me.Cls_AutoRefreshFileInfo
-        End Get
-        Set(ByVal value As NSDDataFile.NSD_DataFileInfo)
-            Me.Cls_AutoRefreshFileInfo = value
-        End Set
-    End Property
 
     '========================================================================================
     '   [  機能 ]   フォームロード処理
@@ -56,8 +27,8 @@ Public Class Dialog_KeyRefresh
     Private Sub Dialog_KeyRefresh_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Me.Cls_FileInfoList.Clear()
-            If Me.BlnCls_AutoRefresh = True AndAlso Me.Cls_AutoRefreshFileInfo IsNot Nothing Then
-                Me.Cls_FileInfoList.Add(Me.Cls_AutoRefreshFileInfo)
+            If Me.AutoRefresh = True AndAlso Me.AutoRefreshFileInfo IsNot Nothing Then
+                Me.Cls_FileInfoList.Add(Me.AutoRefreshFileInfo)
             Else
                 For Each ClsName As NSDDataFile.NSD_DataFileInfoName In ClsPub_DataFile.UseTableName
                     Dim ClsInfo As NSDDataFile.NSD_DataFileInfo = ClsPub_DataFile(ClsName.FileNo)
@@ -71,7 +42,7 @@ Public Class Dialog_KeyRefresh
                 Me.CLB_Table.Items.Add(ClsInfo.Name, True)
             Next
 
-            If Me.BlnCls_AutoRefresh = True Then
+            If Me.AutoRefresh = True Then
                 Me.Lbl_Info.Text = "検索キーに異常があります。検索キーを再構築します。"
                 Me.CLB_Table.Enabled = False
                 Me.OK_Button.Enabled = False
@@ -92,7 +63,7 @@ Public Class Dialog_KeyRefresh
     '========================================================================================
     Private Sub Dialog_KeyRefresh_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Try
-            If Me.BlnCls_AutoRefresh = False Then Exit Sub
+            If Me.AutoRefresh = False Then Exit Sub
             Me.Refresh()
             If Me.RefreshSearchKey() = True Then
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -141,7 +112,7 @@ Public Class Dialog_KeyRefresh
     '   [戻値]     True:全て再構築できた
     '   [注意点]
     '========================================================================================
-    Friend Function RefreshSearchKey() As Boolean
+    Private Function RefreshSearchKey() As Boolean
         RefreshSearchKey = True
         Me.PB_Refresh.Minimum = 0
         Me.PB_Refresh.Maximum = Me.CLB_Table.CheckedIndices.Count

@@ -49,11 +49,10 @@ Public Module Mdl_Common
             End With
             Dim SngSizes() As Single = {CstSngMdl_StdFontSize, 10.0F, 11.0F, 12.0F, 14.0F, 16.0F}
             Dim SngBase As Single = SngSizes(Math.Max(0, Math.Min(SngSizes.Length - 1, CInt(IntVal_TextSize))))
-            Dim SngRate As Single = 1.0F
+            Dim SngRate As Single
             Using ClsState As New Global.NSDClass.NSD_ControlStateInfo
                 SngRate = ClsState.GetStateRate(IntVal_DispSize)
             End Using
-            If SngRate <= 0 Then SngRate = 1.0F
             GetTextFontSize = CSng(Math.Round(SngBase * SngRate * 2, MidpointRounding.AwayFromZero) / 2)
         Catch ex As Exception
         End Try

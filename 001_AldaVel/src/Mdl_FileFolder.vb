@@ -19,14 +19,16 @@ Public Module Mdl_FileFolder
 
     ''' <summary>ファイルが存在する場合True</summary>
     Public Function IsFile(ByVal StrVal_FileName As String) As Boolean
-        If String.IsNullOrEmpty(StrVal_FileName) Then Return False
-        Return IO.File.Exists(StrVal_FileName)
+        Using ClsFile As New NSDFile
+            Return ClsFile.IsFile(StrVal_FileName)
+        End Using
     End Function
 
     ''' <summary>フォルダーが存在する場合True</summary>
     Public Function IsFolder(ByVal StrVal_Folder As String) As Boolean
-        If String.IsNullOrEmpty(StrVal_Folder) Then Return False
-        Return IO.Directory.Exists(StrVal_Folder)
+        Using ClsFile As New NSDFile
+            Return ClsFile.IsFolder(StrVal_Folder)
+        End Using
     End Function
 
     ''' <summary>特殊フォルダー\NSD\システム名\（末尾区切り付き）</summary>

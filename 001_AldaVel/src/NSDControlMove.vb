@@ -84,7 +84,7 @@ Namespace Global
             End Sub
 
             ''' <summary>キー操作を外す</summary>
-            Friend Sub ReleaseControls()
+            Private Sub ReleaseControls()
                 For Each ClsItem As NSD_CM_ItemInfo In Cls_MoveList
                     RemoveHandler ClsItem.Ctrl.PreviewKeyDown, AddressOf Ctrl_PreviewKeyDown
                     RemoveHandler ClsItem.Ctrl.KeyDown, AddressOf Ctrl_KeyDown
@@ -134,7 +134,7 @@ Namespace Global
             ''' 次（IntVal_Step=1）または前（-1）の入力可能な項目へフォーカスを移す
             ''' </summary>
             ''' <returns>移動先（無ければNothing）</returns>
-            Friend Function MoveNext(ByVal Ctrl As System.Windows.Forms.Control, ByVal IntVal_Step As Integer) As System.Windows.Forms.Control
+            Private Function MoveNext(ByVal Ctrl As System.Windows.Forms.Control, ByVal IntVal_Step As Integer) As System.Windows.Forms.Control
                 Dim IntPos As Integer = Cls_MoveList.FindIndex(Function(x) x.Ctrl Is Ctrl)
                 If IntPos < 0 Then Return Nothing
                 IntPos += IntVal_Step

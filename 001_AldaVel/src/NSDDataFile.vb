@@ -34,7 +34,6 @@ Namespace Global
         ''' of the list is the table number i (NSDSystemTableWrite and the main form index by it).
         ''' </summary>
         Public Sub New()
-            UseTableName = New System.Collections.ArrayList
             For Each IntFileNo As NSD_FILE_NO In New NSD_FILE_NO() {NSD_FILE_NO.File_Management, NSD_FILE_NO.File_ClientManagement}
                 Dim ClsInfo As New NSD_DataFileInfo
                 ClsInfo.Name = IntFileNo.ToString
@@ -48,13 +47,26 @@ Namespace Global
 
         Public Sub Dispose() Implements IDisposable.Dispose
             ClsCls_FileInfoList.Clear()
-            UseTableName.Clear()
         End Sub
 
 #Region "setup"
         Public Property RunVersion As NSD_DATAFILE_RUN_VERSION_STYLE
         Public Property OpenStyle As NSD_DATA_OPEN_STYLE
-        Public Property UseTableName As System.Collections.ArrayList
+
+        ''' <summary>Names of the registered tables, in the order of registration (see New).</summary>
+        Public ReadOnly Property UseTableName As System.Collections.ArrayList
+            Get
+                Dim AlNames As New System.Collections.ArrayList
+                For Each ClsInfo As NSD_DataFileInfo In ClsCls_FileInfoList
+                    Dim ClsName As New NSD_DataFileInfoName
+                    ClsName.Name = ClsInfo.Name
+                    ClsName.FileNo = ClsInfo.FileNo
+                    ClsName.TableNo = ClsInfo.TableNo
+                    AlNames.Add(ClsName)
+                Next
+                Return AlNames
+            End Get
+        End Property
 
         ''' <summary>Sets (and creates) the data folder the tables lie under; the client folder holds no table.</summary>
         Public Function SetDataFolder(ByVal StrVal_ServerDataPath As String, ByVal StrVal_ClientDataPath As String) As Boolean
@@ -73,17 +85,10 @@ Namespace Global
             SetFileInfo = False
             If ClsVal_FileInfo Is Nothing Then Exit Function
             Dim ClsOld As NSD_DataFileInfo = Item(ClsVal_FileInfo.FileNo)
-            Dim ClsName As New NSD_DataFileInfoName
-            ClsName.Name = ClsVal_FileInfo.Name
-            ClsName.FileNo = ClsVal_FileInfo.FileNo
-            ClsName.TableNo = ClsVal_FileInfo.TableNo
             If ClsOld Is Nothing Then
                 ClsCls_FileInfoList.Add(ClsVal_FileInfo)
-                UseTableName.Add(ClsName)
             Else
-                Dim IntIndex As Integer = ClsCls_FileInfoList.IndexOf(ClsOld)
-                ClsCls_FileInfoList(IntIndex) = ClsVal_FileInfo
-                UseTableName(IntIndex) = ClsName
+                ClsCls_FileInfoList(ClsCls_FileInfoList.IndexOf(ClsOld)) = ClsVal_FileInfo
             End If
             SetFileInfo = True
         End Function
@@ -226,15 +231,16 @@ Namespace Global
                         Exit Function
                     End If
                 End If
+                Dim ObjDatas As List(Of Object) = ClsRecodes.ConvertAll(Function(x) ToDataClass(ClsInfo, x))
                 ' Unique fields: no other record (deleted ones included) may hold the same value.
                 If ClsInfo.UniqueDataFieldInfo IsNot Nothing Then
                     With ClsInfo.UniqueDataFieldInfo
                         For IntField As Integer = 0 To .FieldNames.Count - 1
                             Dim StrValue As String = GetKeyText(GetFieldValue(ObjVal_Data, .FieldNames(IntField)))
                             If StrValue = "" Then Continue For
-                            For Each ClsOther As NSD_RecodeLine In ClsRecodes
-                                If ClsOther.RecodeNo <> Int64RecodeNo AndAlso
-                                   String.Equals(GetKeyText(GetFieldValue(ToDataClass(ClsInfo, ClsOther), .FieldNames(IntField))), StrValue, .ComparisonTypes(IntField)) Then
+                            For IntOther As Integer = 0 To ClsRecodes.Count - 1
+                                If ClsRecodes(IntOther).RecodeNo <> Int64RecodeNo AndAlso
+                                   String.Equals(GetKeyText(GetFieldValue(ObjDatas(IntOther), .FieldNames(IntField))), StrValue, .ComparisonTypes(IntField)) Then
                                     ErrNo = NSD_DATAFILE_ERROR_NO.ERR_DUPLICATION_DATA
                                     ErrItemInfo = .DispNames(IntField)
                                     Exit Function
@@ -247,18 +253,21 @@ Namespace Global
                     Dim ClsField As Reflection.FieldInfo = ObjVal_Data.GetType.GetField(ClsInfo.LastWriteDayFieldName)
                     If ClsField IsNot Nothing Then ClsField.SetValue(ObjVal_Data, Convert.ChangeType(Now, ClsField.FieldType))
                 End If
+                Dim Int64LastNo As Long = GetLastRecodeNo(ClsInfo, ClsRecodes)
                 If ClsRecode Is Nothing Then
                     ClsRecode = New NSD_RecodeLine
-                    ClsRecode.RecodeNo = GetLastRecodeNo(ClsInfo, ClsRecodes) + 1
+                    ClsRecode.RecodeNo = Int64LastNo + 1
                     ClsRecodes.Add(ClsRecode)
+                    ObjDatas.Add(Nothing)
                 Else
                     ClsRecode.ChangeCount += 1
                 End If
                 ClsRecode.UseKind = GetUseKind(ObjVal_Data)
                 ClsRecode.XmlData = ToXml(ClsInfo, ObjVal_Data)
+                ObjDatas(ClsRecodes.IndexOf(ClsRecode)) = ToDataClass(ClsInfo, ClsRecode)
                 WriteRecodes(ClsStream, ClsRecodes)
-                WriteManagement(ClsInfo, GetLastRecodeNo(ClsInfo, ClsRecodes))
-                WriteKeyFiles(ClsInfo, ClsRecodes)
+                WriteManagement(ClsInfo, Math.Max(Int64LastNo, ClsRecode.RecodeNo))
+                WriteKeyFiles(ClsInfo, ClsRecodes, ObjDatas)
                 Int64Ref_RecodeNo = ClsRecode.RecodeNo
                 IntRef_ChangeCount = ClsRecode.ChangeCount
                 WriteOneData = True
@@ -538,7 +547,11 @@ Namespace Global
         End Sub
 
         Private Sub WriteKeyFiles(ByVal ClsInfo As NSD_DataFileInfo, ByVal ClsRecodes As List(Of NSD_RecodeLine))
-            Dim ObjDatas As List(Of Object) = ClsRecodes.ConvertAll(Function(x) ToDataClass(ClsInfo, x))
+            WriteKeyFiles(ClsInfo, ClsRecodes, ClsRecodes.ConvertAll(Function(x) ToDataClass(ClsInfo, x)))
+        End Sub
+
+        ''' <summary>ObjDatas(i) is record i as an instance of the table class.</summary>
+        Private Sub WriteKeyFiles(ByVal ClsInfo As NSD_DataFileInfo, ByVal ClsRecodes As List(Of NSD_RecodeLine), ByVal ObjDatas As List(Of Object))
             For IntNo As Integer = 0 To GetSearchInfoCount(ClsInfo) - 1
                 File.WriteAllText(GetTablePath(ClsInfo, ClsInfo.SearchInfo(IntNo).SearchKeyFileName), GetKeyFileText(ClsInfo, IntNo, ClsRecodes, ObjDatas), EncCls_File)
             Next

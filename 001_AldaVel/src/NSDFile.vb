@@ -85,13 +85,7 @@ Namespace Global
                 ReadXmlFile = False
                 Try
                     If String.IsNullOrEmpty(StrVal_FileName) OrElse Not IO.File.Exists(StrVal_FileName) Then Exit Function
-                    Dim ClsSerializer As New Xml.Serialization.XmlSerializer(TypVal_Type)
-                    Using ClsFs As New IO.FileStream(StrVal_FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-                        Dim ObjTmp As Object = ClsSerializer.Deserialize(ClsFs)
-                        If ObjTmp Is Nothing Then Exit Function
-                        ObjRef_Data = ObjTmp
-                    End Using
-                    ReadXmlFile = True
+                    ReadXmlFile = FromXmlBytes(IO.File.ReadAllBytes(StrVal_FileName), TypVal_Type, ObjRef_Data)
                 Catch ex As Exception
                 End Try
             End Function
@@ -101,17 +95,36 @@ Namespace Global
                 WriteXmlFile = False
                 Try
                     If String.IsNullOrEmpty(StrVal_FileName) Then Exit Function
-                    Dim ClsSerializer As New Xml.Serialization.XmlSerializer(TypVal_Type)
-                    Using ClsMs As New IO.MemoryStream
-                        ClsSerializer.Serialize(ClsMs, ObjVal_Data)
-                        Dim StrFolder As String = IO.Path.GetDirectoryName(StrVal_FileName)
-                        If Not String.IsNullOrEmpty(StrFolder) Then IO.Directory.CreateDirectory(StrFolder)
-                        IO.File.WriteAllBytes(StrVal_FileName, ClsMs.ToArray())
-                    End Using
+                    WriteFileBytes(StrVal_FileName, ToXmlBytes(ObjVal_Data, TypVal_Type))
                     WriteXmlFile = True
                 Catch ex As Exception
                 End Try
             End Function
+
+            ''' <summary>XMLからの変換（NSDInfoFileと共用）。結果がNothingの場合はFalseで、ObjRef_Dataはそのまま</summary>
+            Friend Shared Function FromXmlBytes(ByVal BytVal_Data As Byte(), ByVal TypVal_Type As System.Type, ByRef ObjRef_Data As Object) As Boolean
+                Using ClsMs As New IO.MemoryStream(BytVal_Data)
+                    Dim ObjTmp As Object = New Xml.Serialization.XmlSerializer(TypVal_Type).Deserialize(ClsMs)
+                    If ObjTmp Is Nothing Then Return False
+                    ObjRef_Data = ObjTmp
+                End Using
+                Return True
+            End Function
+
+            ''' <summary>XMLへの変換（NSDInfoFileと共用）</summary>
+            Friend Shared Function ToXmlBytes(ByVal ObjVal_Data As Object, ByVal TypVal_Type As System.Type) As Byte()
+                Using ClsMs As New IO.MemoryStream
+                    Call New Xml.Serialization.XmlSerializer(TypVal_Type).Serialize(ClsMs, ObjVal_Data)
+                    Return ClsMs.ToArray()
+                End Using
+            End Function
+
+            ''' <summary>ファイルを書き込みます（フォルダーも作成・NSDInfoFileと共用）</summary>
+            Friend Shared Sub WriteFileBytes(ByVal StrVal_FileName As String, ByVal BytVal_Data As Byte())
+                Dim StrFolder As String = IO.Path.GetDirectoryName(StrVal_FileName)
+                If Not String.IsNullOrEmpty(StrFolder) Then IO.Directory.CreateDirectory(StrFolder)
+                IO.File.WriteAllBytes(StrVal_FileName, BytVal_Data)
+            End Sub
         End Class
 
         ''' <summary>テキストファイル処理</summary>

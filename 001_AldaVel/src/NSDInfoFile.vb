@@ -27,12 +27,7 @@ Namespace Global
                 If String.IsNullOrEmpty(FilePath) OrElse Not IO.File.Exists(FilePath) Then Exit Function
                 Dim BytData As Byte() = IO.File.ReadAllBytes(FilePath)
                 If Cryptography Then BytData = Transform(BytData, False)
-                Using ClsMs As New IO.MemoryStream(BytData)
-                    Dim ObjTmp As Object = New Xml.Serialization.XmlSerializer(TypVal_Type).Deserialize(ClsMs)
-                    If ObjTmp Is Nothing Then Exit Function
-                    ObjRef_Data = ObjTmp
-                End Using
-                ReadInfo = True
+                ReadInfo = NSDFile.NSDXmlFile.FromXmlBytes(BytData, TypVal_Type, ObjRef_Data)
             Catch ex As Exception
             End Try
         End Function
@@ -42,15 +37,9 @@ Namespace Global
             WriteInfo = False
             Try
                 If String.IsNullOrEmpty(StrVal_FileName) Then Exit Function
-                Dim BytData As Byte()
-                Using ClsMs As New IO.MemoryStream
-                    Call New Xml.Serialization.XmlSerializer(TypVal_Type).Serialize(ClsMs, ObjVal_Data)
-                    BytData = ClsMs.ToArray()
-                End Using
+                Dim BytData As Byte() = NSDFile.NSDXmlFile.ToXmlBytes(ObjVal_Data, TypVal_Type)
                 If Cryptography Then BytData = Transform(BytData, True)
-                Dim StrFolder As String = IO.Path.GetDirectoryName(StrVal_FileName)
-                If Not String.IsNullOrEmpty(StrFolder) Then IO.Directory.CreateDirectory(StrFolder)
-                IO.File.WriteAllBytes(StrVal_FileName, BytData)
+                NSDFile.NSDXmlFile.WriteFileBytes(StrVal_FileName, BytData)
                 WriteInfo = True
             Catch ex As Exception
             End Try

@@ -5,15 +5,16 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' A list view with an automatic row-number column (SetAutoNo, SetAutoColumnsNo, StartNo),
-''' column alignment, sorting by a clicked column (ColumnClickSort) and moving the selected rows
-''' up or down.
+''' column alignment and moving the selected rows up or down.
 ''' </summary>
 Namespace Global.NSDCtrl
 Public Class NSDListView
 	Inherits ListView
-	Private IntCls_SortColumn As Integer = -1
-	Private BlnCls_SortAscending As Boolean = True
 
+	''' <summary>
+	''' Sorting by a clicked column; the designer turns it off and no caller turns it on, so the
+	''' rows keep the order the list is given.
+	''' </summary>
 	Public Property ColumnClickSort As Boolean = False
 	Public Property SetAutoColumnsNo As Integer = 0
 	Public Property SetAutoNo As Boolean = False
@@ -138,47 +139,6 @@ Public Class NSDListView
 		End If
 		Return BlnMoved
 	End Function
-
-	Protected Overrides Sub OnColumnClick(ByVal e As ColumnClickEventArgs)
-		MyBase.OnColumnClick(e)
-		If ColumnClickSort = False Then
-			Exit Sub
-		End If
-		BlnCls_SortAscending = Not (IntCls_SortColumn = e.Column AndAlso BlnCls_SortAscending)
-		IntCls_SortColumn = e.Column
-		Me.ListViewItemSorter = New ColumnComparer(e.Column, BlnCls_SortAscending)
-		Call Me.Sort()
-		Me.ListViewItemSorter = Nothing
-		Call AutoNoRefresh()
-	End Sub
-
-	Private Class ColumnComparer
-		Implements IComparer
-		Private ReadOnly IntCls_Column As Integer
-		Private ReadOnly BlnCls_Ascending As Boolean
-		Public Sub New(ByVal IntVal_Column As Integer, ByVal BlnVal_Ascending As Boolean)
-			IntCls_Column = IntVal_Column
-			BlnCls_Ascending = BlnVal_Ascending
-		End Sub
-		Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-			Dim StrX As String = GetText(CType(x, ListViewItem))
-			Dim StrY As String = GetText(CType(y, ListViewItem))
-			Dim DblX, DblY As Double
-			Dim IntRtn As Integer
-			If Double.TryParse(StrX, DblX) AndAlso Double.TryParse(StrY, DblY) Then
-				IntRtn = DblX.CompareTo(DblY)
-			Else
-				IntRtn = String.Compare(StrX, StrY, StringComparison.CurrentCulture)
-			End If
-			Return If(BlnCls_Ascending, IntRtn, -IntRtn)
-		End Function
-		Private Function GetText(ByVal Itm As ListViewItem) As String
-			If IntCls_Column < Itm.SubItems.Count Then
-				Return Itm.SubItems(IntCls_Column).Text
-			End If
-			Return ""
-		End Function
-	End Class
 
 	Public Enum NSD_LV_GETVALUE
 		LV_COL_VAL

@@ -35,10 +35,7 @@ Namespace Global
         Private ClsPrv_Stream As Stream = Nothing
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            For Each ClsLoc_List As List(Of MailAddress) In ClsPrv_Address
-                ClsLoc_List.Clear()
-            Next
-            StrPrv_Files.Clear()
+            ClearAddressAndFiles()
             StrPrv_PassWord = Nothing
         End Sub
 
@@ -167,12 +164,7 @@ Namespace Global
             Catch ex As Exception
                 SetErr(MAIL_SEND_ERR.SendErr, "メールを送信できませんでした。" & vbCrLf & ex.Message)
             Finally
-                If BlnVal_Flag Then
-                    For Each ClsLoc_List As List(Of MailAddress) In ClsPrv_Address
-                        ClsLoc_List.Clear()
-                    Next
-                    StrPrv_Files.Clear()
-                End If
+                If BlnVal_Flag Then ClearAddressAndFiles()
             End Try
         End Function
 
@@ -189,6 +181,13 @@ Namespace Global
         End Function
 
 #Region " 内部処理 "
+
+        Private Sub ClearAddressAndFiles()
+            For Each ClsLoc_List As List(Of MailAddress) In ClsPrv_Address
+                ClsLoc_List.Clear()
+            Next
+            StrPrv_Files.Clear()
+        End Sub
 
         Private Sub SetErr(ByVal IntVal_ErrNo As MAIL_SEND_ERR, ByVal StrVal_Msg As String)
             IntPrv_ErrNo = IntVal_ErrNo
@@ -396,9 +395,88 @@ Namespace Global
                         Return SmtpCommand(Convert.ToBase64String(ClsLoc_Enc.GetBytes(StrPrv_Account & " " & StrLoc_Digest)), 235, MAIL_SEND_ERR.AttestationErr, StrLoc_Err)
                     End Using
                 Case Else
-                    SetErr(MAIL_SEND_ERR.AttestationErr, StrLoc_Mech & " 認証には対応していません。")
-                    Return False
+                    'NTLM：Type1 を送り、サーバーの Type2 から NTLMv2 の Type3 を作って返す
+                    Dim BytLoc_Type1() As Byte = Encoding.ASCII.GetBytes("NTLMSSP" & vbNullChar).Concat(BitConverter.GetBytes(1)).Concat(BitConverter.GetBytes(CstInt_NtlmFlags)).Concat(New Byte(15) {}).ToArray
+                    If Not SmtpCommand("AUTH NTLM", 334, MAIL_SEND_ERR.AttestationErr, StrLoc_Err) _
+                        OrElse Not SmtpCommand(Convert.ToBase64String(BytLoc_Type1), 334, MAIL_SEND_ERR.AttestationErr, StrLoc_Err) Then Return False
+                    Return SmtpCommand(Convert.ToBase64String(NtlmType3(Convert.FromBase64String(ClsPrv_TcpResultInfo.Reply.Substring(4).Trim))), 235, MAIL_SEND_ERR.AttestationErr, StrLoc_Err)
             End Select
+        End Function
+
+        'NTLM のフラグ（UNICODE・REQUEST_TARGET・NTLM・ALWAYS_SIGN・EXTENDED_SESSIONSECURITY）
+        Private Const CstInt_NtlmFlags As Integer = &H88205
+
+        ''' <summary>NTLM の Type3（NTLMv2 応答）。アカウントが "ドメイン\ユーザー" ならドメインを分ける。</summary>
+        Private Function NtlmType3(ByVal BytVal_Type2() As Byte) As Byte()
+            Dim BytLoc_Challenge() As Byte = BytVal_Type2.Skip(24).Take(8).ToArray
+            Dim BytLoc_TargetInfo() As Byte = BytVal_Type2.Skip(BitConverter.ToInt32(BytVal_Type2, 44)).Take(BitConverter.ToUInt16(BytVal_Type2, 40)).ToArray
+            Dim StrLoc_User As String = StrPrv_Account
+            Dim StrLoc_Domain As String = ""
+            If StrLoc_User.Contains("\") Then
+                StrLoc_Domain = StrLoc_User.Substring(0, StrLoc_User.IndexOf("\"c))
+                StrLoc_User = StrLoc_User.Substring(StrLoc_Domain.Length + 1)
+            End If
+            Dim BytLoc_Client(7) As Byte
+            Using ClsLoc_Rng As RandomNumberGenerator = RandomNumberGenerator.Create
+                ClsLoc_Rng.GetBytes(BytLoc_Client)
+            End Using
+            Dim BytLoc_Key() As Byte
+            Using ClsLoc_Hmac As New HMACMD5(Md4(Encoding.Unicode.GetBytes(If(StrPrv_PassWord, ""))))
+                BytLoc_Key = ClsLoc_Hmac.ComputeHash(Encoding.Unicode.GetBytes(StrLoc_User.ToUpperInvariant & StrLoc_Domain))
+            End Using
+            Dim BytLoc_Blob() As Byte = New Byte() {1, 1, 0, 0, 0, 0, 0, 0}.Concat(BitConverter.GetBytes(DateTime.UtcNow.ToFileTimeUtc)).Concat(BytLoc_Client).Concat(New Byte(3) {}).Concat(BytLoc_TargetInfo).Concat(New Byte(3) {}).ToArray
+            Dim BytLoc_Fields()() As Byte = {Nothing, Nothing, Encoding.Unicode.GetBytes(StrLoc_Domain), Encoding.Unicode.GetBytes(StrLoc_User), Encoding.Unicode.GetBytes(Dns.GetHostName), New Byte() {}}
+            Using ClsLoc_Hmac As New HMACMD5(BytLoc_Key)
+                'LMv2 応答と NTLMv2 応答
+                BytLoc_Fields(0) = ClsLoc_Hmac.ComputeHash(BytLoc_Challenge.Concat(BytLoc_Client).ToArray).Concat(BytLoc_Client).ToArray
+                BytLoc_Fields(1) = ClsLoc_Hmac.ComputeHash(BytLoc_Challenge.Concat(BytLoc_Blob).ToArray).Concat(BytLoc_Blob).ToArray
+            End Using
+            'ヘッダー 64 バイト（各項目の長さ・長さ・位置とフラグ）の後に各項目
+            Dim ClsLoc_Msg As New List(Of Byte)(Encoding.ASCII.GetBytes("NTLMSSP" & vbNullChar))
+            ClsLoc_Msg.AddRange(BitConverter.GetBytes(3))
+            Dim IntLoc_Offset As Integer = 64
+            For Each BytLoc_Field As Byte() In BytLoc_Fields
+                ClsLoc_Msg.AddRange(BitConverter.GetBytes(CShort(BytLoc_Field.Length)))
+                ClsLoc_Msg.AddRange(BitConverter.GetBytes(CShort(BytLoc_Field.Length)))
+                ClsLoc_Msg.AddRange(BitConverter.GetBytes(IntLoc_Offset))
+                IntLoc_Offset += BytLoc_Field.Length
+            Next
+            ClsLoc_Msg.AddRange(BitConverter.GetBytes(CstInt_NtlmFlags))
+            For Each BytLoc_Field As Byte() In BytLoc_Fields
+                ClsLoc_Msg.AddRange(BytLoc_Field)
+            Next
+            Return ClsLoc_Msg.ToArray
+        End Function
+
+        ''' <summary>MD4（RFC 1320）。NTLM のパスワードハッシュに使う。</summary>
+        Private Shared Function Md4(ByVal BytVal() As Byte) As Byte()
+            Dim ClsLoc_Data As New List(Of Byte)(BytVal)
+            ClsLoc_Data.Add(&H80)
+            While ClsLoc_Data.Count Mod 64 <> 56
+                ClsLoc_Data.Add(0)
+            End While
+            ClsLoc_Data.AddRange(BitConverter.GetBytes(CLng(BytVal.Length) * 8))
+            Dim BytLoc() As Byte = ClsLoc_Data.ToArray
+            Dim IntLoc_Order() As Integer = {0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 0, 4, 8, 12, 1, 5, 9, 13, 2, 6, 10, 14, 3, 7, 11, 15, 0, 8, 4, 12, 2, 10, 6, 14, 1, 9, 5, 13, 3, 11, 7, 15}
+            Dim IntLoc_Shift() As Integer = {3, 7, 11, 19, 3, 5, 9, 13, 3, 9, 11, 15}
+            Dim LngLoc_Add() As ULong = {0UL, &H5A827999UL, &H6ED9EBA1UL}
+            Dim IntLoc_H() As UInteger = {&H67452301UI, &HEFCDAB89UI, &H98BADCFEUI, &H10325476UI}
+            For IntLoc_Block As Integer = 0 To BytLoc.Length - 1 Step 64
+                Dim IntLoc_V() As UInteger = CType(IntLoc_H.Clone, UInteger())
+                For IntLoc_Step As Integer = 0 To 47
+                    Dim IntLoc_Round As Integer = IntLoc_Step \ 16
+                    Dim b As UInteger = IntLoc_V(1), c As UInteger = IntLoc_V(2), d As UInteger = IntLoc_V(3)
+                    Dim IntLoc_F As UInteger = If(IntLoc_Round = 0, (b And c) Or ((Not b) And d), If(IntLoc_Round = 1, (b And c) Or (b And d) Or (c And d), b Xor c Xor d))
+                    Dim IntLoc_Sum As UInteger = CUInt((IntLoc_V(0) + CULng(IntLoc_F) + BitConverter.ToUInt32(BytLoc, IntLoc_Block + 4 * IntLoc_Order(IntLoc_Step)) + LngLoc_Add(IntLoc_Round)) And &HFFFFFFFFUL)
+                    Dim IntLoc_S As Integer = IntLoc_Shift(IntLoc_Round * 4 + IntLoc_Step Mod 4)
+                    '次の段は (d, 新しい値, b, c) を (a, b, c, d) とする
+                    IntLoc_V = {d, (IntLoc_Sum << IntLoc_S) Or (IntLoc_Sum >> (32 - IntLoc_S)), b, c}
+                Next
+                For IntLoc As Integer = 0 To 3
+                    IntLoc_H(IntLoc) = CUInt((IntLoc_H(IntLoc) + CULng(IntLoc_V(IntLoc))) And &HFFFFFFFFUL)
+                Next
+            Next
+            Return IntLoc_H.SelectMany(AddressOf BitConverter.GetBytes).ToArray
         End Function
 
         ''' <summary>
@@ -416,7 +494,6 @@ Namespace Global
             Loop While StrLoc_Line.Length > 3 AndAlso StrLoc_Line(3) = "-"c
             Dim IntLoc_Code As Integer = 0
             Integer.TryParse(Left(StrLoc_Line, 3), IntLoc_Code)
-            ClsPrv_TcpResultInfo.ReplyCode = IntLoc_Code
             ClsPrv_TcpResultInfo.Reply = StrLoc_Reply.ToString
             If IntLoc_Code \ 100 = IntVal_OkCode \ 100 Then Return True
             If StrVal_ErrMsg IsNot Nothing Then SetErr(IntVal_ErrNo, StrVal_ErrMsg & vbCrLf & StrLoc_Reply.ToString)
@@ -579,7 +656,6 @@ Namespace Global
 
         ''' <summary>TcpClient 送信の結果（最後に受けたサーバー応答と使った認証方式）</summary>
         Public Class NSDSmtp_TcpResultInfo
-            Public ReplyCode As Integer
             Public Reply As String
             Public Attestation As String
         End Class

@@ -70,9 +70,6 @@ Public Class NSDTextBox
 	Public Event Event_ButtonGotFocus As System.EventHandler
 	Public Event Event_ButtonLostFocus As System.EventHandler
 
-	Public Sub New()
-	End Sub
-
 	''' -----------------------------------------------------------------------------
 	''' <summary>
 	''' 終了処理
@@ -636,7 +633,7 @@ Public Class NSDTextBox
 	''' event. Any other dialog is taken as the calendar: it starts on the date in the box, and on
 	''' OK its chosen date is written back as yyyy/MM/dd.
 	''' </summary>
-	Public Sub ShowDialogForm()
+	Private Sub ShowDialogForm()
 		If Cls_DialogForm Is Nothing Then
 			Exit Sub
 		End If

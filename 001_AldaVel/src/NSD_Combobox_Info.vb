@@ -9,18 +9,16 @@ Namespace Global.NSDClass
         Public Cls_Cmb As System.Windows.Forms.ComboBox
         ''' <summary>フォーカス時に枠色を変更するグループ</summary>
         Public Cls_BColorChangeCtrl As Global.NSDCtrl.NSDGroupBox
-        ''' <summary>コンボボックスのあるタブ</summary>
-        Public Cls_TabCtrl As System.Windows.Forms.TabControl
         ''' <summary>選択位置</summary>
         Public Int_SelectedIndex As Integer
         ''' <summary>変更前の選択位置</summary>
         Public Int_BeforeSelectedIndex As Integer
 
-        ''' <remarks>The callers pass the group and tab as Object; anything else becomes Nothing.</remarks>
+        ''' <param name="TabCtrl">コンボボックスのあるタブ（このクラスでは使わない）</param>
+        ''' <remarks>The callers pass the group as Object; anything but an NSDGroupBox becomes Nothing.</remarks>
         Public Sub New(ByVal Cmb As System.Windows.Forms.ComboBox, ByVal BColorChangeCtrl As Object, ByVal TabCtrl As Object)
             Cls_Cmb = Cmb
             Cls_BColorChangeCtrl = TryCast(BColorChangeCtrl, Global.NSDCtrl.NSDGroupBox)
-            Cls_TabCtrl = TryCast(TabCtrl, System.Windows.Forms.TabControl)
             Int_SelectedIndex = If(Cmb Is Nothing, -1, Cmb.SelectedIndex)
             Int_BeforeSelectedIndex = Int_SelectedIndex
         End Sub
@@ -28,7 +26,6 @@ Namespace Global.NSDClass
         Public Sub Dispose() Implements IDisposable.Dispose
             Cls_Cmb = Nothing
             Cls_BColorChangeCtrl = Nothing
-            Cls_TabCtrl = Nothing
         End Sub
     End Class
 End Namespace

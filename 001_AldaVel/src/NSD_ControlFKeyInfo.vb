@@ -143,7 +143,7 @@ Namespace Global.NSDClass
         End Sub
 
         ''' <summary>キーを押した時と同じ順で処理させる（フォーカスのあるコントロール→フォーム）</summary>
-        Friend Sub PressKey(ByVal IntVal_Key As Keys)
+        Private Sub PressKey(ByVal IntVal_Key As Keys)
             If ParentForm Is Nothing Then Exit Sub
             Const BF As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
             ' The innermost focused control.

@@ -1,4 +1,3 @@
-Option Strict Off
 Namespace Global.NSDClass
     ''' <summary>
     ''' コントロールとデータバッファー（テーブルのレコード）の間でデータを転送する
@@ -109,7 +108,7 @@ Namespace Global.NSDClass
             If TypeOf ObjVal_Value Is Date Then
                 Dim DtmValue As Date = DirectCast(ObjVal_Value, Date)
                 If DtmValue = Date.MinValue Then Return ""
-                Return DtmValue.ToString("yyyy/MM/dd")
+                Return New Global.NSDCtrl.NSDDate().DateFormat(DtmValue, "yyyy/MM/dd")
             End If
             If TypeOf ObjVal_Value Is [Enum] Then Return Convert.ToInt64(ObjVal_Value).ToString
             Return ObjVal_Value.ToString
@@ -125,13 +124,10 @@ Namespace Global.NSDClass
             Return Nothing
         End Function
 
-        ''' <summary>コントロールに値を表示する（同値ラベル・コンボボックスの選択位置も）</summary>
+        ''' <summary>コントロールに値を表示する（コンボボックスは選択位置。同値ラベルはテキストの変更でNSDTextBoxが合わせる）</summary>
         Private Sub SetCtrlText(ByVal ClsVal_Text As Global.NSDCtrl.NSDTextBox, ByVal StrVal_Text As String)
             With ClsVal_Text
-                If .SetTextBox IsNot Nothing Then
-                    .SetTextBox.Text = StrVal_Text
-                    If .SetEqualValueLabel IsNot Nothing Then .SetEqualValueLabel.Text = StrVal_Text
-                End If
+                If .SetTextBox IsNot Nothing Then .SetTextBox.Text = StrVal_Text
                 Dim DecValue As Decimal
                 If .SetNumericUpDown IsNot Nothing AndAlso Decimal.TryParse(StrVal_Text, DecValue) Then
                     .SetNumericUpDown.Value = Math.Min(Math.Max(DecValue, .SetNumericUpDown.Minimum), .SetNumericUpDown.Maximum)
@@ -157,7 +153,7 @@ Namespace Global.NSDClass
                     Case NSDStrcInfo.NSD_FieldType.Type_Boolean
                         ObjSet = New NSD_CalcInfo().CBoolean(ObjVal_Value)
                     Case NSDStrcInfo.NSD_FieldType.Type_Date
-                        ObjSet = If(StrValue.Trim.Length = 0, Date.MinValue, Date.Parse(StrValue))
+                        ObjSet = New Global.NSDCtrl.NSDDate().GetDateTime(StrValue.Trim)
                     Case NSDStrcInfo.NSD_FieldType.Type_Char
                         ObjSet = If(StrValue.Length = 0, ChrW(0), StrValue(0))
                     Case NSDStrcInfo.NSD_FieldType.Type_Enum

@@ -27,14 +27,9 @@ Namespace Global.NSDClass
 
         ''' <summary>パターン一覧をファイルに書き込む（フォルダーが無ければ作成）</summary>
         Public Sub Write_PatternList(ByVal StrVal_FileName As String, ByVal ClsVal_Info As NSD_OutPatternInfo)
-            Try
-                Dim StrFolder As String = System.IO.Path.GetDirectoryName(StrVal_FileName)
-                If String.IsNullOrEmpty(StrFolder) = False Then System.IO.Directory.CreateDirectory(StrFolder)
-                Using ClsXmlControl As New NSDFile.NSDXmlFile
-                    ClsXmlControl.WriteXmlFile(StrVal_FileName, GetType(NSD_OutPatternInfo), ClsVal_Info)
-                End Using
-            Catch ex As Exception
-            End Try
+            Using ClsXmlControl As New NSDFile.NSDXmlFile
+                ClsXmlControl.WriteXmlFile(StrVal_FileName, GetType(NSD_OutPatternInfo), ClsVal_Info)
+            End Using
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

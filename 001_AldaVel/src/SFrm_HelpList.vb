@@ -194,7 +194,7 @@ Public Class SFrm_HelpList
     '   [  機能 ]   一覧を読み込む（列・行）
     '   [注意点]   列は検索キーの表示情報で、ヘルプ一覧に出す項目のみ
     '========================================================================================
-    Friend Sub LoadList()
+    Private Sub LoadList()
         Dim ClsDisp As NSDDataFile.NSD_SEARCH_DATA_DISPLAY_NAME_INFO = Me.FileInfo.SearchHelpDispInfo(Me.SearchInfoNo)
         Dim IntFields As New List(Of Integer)
 
@@ -256,29 +256,11 @@ Public Class SFrm_HelpList
     '========================================================================================
     Private Function GetSearchKeyList(ByVal EnmVal_UseKind As NSDDataFile.NSD_DATA_USE_KIND) As NSDDataFile.NSD_DATA_SearchKeyInfo()
         GetSearchKeyList = Nothing
-        Dim IntLimit As Integer = ClsPub_DataFile.GetDataCount(Me.FileInfo, EnmVal_UseKind)
-        If IntLimit <= 0 Then Exit Function
-
         Dim ClsSearch As NSDDataFile.NSD_SEARCH_DATA_NAME_INFO = Me.FileInfo.SearchInfo(Me.SearchInfoNo)
-        Dim IntCnt As Integer = ClsSearch.FieldNames.Length
-        Dim GetStyle(IntCnt - 1) As NSDDataFile.NSD_SEARCH_GET_STYLE
         '範囲 例) 使用区分10の時 "10"～"11"
-        Dim StrKeys() As String = {CInt(EnmVal_UseKind).ToString.PadLeft(2, "0"c), (CInt(EnmVal_UseKind) + 1).ToString.PadLeft(2, "0"c)}
-        Dim ObjKeys(1) As Object
-        For x As Integer = 0 To 1
-            Dim ClsInput As New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
-            ReDim ClsInput.Item(IntCnt - 1)
-            For y As Integer = 0 To IntCnt - 1
-                GetStyle(y) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL
-                ClsInput.Item(y) = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO
-                ClsInput.Item(y).FieldName = ClsSearch.FieldNames(y)
-                ClsInput.Item(y).SearchData = New String() {StrKeys(x)}
-            Next
-            ObjKeys(x) = ClsPub_DataFile.SetDataClassSearchKeyData(Me.FileInfo, ClsInput)
-        Next
-        Dim ClsArg As NSDDataFile.NSD_SEARCH_ARGUMENT_INFO = ClsPub_DataFile.GetArgumentInfo(Me.FileInfo, Me.SearchInfoNo, 0, ObjKeys(0), ClsSearch, ObjKeys(1), -1)
+        Dim ClsArg As NSDDataFile.NSD_SEARCH_ARGUMENT_INFO = ClsPub_DataFile.GetArgumentInfo(Me.FileInfo, Me.SearchInfoNo, 0, CInt(EnmVal_UseKind).ToString("00"), ClsSearch, (CInt(EnmVal_UseKind) + 1).ToString("00"), -1)
         Dim ClsList() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
-        If ClsPub_DataFile.GetInputSearchKeyData(ClsArg, GetStyle, ClsSearch, Me.SearchInfoNo, ClsList, IntLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False) = True Then
+        If ClsPub_DataFile.GetInputSearchKeyData(ClsArg, {NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL}, ClsSearch, Me.SearchInfoNo, ClsList, 0, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False) = True Then
             GetSearchKeyList = ClsList
         End If
     End Function
@@ -309,7 +291,7 @@ Public Class SFrm_HelpList
     '   [  機能 ]   検索文字で行を絞り込む
     '   [注意点]   先頭の列（検索キーの項目）で比べる
     '========================================================================================
-    Friend Sub SetFilter()
+    Private Sub SetFilter()
         Dim StrSearch As String = Me.Txt_Search.Text.Trim
         Me.LV_List.BeginUpdate()
         Me.LV_List.Items.Clear()
@@ -405,7 +387,7 @@ Public Class SFrm_HelpList
     '   [戻値]     True:１行以上選択されている
     '   [注意点]
     '========================================================================================
-    Friend Function SetSearchKeyList() As Boolean
+    Private Function SetSearchKeyList() As Boolean
         Dim ClsKeys As New List(Of NSDDataFile.NSD_DATA_SearchKeyInfo)
         For Each ClsItem As ListViewItem In Me.LV_List.SelectedItems
             ClsKeys.Add(CType(ClsItem.Tag, NSD_HelpRowInfo).SearchKey)
@@ -489,20 +471,17 @@ Public Class SFrm_HelpList
     '   [戻値]     True:全て書き込めた
     '   [注意点]
     '========================================================================================
-    Friend Function SetSelectedDataColor(ByVal StrVal_Color As String) As Boolean
+    Private Function SetSelectedDataColor(ByVal StrVal_Color As String) As Boolean
         SetSelectedDataColor = True
         For Each ClsItem As ListViewItem In Me.LV_List.SelectedItems
             Dim LngIDs() As Long = {CType(ClsItem.Tag, NSD_HelpRowInfo).SearchKey.Int64_RecodeNo}
             Dim ObjDatas(0) As Object
             Dim IntChangeCounts(0) As Integer
             Dim LngChangeNo() As Long = Nothing
-            Dim IntFileNos() As NSDDataFile.NSD_FILE_NO = {Me.FileInfo.FileNo}
-            Dim BlnResult As Boolean = ClsPub_DataFile.Read_DataFile(ObjDatas(0), IntChangeCounts(0), IntFileNos(0), LngIDs(0), LngChangeNo)
+            Dim BlnResult As Boolean = ClsPub_DataFile.Read_DataFile(ObjDatas(0), IntChangeCounts(0), Me.FileInfo.FileNo, LngIDs(0), LngChangeNo)
             If BlnResult = True Then
                 ObjDatas(0).GetType().GetField(Me.DataColorFieldName).SetValue(ObjDatas(0), StrVal_Color)
-                ClsPub_DataFile.NOTSET_ERR_SUCCESS = True
-                ClsPub_DataFile.ErrNo = NSDDataFile.NSD_DATAFILE_ERROR_NO.ERR_SUCCESS
-                BlnResult = ClsPub_DataFile.Write_DataFile(ObjDatas, IntChangeCounts, IntFileNos, LngIDs, Nothing)
+                BlnResult = ClsPub_DataFile.Write_DataFile(ObjDatas, IntChangeCounts, {Me.FileInfo.FileNo}, LngIDs, Nothing)
             End If
             If BlnResult = False Then
                 SetSelectedDataColor = False

@@ -191,8 +191,8 @@ Partial Public Class SFrm_MessageMain
                         If (IntDispPos < 0) Then ReDim ClsSearchKeyX(Me.Cls_SearchKeyList.Length - 1)
                         Dim IntCntTo As Integer = 0
                         Dim IntCnt3 As Integer = 0
-                        ' The copy array was sized one shorter, so exactly one index, the
-                        ' displayed one, must be skipped.
+                        ' When the displayed entry was found, the copy array is one shorter and
+                        ' exactly that index is skipped.
                         For IntCnt3 = 0 To Me.Cls_SearchKeyList.Length - 1
                             ' IntCntTo advances only when a key is copied, so the remaining keys
                             ' close up without a gap and keep their order.

@@ -821,7 +821,7 @@ Partial Class SFrm_MessageMain
         Me.Lbl_EditKind.TabIndex = 0
         Me.Lbl_EditKind.Text = "Label1"
         Me.Lbl_EditKind.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        ' GDI+ text: under Mono the GDI text path draws no bold Japanese (新規/編集 stayed blank)
+        ' GDI+ text: under Mono the GDI text path draws no bold Japanese (新規/編集)
         Me.Lbl_EditKind.UseCompatibleTextRendering = True
         'Lbl_No
         Me.Lbl_No.AutoSize = True

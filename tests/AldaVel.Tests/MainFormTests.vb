@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' The main window driven through its own handlers, one job (JOBS.md J1-J27) per test. The form
+' The main window driven through its own handlers, one job (J1-J27) per test. The form
 ' runs its real start-up (Load) on the settings and data folders under $HOME; each test starts on
 ' an empty data folder. Modal windows (message boxes, dialogs) are answered by a timer that ticks
 ' inside their modal loop.

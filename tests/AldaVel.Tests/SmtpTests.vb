@@ -76,6 +76,8 @@ Public Class SmtpTests
     <InlineData(NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION.PLAIN, "s3cret", "PLAIN")>
     <InlineData(NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION.LOGIN, "s3cret", "LOGIN")>
     <InlineData(NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION.CRAM_MD5, "wrong", "CRAM-MD5")>
+    <InlineData(NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION.NTLM, "s3cret", "NTLM")>
+    <InlineData(NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION.NTLM, "wrong", "NTLM")>
     Public Sub SendMail_TcpClientAuth_AsChosen(type As NSDSmtp.MAIL_SEND_TCPCLIENT_ATTESTATION, password As String, mech As String)
         ' aiosmtpd offers AUTH only after STARTTLS.
         Using Peer As New SmtpPeer(True), s As New NSDSmtp

@@ -156,7 +156,7 @@ End Class
 ''' <summary>
 ''' aiosmtpd on 127.0.0.1 at a free port (STARTTLS with a self-signed certificate if asked),
 ''' storing the mails it takes. Its handler refuses RCPT for nobody@... and takes user/s3cret
-''' by PLAIN, LOGIN and CRAM-MD5 (aiosmtpd offers AUTH only after STARTTLS).
+''' by PLAIN, LOGIN, CRAM-MD5 and NTLMv2 (aiosmtpd offers AUTH only after STARTTLS).
 ''' </summary>
 Friend Class SmtpPeer
     Implements IDisposable
@@ -167,10 +167,11 @@ Friend Class SmtpPeer
 
     Public Sub New(Optional ByVal Tls As Boolean = False)
         File.WriteAllText(Path.Combine(Dir, "smtptest_box.py"),
-            "import base64, hmac" & vbLf &
+            "import base64, hmac, os, struct" & vbLf &
             "from aiosmtpd.handlers import Mailbox" & vbLf &
             "from aiosmtpd.smtp import AuthResult" & vbLf &
             "U, P, CH = b'user', b's3cret', b'<1896.697170952@127.0.0.1>'" & vbLf &
+            "NT = bytes.fromhex('d4c619cb16d4632b275658316a7e657e')  # MD4 of s3cret in UTF-16LE" & vbLf &
             "class Box(Mailbox):" & vbLf &
             "    async def auth_PLAIN(self, server, args):" & vbLf &
             "        _, u, p = base64.b64decode(args[1]).split(b'\0')" & vbLf &
@@ -181,6 +182,13 @@ Friend Class SmtpPeer
             "    async def auth_CRAM__MD5(self, server, args):" & vbLf &
             "        r = await server.challenge_auth(CH)" & vbLf &
             "        return AuthResult(success=r == U + b' ' + hmac.new(P, CH, 'md5').hexdigest().encode(), handled=False)" & vbLf &
+            "    async def auth_NTLM(self, server, args):" & vbLf &
+            "        ch, ti = os.urandom(8), b'\x02\x00\x0c\x00' + 'DOMAIN'.encode('utf-16le') + bytes(4)" & vbLf &
+            "        await server.challenge_auth('')" & vbLf &
+            "        t3 = await server.challenge_auth(struct.pack('<8sIHHII8s8sHHI', b'NTLMSSP', 2, 0, 0, 48, 0x88205, ch, bytes(8), len(ti), len(ti), 48) + ti)" & vbLf &
+            "        f = lambda o: t3[struct.unpack_from('<I', t3, o + 4)[0]:][:struct.unpack_from('<H', t3, o)[0]]" & vbLf &
+            "        k = hmac.new(NT, (f(36).decode('utf-16le').upper() + f(28).decode('utf-16le')).encode('utf-16le'), 'md5').digest()" & vbLf &
+            "        return AuthResult(success=f(36) == U.decode().encode('utf-16le') and f(20)[:16] == hmac.new(k, ch + f(20)[16:], 'md5').digest() and ti in f(20), handled=False)" & vbLf &
             "    async def handle_RCPT(self, server, session, envelope, address, rcpt_options):" & vbLf &
             "        if address.startswith('nobody@'):" & vbLf &
             "            return '550 5.1.1 No such user'" & vbLf &
