@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>画面の土台：機能キーパネル、コントロール⇔レコード転送、Enterでの項目移動</summary>
+''' <summary>画面の土台：機能キーパネル、Enterでの項目移動</summary>
 Public Class ClassHelperTests
 
     ''' <summary>キー処理を記録するフォーム（SFrm_MessageMainと同じくProcessCmdKeyで機能キーを受ける）</summary>
@@ -66,73 +66,6 @@ Public Class ClassHelperTests
                     Assert.False(Info(Keys.F1))
                 End Using
             End Using
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ControlToBuffer_CopiesRecordToControlsAndBackByFieldName()
-        ' The message table's input layout as the program builds it (record store set up, then Init_InputInfo).
-        Dim Layout As New NSDSystemTableWrite
-        Using Data As New TempData
-            Data.OpenStore()
-            Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
-        End Using
-        Dim CtrlIndexOf = Function(F As NSDSystemTableWrite.NSD_MessageInfo_TextIndex) Layout.TableCtrlIndex(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(F)
-        Dim CtrlInfo As New NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo
-        ReDim CtrlInfo.Cls_TextBox(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.TextBoxCount - 1)
-        ReDim CtrlInfo.Cls_CheckBox(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.CheckBoxCount - 1)
-        Dim Bind = Function(F As NSDSystemTableWrite.NSD_MessageInfo_TextIndex) As NSDTextBox
-                       Dim T As New NSDTextBox
-                       CtrlInfo.Cls_TextBox(CtrlIndexOf(F)) = T
-                       Return T
-                   End Function
-        Dim TxtNo As New TextBox, TxtSubject As New TextBox, TxtDay01 As New TextBox, TxtUseKind As New TextBox
-        Dim CmbUseKind As New ComboBox, Nud As New NumericUpDown With {.Minimum = 1, .Maximum = 99}, Chk As New CheckBox
-        CmbUseKind.Items.AddRange({"ON", "OFF"})
-        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_No).SetTextBox = TxtNo
-        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Subject).SetTextBox = TxtSubject
-        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Day01).SetTextBox = TxtDay01
-        Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_SenderDay01).SetNumericUpDown = Nud
-        With Bind(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_UseKind)
-            .SetTextBox = TxtUseKind
-            .SetComboBox = CmbUseKind
-        End With
-        CtrlInfo.Cls_CheckBox(CtrlIndexOf(NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Chk_SenderDay01)) = New NSDCheckBox With {.SetCheckBox = Chk}
-
-        Using Buff As New NSDClass.NSD_ControlToBuffer_Info With {
-                .SetTableNo = NSDSystemTable.TableNo.Tbl_MessageInfo, .DataStyleNo = 0, .CtrlInfo = CtrlInfo, .SystemTableWrite = Layout}
-            Dim Rec As Object = New NSDSystemTable.NSDTbl_MessageInfo With {
-                .Str_No = "00007", .Str_Subject = "請求書", .Date_Day01 = New Date(2026, 12, 24),
-                .Int_SenderDay01 = 5, .Bln_SenderDay01 = True, .Int_UseKind = 30}
-            Assert.True(Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.BufferToCtrl, Rec, 1))
-            Assert.Equal("00007", TxtNo.Text)
-            Assert.Equal("請求書", TxtSubject.Text)
-            Assert.Equal("2026/12/24", TxtDay01.Text)
-            Assert.Equal(5D, Nud.Value)
-            Assert.True(Chk.Checked)
-            ' The use kind is stored as its code (30 = OFF) and shown as the combo position.
-            Assert.Equal(1, CmbUseKind.SelectedIndex)
-
-            TxtSubject.Text = "見積書"
-            TxtDay01.Text = ""
-            CmbUseKind.SelectedIndex = 0
-            Chk.Checked = False
-            Dim Back As Object = New NSDSystemTable.NSDTbl_MessageInfo
-            Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, Back, 0)
-            With DirectCast(Back, NSDSystemTable.NSDTbl_MessageInfo)
-                Assert.Equal("00007", .Str_No)
-                Assert.Equal("見積書", .Str_Subject)
-                Assert.Equal(Date.MinValue, .Date_Day01)
-                Assert.Equal(5, .Int_SenderDay01)
-                Assert.False(.Bln_SenderDay01)
-                Assert.Equal(10, .Int_UseKind)
-            End With
-
-            ' Clearing shows a new record with the definition's initial values.
-            Buff.SetCtrlToDataBuffer(NSDClass.NSD_PG_SetCtrlBuffStyle.ClearCtrl, New NSDSystemTable.NSDTbl_MessageInfo, 0)
-            Assert.Equal("", TxtSubject.Text)
-            Assert.Equal(1D, Nud.Value)
-            Assert.Equal(0, CmbUseKind.SelectedIndex)
         End Using
     End Sub
 

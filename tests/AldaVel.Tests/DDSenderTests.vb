@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class DDSenderTests
 
-    Private Shared ReadOnly StrCls_Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../002_DDSender/src/bin/Debug/net48/DDSender.exe"))
+    Private Shared ReadOnly StrCls_Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_AldaVel/src/bin/Debug/net48/DDSender.exe"))
 
     <Fact>
     Public Sub SendsTheDueSchedulesOnceAndLogs()
@@ -36,9 +36,11 @@ Public Class DDSenderTests
                               Assert.Equal(2, Peer.Mails().Count)
                               Assert.Equal(Log1, File.ReadAllText(LogFile, Text.Encoding.Default))
 
-                              ' A due schedule, but no account file.
+                              ' A due schedule, but the encrypted account file is damaged: read as no account.
                               Store.Write(In2, Nothing, 0, "5,10," & Ymd(Today))
-                              File.Delete(Store.AccountFile(In2))
+                              Dim Bytes() As Byte = File.ReadAllBytes(Store.AccountFile(In2))
+                              Bytes(Bytes.Length - 1) = Bytes(Bytes.Length - 1) Xor CByte(&HFF)
+                              File.WriteAllBytes(Store.AccountFile(In2), Bytes)
                               RunDD(Home, Nothing)
                               Assert.Equal(2, Peer.Mails().Count)
                               Assert.Contains("電子メールアカウントが設定されていません。", File.ReadAllText(LogFile, Text.Encoding.Default).Substring(Log1.Length))
@@ -46,9 +48,8 @@ Public Class DDSenderTests
     End Sub
 
     ''' <summary>
-    ''' JOBS S2: monthly deadline on the 31st, clamped to 30 November, reminder 60 days before;
-    ''' the first reminder after today falls in the next year, 2024/12/02. (With the slip the retries
-    ''' stayed in 2024 until the date overflowed, and the next send day was left as it was.)
+    ''' Monthly deadline on the 31st, clamped to 30 November, reminder 60 days before: the first
+    ''' reminder after today falls in the next year, 2024/12/02, and becomes the next send day.
     ''' </summary>
     <Fact>
     Public Sub MonthlyReminderCrossingNewYearEnds()
@@ -59,6 +60,34 @@ Public Class DDSenderTests
                              Assert.Equal(1, Peer.Mails().Count)
                              Assert.Equal("1|2024/11/05 09:00|2024/12/02", Store.Read(In2, Ids)(0))
                          End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' AldaVel started from the program folder registers DDSender.exe beside it to run at logon
+    ''' (Mono keeps the registry under ~/.mono/registry, where the Run key exists once created).
+    ''' </summary>
+    <Fact>
+    Public Sub AldaVelStartRegistersDDSenderToRunAtLogon()
+        Dim Home As String = NewTempFolder()
+        Dim RunKey As String = Path.Combine(Home, ".mono", "registry", "CurrentUser", "software", "microsoft", "windows", "currentversion", "run")
+        Directory.CreateDirectory(RunKey)
+        Try
+            Using P As Process = Process.Start(StartInfo(Home, "mono", """" & Path.Combine(Path.GetDirectoryName(StrCls_Exe), "AldaVel.exe") & """"))
+                Try
+                    Dim StrValues As String = Path.Combine(RunKey, "values.xml")
+                    For i As Integer = 1 To 600
+                        If File.Exists(StrValues) AndAlso File.ReadAllText(StrValues).Contains(">" & StrCls_Exe & "<") Then Exit Sub
+                        Threading.Thread.Sleep(100)
+                    Next
+                    Assert.True(False, "no Run value: " & String.Join(" ", Directory.GetFiles(RunKey)))
+                Finally
+                    P.Kill()
+                    P.WaitForExit(10000)
+                End Try
+            End Using
+        Finally
+            Directory.Delete(Home, True)
+        End Try
     End Sub
 
     ''' <summary>
@@ -84,16 +113,20 @@ Public Class DDSenderTests
         Return DtmVal.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    Private Shared Function StartInfo(ByVal Home As String, ByVal StrFile As String, ByVal StrArgs As String) As ProcessStartInfo
+        StartInfo = New ProcessStartInfo(StrFile, StrArgs) With {.UseShellExecute = False}
+        StartInfo.EnvironmentVariables("HOME") = Home
+        StartInfo.EnvironmentVariables("MONO_IOMAP") = "all"
+        StartInfo.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
+        StartInfo.EnvironmentVariables.Remove("XDG_DATA_HOME")
+    End Function
+
     ''' <summary>The start command, with HOME at the prepared folder (and the clock set when given).</summary>
     Private Shared Sub RunDD(ByVal Home As String, ByVal StrFakeNow As String)
-        Dim Psi As New ProcessStartInfo("mono", """" & StrCls_Exe & """") With {.UseShellExecute = False}
+        Dim Psi As ProcessStartInfo = StartInfo(Home, "mono", """" & StrCls_Exe & """")
         If StrFakeNow IsNot Nothing Then
-            Psi = New ProcessStartInfo("faketime", "-f ""@" & StrFakeNow & """ mono """ & StrCls_Exe & """") With {.UseShellExecute = False}
+            Psi = StartInfo(Home, "faketime", "-f ""@" & StrFakeNow & """ mono """ & StrCls_Exe & """")
         End If
-        Psi.EnvironmentVariables("HOME") = Home
-        Psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Psi.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
-        Psi.EnvironmentVariables.Remove("XDG_DATA_HOME")
         Using P As Process = Process.Start(Psi)
             If Not P.WaitForExit(90000) Then
                 P.Kill()

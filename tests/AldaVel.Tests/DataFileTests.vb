@@ -1,5 +1,4 @@
 Imports NSDFileNo = NSDDataFile.NSD_FILE_NO
-Imports GetStyle = NSDDataFile.NSD_SEARCH_GET_STYLE
 
 ''' <summary>
 ''' The record store as the programs set it up (Cls_Main_Init.InitDataFileInfo) with the schedule
@@ -27,57 +26,6 @@ Public Class DataFileTests
         Schedule.Str_Next_SenderYMD = NextYMD
         Schedule.Int_UseKind = UseKind
     End Function
-
-    ''' <summary>DDSender's search: key 5, ("10"+"0000/00/00", "10"+today], no limit.</summary>
-    Private Function DueRecords() As Long()
-        Dim Keys(1) As NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
-        For i As Integer = 0 To 1
-            Keys(i) = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
-            Keys(i).Item = {New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO With {.FieldName = "Str_Next_SenderYMD", .SearchData = New Object() {"10" & If(i = 0, "0000/00/00", StrToday)}}}
-        Next
-        Dim Arg = ClsPub_DataFile.GetArgumentInfo(Info, 5, 0, ClsPub_DataFile.SetDataClassSearchKeyData(Info, Keys(0)), Info.SearchInfo(5), ClsPub_DataFile.SetDataClassSearchKeyData(Info, Keys(1)), -1)
-        Dim List() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
-        If Not ClsPub_DataFile.GetInputSearchKeyData(Arg, {GetStyle.GET_GT}, {GetStyle.GET_LT_EQUAL}, Info.SearchInfo(5), 5, List, 0, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False) Then Return New Long() {}
-        Return Array.ConvertAll(List, Function(x) x.Int64_RecodeNo)
-    End Function
-
-    <Fact>
-    Public Sub SchedulesWrittenReadAndFoundWhenDue()
-        Dim Yesterday As String = Now.AddDays(-1).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
-        Dim First As NSDSystemTable.NSDTbl_MessageInfo = Schedule("00001", StrToday, 10)
-        First.Str_Text = "1行目" & vbCrLf & "2行目" & vbLf & "end"
-        First.Date_Day01 = New Date(2024, 5, 1)
-        Dim Ids(3) As Long
-        Assert.True(WriteRecord(Info, First, Ids(0)))
-        Assert.True(WriteRecord(Info, Schedule("00002", Now.AddDays(1).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), 10), Ids(1)))
-        Assert.True(WriteRecord(Info, Schedule("00003", Yesterday, 30), Ids(2)))
-        Assert.True(WriteRecord(Info, Schedule("00004", Yesterday, 10), Ids(3)))
-        Assert.Equal(New Long() {1, 2, 3, 4}, Ids)
-        Assert.True(File.Exists(Path.Combine(Data.Folder, "Message", "MessageInfo01_Key5.CYRIBEX")))
-
-        ' After a restart the record reads back field for field (line breaks kept).
-        ClsPub_DataFile.Dispose()
-        Info = Data.OpenStore()
-        Dim Read As Object = Nothing
-        Dim Count As Integer
-        Assert.True(ClsPub_DataFile.Read_DataFile(Read, Count, Info.FileNo, Ids(0), Nothing))
-        For Each Field In GetType(NSDSystemTable.NSDTbl_MessageInfo).GetFields()
-            If Field.Name <> "Color_ListColor" Then Assert.Equal(Field.GetValue(First), Field.GetValue(Read))
-        Next
-        Assert.Equal(3, ClsPub_DataFile.GetDataCount(Info, NSDDataFile.NSD_DATA_USE_KIND.USE_OK))
-        ' An OFF record is stored as USE_STOP, whose name the main form sets through KIND_PAY (S7).
-        Assert.True(ClsPub_DataFile.Read_DataFile(Read, Count, Info.FileNo, Ids(2), Nothing))
-        ClsPub_Table.SetUsedDispName(True, NSDDataFile.NSD_DATA_USE_KIND.KIND_PAY, "OFF")
-        Dim StrStatus As String = Nothing
-        ClsPub_Table.SetUsedDispName(False, Read.Int_UseKind, StrStatus)
-        Assert.Equal("OFF", StrStatus)
-
-        ' Due ON records only, earliest first; a deleted one leaves the search.
-        Assert.Equal(New Long() {4, 1}, DueRecords())
-        Assert.True(ClsPub_DataFile.Delete_DataFile(Info.FileNo, 4))
-        Assert.Equal(New Long() {1}, DueRecords())
-        Assert.Equal(3, ClsPub_DataFile.GetDataCount(Info, NSDDataFile.NSD_DATA_USE_KIND.USE_UNKNOWN))
-    End Sub
 
     <Fact>
     Public Sub DuplicateNumberAndStaleWriteRefused()

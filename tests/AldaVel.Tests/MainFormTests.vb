@@ -1,8 +1,8 @@
 Imports System.Reflection
 
-' The main window driven through its own handlers, one job (J1-J27) per test. The form
-' runs its real start-up (Load) on the settings and data folders under $HOME; each test starts on
-' an empty data folder. Modal windows (message boxes, dialogs) are answered by a timer that ticks
+' The main window driven through its own handlers, one user task per test. The form runs its
+' real start-up (Load) on the settings and data folders under the temporary $HOME; each test starts
+' on an empty data folder. Modal windows (message boxes, dialogs) are answered by a timer that ticks
 ' inside their modal loop.
 Public Class MainFormTests
     Implements IDisposable
@@ -10,7 +10,8 @@ Public Class MainFormTests
     Private F As SFrm_MessageMain
 
     Public Sub New()
-        ' no settings, no data and the module state of a fresh process
+        ' no settings, no data and the module state of a fresh process, never in the user's real folders
+        RequireTemporaryHome()
         For Each Folder In {GetMySystemFolder(), GetSystemServerDataFolder(), GetSystemClientDataFolder()}
             If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Next
@@ -92,7 +93,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J1_StartShowsEmptyNewScheduleInTrial()
+    Public Sub StartShowsEmptyNewScheduleInTrial()
         Assert.False(BlnPub_SampleProgram)
         Assert.True(File.Exists(StrPub_ProgramIniFileName), StrPub_ProgramIniFileName & " " & String.Join(" ", Directory.GetFileSystemEntries(GetMySystemFolder())))
         Assert.True(File.Exists(Path.Combine(ClsPub_PgInfo.Str_SystemDataFolder, StrPub_SystemIniFileName)), String.Join(" ", Directory.GetFileSystemEntries(ClsPub_PgInfo.Str_SystemDataFolder)) & StrPub_SystemIniFileName)
@@ -110,7 +111,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J2_J5_J16_J17_WriteNewReopenByNumberKeepsEdits()
+    Public Sub WriteNewReopenByNumberKeepsEdits()
         Fill("月次報告", Today.AddDays(10))
         Assert.Equal(Color.LightBlue, F.BackColor)
         Assert.Contains(Today.AddDays(9).ToString("yyyy/MM/dd"), F.Lbl_Next_SenderYMD_Value.Text)
@@ -123,19 +124,19 @@ Public Class MainFormTests
         Assert.Equal("", F.Lbl_Next_SenderYMD_Value.Text.Trim())
         Write()
         Run(Sub() F.TSMI_New.PerformClick())
-        ' J5: a number typed and left opens the stored schedule
+        ' a number typed and left opens the stored schedule
         Run(Sub() Type(F.Txt_No, "1"))
         Assert.Equal("00001", F.Txt_No.Text)
         Assert.Equal("月次報告", F.Txt_Subject.Text)
         Assert.Equal("編集", F.Lbl_EditKind.Text)
-        ' S1: passing through the number box keeps an unsaved edit
+        ' passing through the number box keeps an unsaved edit
         Type(F.Txt_Subject, "変更中")
         Run(Sub() Type(F.Txt_No, F.Txt_No.Text))
         Assert.Equal("変更中", F.Txt_Subject.Text)
     End Sub
 
     <Fact>
-    Public Sub J4_WriteRefusesMissingFieldsDuplicateNumberAndFourthScheduleInTrial()
+    Public Sub WriteRefusesMissingFieldsDuplicateNumberAndFourthScheduleInTrial()
         Assert.False(F.TSMI_Write.Enabled)
         Type(F.Txt_SenderAddress, "to@127.0.0.1")
         Assert.Contains("「件名」を入力してください。", Write())
@@ -164,7 +165,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J3_J27_CopyKeyAndFunctionKeys()
+    Public Sub CopyKeyAndFunctionKeys()
         Fill("元の予定")
         Run(Sub() Key(K.Int_Key_Write))
         Run(Sub() Type(F.Txt_No, "1"))
@@ -178,19 +179,19 @@ Public Class MainFormTests
         Assert.Equal("00003", F.Txt_No.Text)
         ' the help key in the number box opens the help list
         Assert.Contains("SFrm_HelpList", Run(Sub() Press(F.Txt_No, K.Int_Key_HELPList)))
-        ' END asks (J26) and No keeps the window
+        ' END asks, and No keeps the window
         ClsPub_PgInfo.Cls_SystemInfo.Bln_PgEndMsg = True
         Assert.Contains("プログラムを終了します。" & vbCrLf & "よろしいですか？", Run(Sub() Key(K.Int_Key_END), Function(D) DialogResult.No))
         Assert.False(F.IsDisposed)
     End Sub
 
     <Fact>
-    Public Sub J6_J9_HelpListChoiceAndDeleteMovesOn()
+    Public Sub HelpListChoiceAndDeleteMovesOn()
         TwoStoredFirstShown()
-        ' J6: both rows chosen in the help list; the first is shown (S3 below)
+        ' both rows chosen in the help list; the first is shown
         Assert.Contains("SFrm_HelpList", Run(Sub() F.Btn_HelpList.PerformClick(), AddressOf PickAll))
         Assert.Equal("一件目", F.Txt_Subject.Text)
-        ' J9: delete is offered while the number box has focus
+        ' delete is offered while the number box has focus
         F.Txt_No.Focus()
         F.TSMI_File.PerformClick()
         Assert.True(F.TSMI_Delete.Enabled)
@@ -198,7 +199,7 @@ Public Class MainFormTests
         Assert.Contains("スケジュール№：00001", String.Join("|", Msgs))
         Assert.Contains("削除しました。", Msgs)
         Assert.Equal(1, Count())
-        ' S3: the deleted schedule has left the screen, the other one of the choice is shown
+        ' the deleted schedule has left the screen, the other one of the choice is shown
         Assert.Equal("二件目", F.Txt_Subject.Text)
         Run(Sub() F.TSMI_Delete.PerformClick())
         Assert.Equal("新規", F.Lbl_EditKind.Text)
@@ -215,7 +216,7 @@ Public Class MainFormTests
     End Function
 
     <Fact>
-    Public Sub J10_NumberChangeRenumbersShownSchedule()
+    Public Sub NumberChangeRenumbersShownSchedule()
         TwoStoredFirstShown()
         Assert.True(F.TSMI_ChangeNo.Enabled)
         ' the number typed is padded on leaving the box; a stored one is refused
@@ -246,8 +247,8 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J11_J13_J14_J18_BodyAddressBookAndLineColour()
-        ' J11: 編集 opens the body editor; its text comes back to 本文
+    Public Sub BodyAddressBookAndLineColour()
+        ' 編集 opens the body editor; its text comes back to 本文
         ' (its title is the box's; the text comes back trimmed at the end)
         Run(Sub() F.Btn_Text.PerformClick(), Function(D)
                                                   Assert.Equal("本文", D.Text)
@@ -255,7 +256,7 @@ Public Class MainFormTests
                                                   Return Click(D, "OK_Button")
                                               End Function)
         Assert.Equal("本文一行目" & vbCrLf & "二行目", F.Txt_Text.Text)
-        ' J14 then J13: an address is added to the book and picked
+        ' an address is added to the book and picked
         Type(F.Txt_SenderAddress, "first@127.0.0.1")
         Run(Sub() F.Btn_SenderAddress_Help.PerformClick(), Function(D)
                                                                 Select Case D.GetType().Name
@@ -274,7 +275,7 @@ Public Class MainFormTests
                                                             End Function)
         Assert.Equal("first@127.0.0.1;宛先 <book@127.0.0.1>", F.Txt_SenderAddress.Text)
         Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(GetServerAccountInfoFileName()), "EAddress.NSD")))
-        ' J18: a line colour is chosen; the dialog opens on the current one
+        ' a line colour is chosen; the dialog opens on the current one
         Run(Sub() F.Btn_LineColor.PerformClick(), Function(D)
                                                        Dim Cmb = Ctl(Of ComboBox)(D, "Cmb_ListColor")
                                                        Assert.Equal("White", Cmb.Text)
@@ -292,7 +293,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J15_J16_DeadlineStylesCalendarAndNextSendDay()
+    Public Sub DeadlineStylesCalendarAndNextSendDay()
         F.Cmb_DeadlineStyle.SelectedIndex = 2
         Assert.True(F.P_Day02.Visible)
         Assert.False(F.P_Day01.Visible)
@@ -325,7 +326,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J19_J20_J21_AccountAndOptionDialogsSave()
+    Public Sub AccountAndOptionDialogsSave()
         Dim Opened = Run(Sub() F.TSMI_Account.PerformClick(), Function(D)
                                                       If IsMsg(D) Then Return DialogResult.Yes
                                                       If D.GetType().Name = "Account_Server" Then
@@ -355,7 +356,7 @@ Public Class MainFormTests
                                                       Return DialogResult.Cancel
                                                   End Function)
         Assert.Equal("127.0.0.1:2525", Got)
-        ' J21: the send log setting
+        ' the send log setting
         Dim LogFile As String = Path.Combine(ClsPub_PgInfo.Str_SystemDataFolder, "send.LOG")
         Run(Sub() F.TSMI_Option.PerformClick(), Function(D)
                                                      Assert.False(Ctl(Of TextBox)(D, "Txt_Log").Enabled)
@@ -367,7 +368,7 @@ Public Class MainFormTests
         ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, Saved)
         Assert.True(Saved.Cls_SystemInfo.Bln_LogFileName)
         Assert.Equal(LogFile, Saved.Cls_SystemInfo.Str_LogFileName)
-        ' J22: 送信ログ表示 is offered once the log file exists
+        ' 送信ログ表示 is offered once the log file exists
         F.TSMI_Tool.PerformClick()
         Assert.False(F.TSMI_OpenLogFile.Enabled)
         File.WriteAllText(LogFile, "")
@@ -376,7 +377,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J23_SearchKeysRebuiltFromMenuAndAtStart()
+    Public Sub SearchKeysRebuiltFromMenuAndAtStart()
         Fill("鍵") : Write()
         ' menu: deleted key files are reported and rebuilt, and the schedule is found again
         Dim Info = ClsPub_DataFile.GetFileInfo(ClsPub_Table.TableName.Tbl_MessageInfo)
@@ -407,8 +408,8 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub J24_J25_J26_DisplayHelpAndEnd()
-        ' J25 version: 1.0.0 without Version.xml, else what the next start reads from it
+    Public Sub DisplayHelpAndEnd()
+        ' the version box: 1.0.0 without Version.xml, else what the next start reads from it
         Assert.Equal("スケジュール自動メール送信ツール バージョン 1.0.0", About())
         Dim StrVersion As String = Path.Combine(New NSDFile().GetMyPath(), "Version.xml")
         Try
@@ -419,7 +420,7 @@ Public Class MainFormTests
         Finally
             File.Delete(StrVersion)
         End Try
-        ' J24: the display menu, and the colours chosen are written to ClientInfo.NSD
+        ' the display menu, and the colours chosen are written to ClientInfo.NSD
         F.TSMI_Visible.PerformClick()
         Dim Client As String = Directory.GetFiles(ClsPub_PgInfo.Str_SystemClientDataFolder, "ClientInfo.NSD", SearchOption.AllDirectories).Single()
         Assert.Equal({"Dialog_Color"}, Run(Sub() F.TSMI_DispColor.PerformClick(), Function(D)
@@ -434,8 +435,10 @@ Public Class MainFormTests
         With Saved.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo
             Assert.Equal({"Red", "LightYellow"}, {.Str_TitleForColor, .Str_ChangeBackColor})
         End With
+        ' the help page that ヘルプ opens is in the program folder
+        Assert.True(File.Exists(Path.Combine(GetAppPath(), "HELP", "HELP.HTM")), GetAppPath())
         F.TSMI_HELP_Contents.PerformClick()
-        ' J26: END with confirmation; the settings are written at close
+        ' END with confirmation; the settings are written at close
         File.Delete(Client)
         ClsPub_PgInfo.Cls_SystemInfo.Bln_PgEndMsg = True
         Assert.Contains("プログラムを終了します。" & vbCrLf & "よろしいですか？", Run(Sub() F.TSMI_End.PerformClick()))

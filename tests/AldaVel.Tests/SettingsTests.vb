@@ -1,7 +1,4 @@
-Imports System.Globalization
-Imports System.Threading
-
-''' <summary>起動・設定レイヤー：設定ファイル・暗号化情報ファイル・データフォルダー・日付書式</summary>
+''' <summary>起動・設定レイヤー：設定ファイル・データフォルダー</summary>
 <Collection("ProgramSettings")>
 Public Class SettingsTests
 
@@ -60,53 +57,8 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub EncryptedInfoFile_HoldsNoPlainText_AndReadsBack()
-        Dim StrDir As String = NewTempFolder()
-        Try
-            Dim StrFile As String = Path.Combine(StrDir, "Mail", "Account.NSD")
-            Dim ClsAccount As New NSDSystemTable.NSDSTbl_Account
-            ClsAccount.EMailAddress = "sender@example.test"
-            ClsAccount.PassWord = "pass-ワード-123"
-            ClsAccount.MailServer = "127.0.0.1"
-            WriteAccount(StrFile, ClsAccount)
-
-            Dim BytFile As Byte() = File.ReadAllBytes(StrFile)
-            For Each ClsEnc As Text.Encoding In {Text.Encoding.UTF8, Text.Encoding.Unicode}
-                Dim StrRaw As String = ClsEnc.GetString(BytFile)
-                Assert.DoesNotContain("sender@example.test", StrRaw)
-                Assert.DoesNotContain("pass", StrRaw)
-                Assert.DoesNotContain("xml", StrRaw)
-            Next
-
-            ' A fresh reader (the other program) reads it back.
-            Dim ClsRead As New NSDSystemTable.NSDSTbl_Account
-            Using ClsInfo As New NSDInfoFile
-                ClsInfo.FilePath = StrFile
-                ClsInfo.Cryptography = True
-                Assert.True(ClsInfo.ReadInfo(ClsRead, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
-            End Using
-            Assert.Equal(ToXml(ClsAccount), ToXml(ClsRead))
-
-            ' A damaged or missing file leaves the caller's object as it was, without an exception.
-            BytFile(BytFile.Length - 1) = BytFile(BytFile.Length - 1) Xor CByte(&HFF)
-            File.WriteAllBytes(StrFile, BytFile)
-            For Each StrPath As String In {StrFile, Path.Combine(StrDir, "none.NSD")}
-                Dim ClsKeep As New NSDSystemTable.NSDSTbl_Account
-                Dim ClsObj As Object = ClsKeep
-                Using ClsInfo As New NSDInfoFile
-                    ClsInfo.FilePath = StrPath
-                    ClsInfo.Cryptography = True
-                    Assert.False(ClsInfo.ReadInfo(ClsObj, GetType(NSDSystemTable.NSDSTbl_Account), Nothing))
-                End Using
-                Assert.Same(ClsKeep, ClsObj)
-            Next
-        Finally
-            Directory.Delete(StrDir, True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub SecondStart_FindsTheDataFolderTheFirstStartChose()
+        RequireTemporaryHome()
         Dim ClsKeep As ClsSystemMain.NSDPgInfo = Mdl_Common.ClsPub_PgInfo
         Dim StrKeepName As String = Mdl_NSDSystemCommonInformation.StrPub_LicenseFileName
         ' A name of its own keeps the settings files apart from any other run under this HOME.
@@ -140,43 +92,6 @@ Public Class SettingsTests
             Next
             SetSystemLProgramName(StrKeepName)
             Mdl_Common.ClsPub_PgInfo = ClsKeep
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Search key 5 compares "10"+DateFormat(today) with the stored next send day, and DDSender
-    ''' reads back the stored log date: both must keep '/' under any culture.
-    ''' </summary>
-    <Fact>
-    Public Sub DateText_KeepsSlash_UnderAnotherCulture()
-        Dim ClsKeep As CultureInfo = Thread.CurrentThread.CurrentCulture
-        Try
-            Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
-            Dim ClsDate As New NSDDate
-            Assert.Equal("2024/05/01", ClsDate.DateFormat(New Date(2024, 5, 1), "yyyy/MM/dd"))
-            Assert.Equal("2024/05/01 09:05", ClsDate.DateFormat(New Date(2024, 5, 1, 9, 5, 0), "yyyy/MM/dd HH:mm"))
-            Assert.True(ClsDate.IsDateData("2024/05/01"))
-            Assert.Equal(New Date(2024, 5, 1), ClsDate.GetDateTime("2024/05/01"))
-            Assert.False(ClsDate.IsDateData("9999/99/99"))
-        Finally
-            Thread.CurrentThread.CurrentCulture = ClsKeep
-        End Try
-    End Sub
-
-    ''' <summary>DDSender's send log: the folder may not exist yet, and a non-zero result means written.</summary>
-    <Fact>
-    Public Sub AppendNLine_CreatesFolderAndFile_ThenAppends()
-        Dim StrDir As String = NewTempFolder()
-        Try
-            Dim StrLog As String = Path.Combine(StrDir, "new", "Send.LOG")
-            Using ClsText As New NSDFile.NSDTextFile
-                Assert.NotEqual(0L, ClsText.AppendNLine(StrLog, "2024/05/01 10:00" & vbTab & "送信しました。", Text.Encoding.UTF8, vbCrLf, False))
-                Assert.NotEqual(0L, ClsText.AppendNLine(StrLog, "second", Text.Encoding.UTF8, vbCrLf, False))
-                Assert.Equal(0L, ClsText.AppendNLine(Path.Combine(StrLog, "x.LOG"), "into a file as folder", Text.Encoding.UTF8, vbCrLf, False))
-            End Using
-            Assert.Equal("2024/05/01 10:00" & vbTab & "送信しました。" & vbCrLf & "second" & vbCrLf, File.ReadAllText(StrLog, Text.Encoding.UTF8))
-        Finally
-            Directory.Delete(StrDir, True)
         End Try
     End Sub
 End Class

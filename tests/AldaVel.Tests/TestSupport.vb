@@ -37,6 +37,16 @@ Friend Module TestSupport
         Return CType(Obj, NSDSystemTable.NSDTbl_MessageInfo)
     End Function
 
+    ''' <summary>
+    ''' Refuses to go on unless the program's settings and data folders lie in the temporary folder
+    ''' (build-and-test.sh gives the suite a temporary HOME): the tests never touch the user's own.
+    ''' </summary>
+    Public Sub RequireTemporaryHome()
+        For Each Folder As String In {GetMySystemFolder(), GetSystemServerDataFolder(), GetSystemClientDataFolder()}
+            If Not Path.GetFullPath(Folder).StartsWith(Path.GetTempPath()) Then Throw New InvalidOperationException("run the tests with HOME in a temporary folder, as build-and-test.sh does: " & Folder)
+        Next
+    End Sub
+
     Public Sub Check(ByVal BlnVal As Boolean)
         If Not BlnVal Then Throw New InvalidOperationException("the program's call failed")
     End Sub
