@@ -38,9 +38,10 @@ Public Class DDSenderTests
 
                               ' A due schedule, but the encrypted account file is damaged: read as no account.
                               Store.Write(In2, Nothing, 0, "5,10," & Ymd(Today))
-                              Dim Bytes() As Byte = File.ReadAllBytes(Store.AccountFile(In2))
+                              Dim StrAccount As String = Store.AccountFile(In2)
+                              Dim Bytes() As Byte = File.ReadAllBytes(StrAccount)
                               Bytes(Bytes.Length - 1) = Bytes(Bytes.Length - 1) Xor CByte(&HFF)
-                              File.WriteAllBytes(Store.AccountFile(In2), Bytes)
+                              File.WriteAllBytes(StrAccount, Bytes)
                               RunDD(Home, Nothing)
                               Assert.Equal(2, Peer.Mails().Count)
                               Assert.Contains("電子メールアカウントが設定されていません。", File.ReadAllText(LogFile, Text.Encoding.Default).Substring(Log1.Length))
