@@ -153,6 +153,14 @@ Public Class NSDCheckBox
 			' restore it. Setting LostFocusColor afterwards overrides it.
 			If Cls_CheckBox Is Nothing Then
 				Cls_LostFocusColor = CType(value, CheckBox).BackColor
+			Else
+				' A box assigned before is detached first, so no handler is left on it or added twice.
+				RemoveHandler Cls_CheckBox.GotFocus, AddressOf CheckBox_GotFocus
+				RemoveHandler Cls_CheckBox.Validated, AddressOf CheckBox_Validated
+				RemoveHandler Cls_CheckBox.LostFocus, AddressOf CheckBox_LostFocus
+				RemoveHandler Cls_CheckBox.PreviewKeyDown, AddressOf CheckBox_PreviewKeyDown
+				RemoveHandler Cls_CheckBox.Paint, AddressOf CheckBox_Paint
+				RemoveHandler Cls_CheckBox.CheckedChanged, AddressOf CheckBox_CheckedChanged
 			End If
 			Cls_CheckBox = value
 			AddHandler Cls_CheckBox.GotFocus, AddressOf CheckBox_GotFocus

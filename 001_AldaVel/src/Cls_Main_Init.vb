@@ -46,14 +46,13 @@ Public Class Cls_Main_Init
                 Exit Try
             End If
             ClsPub_DataFile.OpenStyle = NSDDataFile.NSD_DATA_OPEN_STYLE.StartOpen_EndClose
-            ' The result of SetFileInfo is not checked, so the return value depends only on the
-            ' folder setup and the management file open.
-            SetFileInfo(IntVal_PgStyle, 0)
+            ' A failed SetFileInfo still lets the management file open, but the result is False.
+            Dim BlnSetFileInfo As Boolean = SetFileInfo(IntVal_PgStyle, 0)
             If ClsPub_DataFile.OpenFile_Management() = False Then
                 NSDMsgBox("管理ファイルがオープンできません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, Nothing)
                 Exit Try
             End If
-            InitDataFileInfo = True
+            InitDataFileInfo = BlnSetFileInfo
             Exit Try
             '********************************
         Catch ex As Exception
@@ -461,17 +460,18 @@ SUB_OUTINFO:
         ' result is False.
         SetRegistryPgRun = False
         Try
-            Dim RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(StrCls_RunRegKey, True)
+            Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(StrCls_RunRegKey, True)
 
-            ' Setting overwrites any earlier path for this entry. Deleting an entry that is not
-            ' there still returns True.
-            If BlnVal_SetOrDelete Then
-                RegKey.SetValue(StrCls_RunRegkeyEntry, StrVal_AppPath)
-            Else
-                If RegKey.GetValue(StrCls_RunRegkeyEntry) IsNot Nothing Then
-                    RegKey.DeleteValue(StrCls_RunRegkeyEntry, False)
+                ' Setting overwrites any earlier path for this entry. Deleting an entry that is not
+                ' there still returns True.
+                If BlnVal_SetOrDelete Then
+                    RegKey.SetValue(StrCls_RunRegkeyEntry, StrVal_AppPath)
+                Else
+                    If RegKey.GetValue(StrCls_RunRegkeyEntry) IsNot Nothing Then
+                        RegKey.DeleteValue(StrCls_RunRegkeyEntry, False)
+                    End If
                 End If
-            End If
+            End Using
             SetRegistryPgRun = True
         Catch ex As Exception
         Finally
@@ -484,9 +484,10 @@ SUB_OUTINFO:
     Friend Function GetRegistryPgRun() As String
         GetRegistryPgRun = Nothing
         Try
-            Dim RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(StrCls_RunRegKey, True)
-            ' Returns Nothing when the entry is missing or the key cannot be opened.
-            GetRegistryPgRun = CStr(RegKey.GetValue(StrCls_RunRegkeyEntry))
+            Using RegKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(StrCls_RunRegKey, True)
+                ' Returns Nothing when the entry is missing or the key cannot be opened.
+                GetRegistryPgRun = CStr(RegKey.GetValue(StrCls_RunRegkeyEntry))
+            End Using
         Catch ex As Exception
         Finally
         End Try

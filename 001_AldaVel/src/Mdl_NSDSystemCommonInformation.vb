@@ -134,7 +134,7 @@ Module Mdl_NSDSystemCommonInformation
             ' The name is set before Version.xml is read, so a non-empty SystemName in that file
             ' replaces it.
             StrPub_SystemName = StrPara_SystemName
-            GetNSDSystemVersion(True)
+            GetNSDSystemVersion(BlnVal_SystemVersionIni)
         Catch ex As Exception
         End Try
     End Sub

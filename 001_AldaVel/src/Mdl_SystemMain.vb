@@ -984,7 +984,7 @@ Module Mdl_SystemMain
                         If (Not String.IsNullOrEmpty(StrTmpText)) AndAlso (String.IsNullOrEmpty(StrTmpText.Trim) = False) Then
                             StrTmpText = StrTmpText.Trim    '情報の前後の空白を除外する
                             If (StrTmpText.Length < Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Int_MasterTable_MasterCountNo(IntTmpTableNo)) Then
-                                ClsRef_TextBox.Text = Get_AutoNoCount(ClsRef_TextBox.Text, IntTmpTableNo) '採番処理
+                                ClsRef_TextBox.Text = Get_AutoNoCount(StrTmpText, IntTmpTableNo) '採番処理
                                 System.Windows.Forms.Application.DoEvents()
                                 Exit For
                             End If

@@ -26,8 +26,8 @@ Public Class NSDEasySendMail
     ''' </summary>
     Private StrPrv_X_Mailer As String = Nothing                          'Mailer Name
     ''' <summary>
-    ''' Stays NoErr until a send gets as far as reading the error back, and is not reset at the
-    ''' start of a call.
+    ''' Stays NoErr until a send gets as far as reading the error back or fails with an exception
+    ''' (SendErr and its message), and is not reset at the start of a call.
     ''' </summary>
     Private IntPrv_ErrNo As MAIL_SEND_ERR = MAIL_SEND_ERR.NoErr          'SendMail ERR Number
     Private StrPrv_ErrMsg As String = Nothing                            'SendMail ERR Message
@@ -374,7 +374,7 @@ Public Class NSDEasySendMail
                 Dim StrAryVal_Address As String() = Nothing
                 Dim StrAryVal_DisPlayName As String() = Nothing
 
-                If ClsPrv_TcpResultInfo Is Nothing = False Then
+                If ClsPrv_TcpResultInfo Is Nothing Then
                     ClsPrv_TcpResultInfo = New NSDSmtp_TcpResultInfo
                 End If
                 SmtpObj.SetMailerName(StrPrv_X_Mailer)
@@ -456,7 +456,8 @@ Public Class NSDEasySendMail
                 End Select
             End Using
         Catch ex As Exception
-
+            IntPrv_ErrNo = MAIL_SEND_ERR.SendErr
+            StrPrv_ErrMsg = ex.Message
         Finally
 
         End Try
@@ -470,8 +471,8 @@ Public Class NSDEasySendMail
     '
     '----------------------------------------------------------------
     Public Function GetErrNo() As MAIL_SEND_ERR
-        ' Returns NoErr before any send has reached the error read-back, and otherwise the value
-        ' from the last send that did.
+        ' Returns NoErr before any send has reached the error read-back or thrown, and otherwise
+        ' the value from the last send that did.
         Return (IntPrv_ErrNo)
     End Function
 
@@ -482,7 +483,7 @@ Public Class NSDEasySendMail
     '
     '----------------------------------------------------------------
     Public Function GetErrMsg() As String
-        ' Nothing before the first send that reaches the error read-back.
+        ' Nothing before the first send that reaches the error read-back or throws.
         Return (StrPrv_ErrMsg)
     End Function
 
@@ -493,7 +494,8 @@ Public Class NSDEasySendMail
     '
     '----------------------------------------------------------------
     Public Function GetTcpResultInfo() As NSDSmtp_TcpResultInfo
-        ' Nothing until a TcpClient-style send has completed on this instance.
+        ' Nothing before the first send on this instance, and empty until a TcpClient-style send
+        ' has completed.
         Return (ClsPrv_TcpResultInfo)
     End Function
 

@@ -676,11 +676,9 @@ Public Class NSDSystemTableWrite
                             Dim FgFind As Boolean = False
                             If IntVal_InitTableNo = -1 AndAlso Mdl_FileFolder.IsFile(StrSysDataInputInfoFileName) Then
                                 '読み込み
-                                Me.Read_TableInputInfo(StrSysDataInputInfoFileName, Cls_TableInputInfo(CntTable).List(CntDataStyle))
-                                ' In this branch the file counts as found whenever it exists,
-                                ' whatever the read returns, so the defaults are not rebuilt
-                                ' or written for it.
-                                FgFind = True
+                                If Me.Read_TableInputInfo(StrSysDataInputInfoFileName, Cls_TableInputInfo(CntTable).List(CntDataStyle)) Then
+                                    FgFind = True
+                                End If
                             End If
                             If FgFind = False Then
                                 '無ければ初期設定の内容で生成する
@@ -1278,6 +1276,9 @@ Public Class NSDSystemTableWrite
                 Case NSDSystemTable.TableNo.Tbl_MessageInfo
                     'メッセージテーブル
                     Ret = GetFieldName_MessageInfo(IntVal_FieldNo, ClsRef_Info)
+                Case NSDSystemTable.TableNo.Tbl_ZipCode
+                    '郵便番号テーブル
+                    Ret = GetFieldName_ZipCode(IntVal_FieldNo, ClsRef_Info)
                 Case Else
             End Select
             Exit Try

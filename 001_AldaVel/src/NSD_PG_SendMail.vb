@@ -66,7 +66,7 @@ Public Class NSD_PG_SendMail
         SetFormAddress = False
         Try
             If Cls_Smtp Is Nothing Then Exit Try
-            Cls_Smtp.SetFromAddress(StrVal_MailAddress, StrVal_DispName)
+            SetFormAddress = Cls_Smtp.SetFromAddress(StrVal_MailAddress, StrVal_DispName)
         Catch ex As Exception
         End Try
     End Function
@@ -75,7 +75,7 @@ Public Class NSD_PG_SendMail
 
         Try
             If Cls_Smtp Is Nothing Then Exit Try
-            Cls_Smtp.SetSenderAddress(StrVal_MailAddress, StrVal_DispName)
+            SetSenderAddress = Cls_Smtp.SetSenderAddress(StrVal_MailAddress, StrVal_DispName)
         Catch ex As Exception
         End Try
     End Function

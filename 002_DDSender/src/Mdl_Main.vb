@@ -485,10 +485,15 @@ Module Mdl_Main
                                                     Int64_WriteRecodeNo(0) = Cls_SearchKeyList(IntVal_Cnt).Int64_RecodeNo
 
                                                     With ClsPub_DataFile
-                                                        .Write_DataFile(ObjVal_WriteData, _
+                                                        If .Write_DataFile(ObjVal_WriteData, _
                                                                         IntVal_WriteSize, _
                                                                         Cls_FileNo, _
-                                                                        Int64_WriteRecodeNo, Nothing)
+                                                                        Int64_WriteRecodeNo, Nothing) = False Then
+                                                            StrVal_MailLog += GetNowDateTime() + Chr(9) + _
+                                                                                "スケジュール№:" + ObjVal_ReadTable.Str_No + _
+                                                                                " 送信しましたが、データの更新に失敗しました。" + vbCrLf
+                                                            Continue For
+                                                        End If
                                                     End With
 
                                                     StrVal_MailLog += GetNowDateTime() + Chr(9) + _

@@ -60,6 +60,8 @@ Public Class DataFileTests
         Dim Layout As New NSDSystemTableWrite
         Assert.True(Layout.Init_InputInfo(Nothing, -1, -1))
         Assert.True(File.Exists(Path.Combine(Data.Folder, "InputInfo", "MessageInfo01_InputInfo_0.NSD")))
+        Assert.Equal("郵便番号(7桁)", Layout(NSDSystemTable.TableNo.Tbl_ZipCode, 0).Items(0).Str_Name)
+        Assert.Equal("Str_ZipCode", Layout(NSDSystemTable.TableNo.Tbl_ZipCode, 0).Items(0).Str_InsideName)
         Dim Reread As New NSDSystemTableWrite
         Assert.True(Reread.Init_InputInfo(Nothing, -1, -1))
         Assert.Equal("Str_No", Reread(NSDSystemTable.TableNo.Tbl_MessageInfo, 0).Items(1).Str_InsideName)
