@@ -155,7 +155,7 @@ Partial Public Class SFrm_MessageMain
                     '削除に失敗しました。
                     StrMsg = "削除に失敗しました。"
                 End If
-                Call NSDMsgBox(StrMsg, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+                Call NSDMsgBox(StrMsg, MessageBoxButtons.OK, Nothing, If(B_Result, MessageBoxIcon.Information, MessageBoxIcon.Error), MessageBoxDefaultButton.Button1, Nothing)
 
                 Me.Refresh()
 

@@ -57,8 +57,8 @@ Partial Public Class SFrm_MessageMain
 
 
     Private Sub SFrm_Main_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        ' Any exception ends the rest of the load without a message. Finally still resumes layout,
-        ' including after Exit Sub.
+        ' Any exception ends the rest of the load with an error message. Finally still resumes
+        ' layout, including after Exit Sub.
         Try
             ' Layout is suspended for the whole load so that the many control changes lay out once
             ' in Finally.
@@ -302,8 +302,10 @@ Partial Public Class SFrm_MessageMain
             End Using
 
             ' The saved per-table key number is used as a position in the combo. A value outside
-            ' the item range throws, and the outer Catch then skips every remaining load step.
-            Me.Cmb_SearchKeyName.SelectedIndex = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_Help_SearchKeyNo(IntCls_MainTableNo)
+            ' the item range (the key setup has changed) keeps the first key that SetSearchKeyName selected.
+            If ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_Help_SearchKeyNo(IntCls_MainTableNo) >= -1 AndAlso ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_Help_SearchKeyNo(IntCls_MainTableNo) < Me.Cmb_SearchKeyName.Items.Count Then
+                Me.Cmb_SearchKeyName.SelectedIndex = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_Help_SearchKeyNo(IntCls_MainTableNo)
+            End If
 
             Call ClearData(True, False)
             Call SetLbl_WriteMaxDataCount()
@@ -345,7 +347,7 @@ Partial Public Class SFrm_MessageMain
             'チェックデータ読込み・書き込み対応
             Call Init_DataReadWriteInfo(Cls_CheckDataReadWriteInfo)
         Catch ex As Exception
-
+            Call NSDMsgBox("画面の初期設定に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         Finally
             Me.ResumeLayout()
         End Try
@@ -442,9 +444,11 @@ Partial Public Class SFrm_MessageMain
                     For IntLoop = 0 To SngCls_FontRate.Length - 1
                         ' Every size measures the same sample string, which mixes a Latin and a
                         ' Japanese character, so the stored widths differ only by font size.
-                        Dim sz As SizeF = cGraphics.MeasureString("Aあ", New System.Drawing.Font(Me.Font.FontFamily, _
-                                GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoop, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))))
-                        SngCls_FontRate(IntLoop) = sz.Width
+                        Using cFont As New System.Drawing.Font(Me.Font.FontFamily, _
+                                GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoop, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE)))
+                            Dim sz As SizeF = cGraphics.MeasureString("Aあ", cFont)
+                            SngCls_FontRate(IntLoop) = sz.Width
+                        End Using
                     Next
 
                 Catch ex As Exception

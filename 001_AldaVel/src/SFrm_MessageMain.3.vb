@@ -148,13 +148,13 @@ Partial Public Class SFrm_MessageMain
                     End If
                 End With
 
-                ' BlnWriteTable stays True only when the loop leaves here; if the loop runs to the
-                ' end it holds False, and the required-field check below is then skipped for every
-                ' table. A stored record number other than 0 sets it even when nothing was edited,
-                ' but it never sets BlnWrite.
+                ' The loop leaves at the first edited table, with BlnWriteTable True; if the loop
+                ' runs to the end it holds the last table's value. A stored record number other
+                ' than 0 sets it even when nothing was edited, but it never sets BlnWrite, and
+                ' the later tables are still checked for edits.
                 If BlnTemp OrElse Cls_MainCtrlInfo.Int64_DataRecodeNo(IntCountT) <> 0 Then
                     BlnWriteTable = True
-                    Exit For
+                    If BlnTemp Then Exit For
                 End If
             Next
 
@@ -421,6 +421,7 @@ Partial Public Class SFrm_MessageMain
             End If
         Catch ex As Exception
             ' 例外エラー処理
+            Call NSDMsgBox("登録に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         Finally
             ' 何もしない
         End Try

@@ -133,7 +133,7 @@ Partial Public Class SFrm_MessageMain
 
 
         Catch ex As Exception
-
+            Call NSDMsgBox("データの表示に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         End Try
 
 
@@ -307,7 +307,7 @@ Partial Public Class SFrm_MessageMain
             Call Init_End_StdControl()
 
         Catch ex As Exception
-
+            Call NSDMsgBox("画面の初期設定に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         End Try
     End Sub
 #End Region

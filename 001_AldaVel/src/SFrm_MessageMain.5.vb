@@ -306,6 +306,7 @@ Partial Public Class SFrm_MessageMain
                             .InputCustomMsg = "更新日を表示します。"
                             CST_MustInput = False
                         End With
+                        DataKind = True
                         Cls_DataInputLastDay_TextBox = ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                     Case Else
                         Exit For

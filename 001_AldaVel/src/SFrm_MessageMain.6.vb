@@ -686,7 +686,8 @@ Partial Public Class SFrm_MessageMain
                 End With
             End Using
         Catch ex As Exception
-
+            ' 呼出し元に伝え、読込み・書込みを続けさせない
+            Throw
         End Try
     End Sub
 

@@ -108,6 +108,12 @@ Public Class MainFormTests
         Assert.Equal("新規", F.Lbl_EditKind.Text)
         ' what the designer hides stays hidden
         Assert.False(F.GB_Search.Visible OrElse F.Btn_Memo.Visible OrElse F.TSMI_EAddress.Visible OrElse F.TSMI_InputTxtSize.Visible OrElse F.TSMI_DispSize.Visible)
+        ' a saved search-key number the key list no longer has: the start still sets everything up
+        Dim Client As String = Directory.GetFiles(ClsPub_PgInfo.Str_SystemClientDataFolder, "ClientInfo.NSD", SearchOption.AllDirectories).Single()
+        Run(Sub() F.Close())
+        File.WriteAllText(Client, Text.RegularExpressions.Regex.Replace(File.ReadAllText(Client), "<int>\d+</int>", "<int>99</int>"))
+        Assert.Empty(Start())
+        Assert.Equal({"00001", "新規", "0"}, {F.Txt_No.Text, F.Lbl_EditKind.Text, CStr(F.Cmb_SearchKeyName.SelectedIndex)})
     End Sub
 
     <Fact>
