@@ -52,9 +52,11 @@ Public Class Account
             End If
 
             ' 保存してDialogResult.OK
-            Call SetAccount()
-            ' SetAccount handles its own errors and returns nothing, so the result is OK whenever
-            ' validation passed, whether or not the write succeeded.
+            ' SetAccount shows its own error and returns False when the save failed; the dialog
+            ' then stays open.
+            If SetAccount() = False Then
+                Exit Sub
+            End If
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
 
@@ -345,11 +347,11 @@ Public Class Account
     '*************************************************************************************************
     '*  処理説明    ： 電子メールアカウントの設定を保存する
     '*              ： 
-    '*  戻り値      ： なし
+    '*  戻り値      ： True:保存成功
     '*                  []
     '*  備考        ： 
     '*************************************************************************************************
-    Private Sub SetAccount()
+    Private Function SetAccount() As Boolean
         ' The file is read again before the form values are copied in, so any values this form
         ' does not edit are kept when the record is written back.
         Try
@@ -381,12 +383,15 @@ Public Class Account
             Cls_InfoF.Cryptography = True
 
             ' 書込
-            Call Cls_InfoF.WriteInfo(StrCls_FileName, Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
+            SetAccount = Cls_InfoF.WriteInfo(StrCls_FileName, Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
 
         Catch ex As Exception
 
         End Try
-    End Sub
+        If SetAccount = False Then
+            Call NSDMsgBox("電子メールアカウントの保存に失敗しました。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+        End If
+    End Function
 #End Region
 
 #Region " [Method]  IsOkInputAccount "

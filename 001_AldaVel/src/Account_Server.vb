@@ -125,8 +125,10 @@ Public Class Account_Server
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        'ｱｶｳﾝﾄ設定の更新
-        SetAccount()
+        'ｱｶｳﾝﾄ設定の更新（失敗時はSetAccountがメッセージを出し、画面は開いたまま）
+        If SetAccount() = False Then
+            Exit Sub
+        End If
 
         'OKボタンを押した
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -249,7 +251,9 @@ Public Class Account_Server
             ' written back by SetAccount.
             Cls_InfoF.FilePath = StrCls_FileName
             Cls_InfoF.Cryptography = True
-            Cls_InfoF.ReadInfo(Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
+            If Cls_InfoF.ReadInfo(Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing) = False Then
+                Throw New System.IO.IOException(StrCls_FileName)
+            End If
 
             Dim intCnt1 As Integer
             Dim intCnt2 As Integer
@@ -380,7 +384,10 @@ Public Class Account_Server
             End Select
 
         Catch exOO As Exception
-
+            '読込・設定に失敗した場合は、途中までの設定を書き戻さないように閉じる
+            Call NSDMsgBox("アカウント設定の読込に失敗しました。" & vbCrLf & exOO.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+            Me.Close()
         End Try
 
     End Sub
@@ -449,8 +456,9 @@ Public Class Account_Server
     ''' <summary>
     ''' ｱｶｳﾝﾄ設定をｾｯﾄする
     ''' </summary>
+    ''' <returns>True:保存成功</returns>
     ''' <remarks></remarks>
-    Private Sub SetAccount()
+    Private Function SetAccount() As Boolean
         Try
 
             '送信スタイル
@@ -516,12 +524,15 @@ Public Class Account_Server
 
             ' Set again so the file is written in the same encrypted form it was read in.
             Cls_InfoF.Cryptography = True
-            Cls_InfoF.WriteInfo(StrCls_FileName, Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
+            SetAccount = Cls_InfoF.WriteInfo(StrCls_FileName, Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
 
         Catch exOO As Exception
 
         End Try
-    End Sub
+        If SetAccount = False Then
+            Call NSDMsgBox("サーバー設定の保存に失敗しました。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+        End If
+    End Function
 
 #Region " 送信スタイルコンボイベント "
     ''' <summary>

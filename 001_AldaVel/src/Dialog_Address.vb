@@ -216,8 +216,11 @@ Public Class Dialog_Address
                 Cls_InfoF.FilePath = StrCls_FileName
                 Cls_InfoF.Cryptography = True
                 Dim TblList As NSDSystemTable.NSDSTbl_MailAddressList = New NSDSystemTable.NSDSTbl_MailAddressList()
-                Cls_InfoF.ReadInfo(TblList, GetType(NSDSystemTable.NSDSTbl_MailAddressList), Nothing)
-                ' A missing or empty file leaves the list empty without an error.
+                ' A missing or empty file leaves the list empty without an error. A file that
+                ' cannot be read is reported below and the dialog closes, so no edit overwrites it.
+                If Cls_InfoF.ReadInfo(TblList, GetType(NSDSystemTable.NSDSTbl_MailAddressList), Nothing) = False AndAlso System.IO.File.Exists(StrCls_FileName) Then
+                    Throw New System.IO.IOException(StrCls_FileName)
+                End If
                 If TblList IsNot Nothing AndAlso TblList.List IsNot Nothing AndAlso TblList.List.Length > 0 Then
 
                     Dim IntCnt As Integer = Nothing
@@ -249,7 +252,9 @@ Public Class Dialog_Address
             End If
 
         Catch ex As Exception
-
+            Call NSDMsgBox("メールアドレスの読込に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.Close()
         End Try
     End Sub
 
@@ -504,7 +509,7 @@ Public Class Dialog_Address
 
             With LV_Address
 
-                If .SelectedItems IsNot Nothing Then
+                If .SelectedItems IsNot Nothing AndAlso .SelectedItems.Count > 0 Then
 
                     '上下ボタンのチェック
                     BlnVal_Btn_Up = True
@@ -538,8 +543,8 @@ Public Class Dialog_Address
 
     ''' <summary>
     ''' Saves the whole list after every change. The current file is first copied to the backup and
-    ''' then deleted, so if an error happens later in this method, the backup is the only copy left
-    ''' on disk.
+    ''' then deleted; if the new list then cannot be written, the file is put back from the backup.
+    ''' A failure is shown to the user.
     ''' </summary>
     Private Sub WriteData()
         Try
@@ -578,9 +583,13 @@ Public Class Dialog_Address
                     End With
 
                     'ファイルへの書き込み
-                    Cls_InfoF.WriteInfo(StrCls_FileName, TblList, GetType(NSDSystemTable.NSDSTbl_MailAddressList), Nothing)
+                    If Cls_InfoF.WriteInfo(StrCls_FileName, TblList, GetType(NSDSystemTable.NSDSTbl_MailAddressList), Nothing) = False Then
+                        Throw New System.IO.IOException(StrCls_FileName)
+                    End If
                 Catch ex As Exception
-
+                    '書込に失敗した場合は、バックアップから元のファイルを戻す
+                    If StrVal_BakFile IsNot Nothing Then System.IO.File.Copy(StrVal_BakFile, StrCls_FileName, True)
+                    Throw
                 Finally
                     If TblList IsNot Nothing Then
                         If TblList.List IsNot Nothing Then
@@ -597,7 +606,7 @@ Public Class Dialog_Address
             End Using
 
         Catch ex As Exception
-
+            Call NSDMsgBox("メールアドレスの保存に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         Finally
 
         End Try

@@ -100,8 +100,8 @@ Public Class Dialog_Calender
     Public Property DispMonthCount() As NSD_CALENDER_MONTH_COUNT
         Get
             ' The value is read back from the combo box, which is filled only in Load, and it
-            ' replaces the stored field.
-            IntCls_DispMonthCount = Cmb_DispMonth.SelectedIndex
+            ' replaces the stored field; before Load the stored field is returned as it is.
+            If Cmb_DispMonth.SelectedIndex >= 0 Then IntCls_DispMonthCount = Cmb_DispMonth.SelectedIndex
             Return IntCls_DispMonthCount
         End Get
         Set(ByVal Value As NSD_CALENDER_MONTH_COUNT)
@@ -170,7 +170,7 @@ Public Class Dialog_Calender
                 ' skips the remaining steps.
                 MC_1.SelectionStart = SelectionStart
             End If
-            If TmpDate = SelectionStart Then
+            If TmpDate = SelectionEnd Then
             Else
                 MC_1.SelectionEnd = SelectionEnd
             End If

@@ -38,8 +38,7 @@ Public Class Dialog_InputCode
     '   [機能説明]
     '================================================================================
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Exceptions are swallowed, so a failure during the checks leaves the dialog open with no
-        ' message.
+        ' OK_Button_Click_Sub shows a failure during the checks itself and leaves the dialog open.
         Try
             Call Me.OK_Button_Click_Sub()
         Catch ex As Exception
@@ -59,9 +58,9 @@ Public Class Dialog_InputCode
             StrCode = Me.Txt_Code.Text
 
             '入力チェック
-            If NSDIsNullOrEmpty(StrCode) = True Then
-                ' This check runs before trimming. The message names the field with the label text
-                ' that Load set from TitleName.
+            If NSDIsNullOrEmpty(StrCode.Trim()) = True Then
+                ' The trimmed text is checked, so a code of spaces alone is refused too. The
+                ' message names the field with the label text that Load set from TitleName.
                 Call NSDMsgBox("「" & Me.Lbl_Code.Text & "」が入力されていません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
                 Exit Sub
             End If
@@ -97,6 +96,7 @@ Public Class Dialog_InputCode
             Me.Close()
         Catch ex As Exception
             ' エラー
+            Call NSDMsgBox("「" & Me.Lbl_Code.Text & "」の確認に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
         End Try
     End Sub
 

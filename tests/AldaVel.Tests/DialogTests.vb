@@ -33,6 +33,114 @@ Public Class DialogTests
         Assert.False(File.Exists(StrFile))
     End Sub
 
+    ''' <summary>A failed save is shown, and OK does not close the dialog as saved.</summary>
+    <Fact>
+    Public Sub Account_SaveFailureIsShown()
+        Dim StrFile As String = Path.Combine(StrDir, "Mail", "Account.NSD")
+        Directory.CreateDirectory(StrFile)
+        Dim OkResult As DialogResult
+        Using Frm As New Account
+            Frm.FileName = StrFile
+            Dim Msgs = Run(Sub() Frm.ShowDialog(), Function(D)
+                                                       If D IsNot Frm Then Return DialogResult.Yes
+                                                       Frm.Txt_UserName.Text = "a" : Frm.Txt_UserAddress.Text = "taro@example.com" : Frm.Txt_SmtpServer.Text = "127.0.0.1"
+                                                       Frm.Txt_AccountName.Text = "taro" : Frm.Txt_Password.Text = "x"
+                                                       Frm.OK_Button.PerformClick()
+                                                       OkResult = Frm.DialogResult
+                                                       Return Click(Frm, "Cancel_Button")
+                                                   End Function)
+            Assert.Equal({"Account", "電子メールアカウントの保存に失敗しました。"}, Msgs)
+        End Using
+        Assert.Equal(DialogResult.None, OkResult)
+    End Sub
+
+    ''' <summary>
+    ''' Server settings: a file that cannot be read is reported and the dialog closes, leaving the
+    ''' file as it was; a failed save is reported and OK does not close the dialog as saved.
+    ''' </summary>
+    <Fact>
+    Public Sub AccountServer_ReadAndSaveFailuresAreShown()
+        Dim StrFile As String = Path.Combine(StrDir, "Mail", "Account.NSD")
+        Dim Garbage As Byte() = Text.Encoding.ASCII.GetBytes("not an account file")
+        File.WriteAllBytes(StrFile, Garbage)
+        Using Frm As New Account_Server
+            Frm.FileName = StrFile
+            Dim Msgs = Run(Sub() Frm.ShowDialog(), Function(D)
+                                                       If D IsNot Frm Then Return DialogResult.Yes
+                                                       Ctl(Of ComboBox)(Frm, "Cmb_SendStyle").SelectedIndex = 0
+                                                       Ctl(Of ComboBox)(Frm, "Cmb_AttestationType").SelectedIndex = 0
+                                                       Frm.OK_Button.PerformClick()
+                                                       Return DialogResult.Cancel
+                                                   End Function)
+            Assert.StartsWith("アカウント設定の読込に失敗しました。", Assert.Single(Msgs))
+        End Using
+        Assert.Equal(Garbage, File.ReadAllBytes(StrFile))
+
+        WriteAccount(StrFile, New NSDSystemTable.NSDSTbl_Account With {.SendStyle = "0", .TcpClientSSL = "False", .TcpClientSTARTTLS = "False", .TcpClientAttestationType = "0"})
+        Dim OkResult As DialogResult
+        Using Frm As New Account_Server
+            Frm.FileName = StrFile
+            Dim Msgs = Run(Sub() Frm.ShowDialog(), Function(D)
+                                                       If D IsNot Frm Then Return DialogResult.Yes
+                                                       File.Delete(StrFile) : Directory.CreateDirectory(StrFile)
+                                                       Frm.OK_Button.PerformClick()
+                                                       OkResult = Frm.DialogResult
+                                                       Return Click(Frm, "Cancel_Button")
+                                                   End Function)
+            Assert.Equal({"Account_Server", "サーバー設定の保存に失敗しました。"}, Msgs)
+        End Using
+        Assert.Equal(DialogResult.None, OkResult)
+    End Sub
+
+    ''' <summary>
+    ''' An address file that cannot be read is reported and the dialog closes without touching it;
+    ''' a list that cannot be written is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub AddressBook_ReadAndSaveFailuresAreShown()
+        Dim StrFile As String = Path.Combine(StrDir, "Mail", "EAddress.NSD")
+        Dim Garbage As Byte() = Text.Encoding.ASCII.GetBytes("not an address file")
+        File.WriteAllBytes(StrFile, Garbage)
+        Dim AddOne = Function(Frm As Dialog_Address) Run(Sub() Frm.ShowDialog(), Function(D)
+                                                                                    If IsMsg(D) Then Return DialogResult.OK
+                                                                                    If D Is Frm Then Frm.Btn_Add.PerformClick() : Return DialogResult.Cancel
+                                                                                    Ctl(Of TextBox)(D, "Txt_EMailAddress").Text = "ichi@example.com"
+                                                                                    Return Click(D, "OK_Button")
+                                                                                End Function)
+        Using Frm As New Dialog_Address
+            Frm.FileName = StrFile
+            Assert.StartsWith("メールアドレスの読込に失敗しました。", Assert.Single(AddOne(Frm)))
+        End Using
+        Assert.Equal(Garbage, File.ReadAllBytes(StrFile))
+
+        File.Delete(StrFile) : Directory.CreateDirectory(StrFile)
+        Using Frm As New Dialog_Address
+            Frm.FileName = StrFile
+            Dim Msgs = AddOne(Frm)
+            Assert.Equal({"Dialog_Address", "Dialog_AddressDetails"}, Msgs.Take(2))
+            Assert.StartsWith("メールアドレスの保存に失敗しました。", Msgs(2))
+        End Using
+    End Sub
+
+    ''' <summary>A code of spaces alone is refused as empty, as the number change's input.</summary>
+    <Fact>
+    Public Sub InputCode_RefusesBlankCode()
+        Using Store As New TempData, Frm As New Dialog_InputCode
+            Dim Info = Store.OpenStore()
+            Frm.TitleName = Info.CountSpecifyFieldDispName
+            Frm.TableNo = NSDSystemTable.TableNo.Tbl_MessageInfo
+            Frm.FileInfo = Info
+            Dim Msgs = Run(Sub() Frm.ShowDialog(), Function(D)
+                                                       If D IsNot Frm Then Return DialogResult.Yes
+                                                       Frm.Txt_Code.Text = "   "
+                                                       Frm.OK_Button.PerformClick()
+                                                       Return Click(Frm, "Cancel_Button")
+                                                   End Function)
+            Assert.Equal({"Dialog_InputCode", "「スケジュール№」が入力されていません。"}, Msgs)
+            Assert.Null(Frm.CodeNo)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' New, edit, up, delete in the address book, each saved at once; a fresh dialog on the same
     ''' file shows the result.
