@@ -216,7 +216,7 @@ Public Class Dialog_Address
                 Cls_InfoF.FilePath = StrCls_FileName
                 Cls_InfoF.Cryptography = True
                 Dim TblList As NSDSystemTable.NSDSTbl_MailAddressList = New NSDSystemTable.NSDSTbl_MailAddressList()
-                ' A missing or empty file leaves the list empty without an error. A file that
+                ' A missing file leaves the list empty without an error. A file that
                 ' cannot be read is reported below and the dialog closes, so no edit overwrites it.
                 If Cls_InfoF.ReadInfo(TblList, GetType(NSDSystemTable.NSDSTbl_MailAddressList), Nothing) = False AndAlso System.IO.File.Exists(StrCls_FileName) Then
                     Throw New System.IO.IOException(StrCls_FileName)
