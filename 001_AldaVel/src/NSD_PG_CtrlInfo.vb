@@ -1,6 +1,5 @@
 Imports NSDCtrl
 Imports NSDDataFile
-Imports NSDCtrl.NSDSystemTable
 
 ''' <summary>
 ''' Record types that tie screen controls to tables. Their constructors catch every exception,

@@ -1,5 +1,4 @@
 Imports NSDCtrl
-Imports NSDCtrl.NSDSystemTable
 Imports NSDCtrl.NSDDate
 
 Public Class NSD_PG_Main

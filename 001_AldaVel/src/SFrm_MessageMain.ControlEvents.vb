@@ -1,7 +1,4 @@
 Imports System.Data.SqlClient
-Imports AldaVel.Mdl_Common.ClsPub_PgInfo
-Imports AldaVel.Mdl_Common.ClsPub_Function
-Imports AldaVel.Mdl_Common.DBCommon
 
 Partial Public Class SFrm_MessageMain
 	Inherits System.Windows.Forms.Form

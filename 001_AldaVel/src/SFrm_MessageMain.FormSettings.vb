@@ -2,7 +2,6 @@ Imports NSDInputCommon
 Imports NSDCtrl.NSD_BasePageClass
 Imports NSD_DenpyoDataInfo
 Imports NSDClass
-Imports AldaVel.Mdl_WebDAV
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

@@ -1,8 +1,6 @@
 Imports AldaVel.NSDSystemTable
-Imports NSDCommon.ClsSystemMain
 Imports NSDDataFile
 Imports NSDSearchDataInfo
-Imports NSDCommon.ClsSendConf
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

@@ -2,12 +2,9 @@ Option Explicit On
 
 Imports System.Security.Permissions
 
-Imports NSDBaseClass
 Imports NSDClass
 Imports NSDCtrl
-Imports NSDSetControlInfoClass
 Imports NSDDataFile
-Imports NSDLogFile
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

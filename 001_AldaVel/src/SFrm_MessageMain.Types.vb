@@ -1,16 +1,5 @@
 Option Explicit On
 
-Imports NSDControlTook.Ctrl
-Imports NSDControlFunction.ModuleFunction
-Imports NSDControlFunction.CmnProperty
-Imports NSDControlFunction.ModuleCmnScandata.ModuleCmnScandata
-Imports NSDControlFunction.ModuleCmnScandata.CmnScanEvent
-Imports NSDControlFunction.ModuleCmnStyle.ModuleCmnStyle
-Imports NSDControlFunction.ModuleCmnStyle.ModuleCmnStyleData
-Imports NSDControlFunction.ModuleCmnDateTime.ModuleCmnDateTime
-Imports NSDControlFunction.ModuleCmnStringset.ModuleCommonText
-Imports NSDControlFunction.ModuleCmnImageSet
-Imports NSDControlFunction.ModuleCmnDebug.ModuleCmnDebug
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

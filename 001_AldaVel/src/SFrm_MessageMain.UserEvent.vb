@@ -2,11 +2,6 @@ Imports NSDClass.NSD_ControlToBuffer_Info
 Imports NSDSearchDataInfo
 Imports NSDClass
 Imports AldaVel.NSD_PG_CtrlInfo
-Imports AldaVel.NSD_DenpyoDataInfo
-Imports NSDSystemTable
-Imports NSDEDColorCtrl
-Imports NSD_INPUT_CTRL_TABLE_USE_KIND
-Imports NSD_INPUT_1_TABLE_USER_INDEX_KIND
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,6 @@
 Option Explicit On
 
 Imports NSDDataFile
-Imports NSDBase
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form
 
