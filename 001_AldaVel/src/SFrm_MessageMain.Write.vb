@@ -28,7 +28,7 @@ Partial Public Class SFrm_MessageMain
             ' Because the loop counts upward, table 0 is read before any other table is written.
             For IntCount = 0 To Cls_MainCtrlInfo.Cls_OneTableInfo.Length() - 1
                 If Cls_MainCtrlInfo.Bln_Used(IntCount) Then
-                    Dim Cls_OneTableInfro As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCount)
+                    Dim Cls_OneTableInfo As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCount)
                     Dim IntTableNo As NSDSystemTable.TableNo = Cls_MainCtrlInfo.Int_TableNo(IntCount)
 
                     Dim Int_TableMaxCount As Integer
@@ -53,9 +53,9 @@ Partial Public Class SFrm_MessageMain
                             Select Case Cls_InputInfo.Int_Specially_InputStyle
                                 Case NSDSystemTableWrite.NSD_INPUT_SPECIALLY_STYLE.Style_CodeNo
                                     If IntCount = 0 Then
-                                        StrTempCodeValue = Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetTextBox.Text
+                                        StrTempCodeValue = Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetTextBox.Text
                                     Else
-                                        Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetTextBox.Text = StrTempCodeValue
+                                        Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetTextBox.Text = StrTempCodeValue
                                     End If
                                     ' Only the first code field of a table is copied; the rest of
                                     ' its rows are not examined.
@@ -70,11 +70,11 @@ Partial Public Class SFrm_MessageMain
             Dim IntCountT, IntCountR, IntCountC As Integer
             Dim BlnWrite As Boolean = False, BlnWriteTable As Boolean
             For IntCountT = 0 To Cls_MainCtrlInfo.Cls_OneTableInfo.Length() - 1
-                Dim BlnTemp As Boolean = False
+                Dim BlnTableChanged As Boolean = False
                 ' 変更されていたら書き込み判定設定(入力データなしはデータ削除とみなし変更している)
                 BlnWriteTable = False
-                Dim Cls_OneTableInfro As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
-                With Cls_OneTableInfro
+                Dim Cls_OneTableInfo As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
+                With Cls_OneTableInfo
                     For IntCountC = 0 To .Cls_TextBox.Length() - 1
                         Dim BlnCountCChanged As Boolean = True
                         ' Text boxes whose index is listed in Cls_LinkItemTextIndexNo for this
@@ -95,31 +95,31 @@ Partial Public Class SFrm_MessageMain
                             ' as a value with the NumericUpDown.
                             If Cls_AllTextBox.SetInputCheckObject Is Nothing Then
                                 ' 判定データがないときは、入力チェック用データがあるかだけで判定
-                                If Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox Is Nothing OrElse _
-                                        Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text Is Nothing OrElse _
-                                        String.IsNullOrEmpty(Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text) _
+                                If Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox Is Nothing OrElse _
+                                        Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text Is Nothing OrElse _
+                                        String.IsNullOrEmpty(Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text) _
                                         Then
 
                                 Else
                                     BlnWrite = True
-                                    BlnTemp = True
+                                    BlnTableChanged = True
                                     ' Leaves only the text box loop; the table loop stops at the
-                                    ' BlnTemp test below.
+                                    ' BlnTableChanged test below.
                                     Exit For
                                 End If
                             Else
                                 ' 入力チェック用と変更があれば対象とする
-                                If Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox IsNot Nothing Then
-                                    If Cls_AllTextBox.SetInputCheckObject.ToString = Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text Then
+                                If Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox IsNot Nothing Then
+                                    If Cls_AllTextBox.SetInputCheckObject.ToString = Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text Then
                                     Else
                                         BlnWrite = True
-                                        BlnTemp = True
+                                        BlnTableChanged = True
                                         Exit For
                                     End If
-                                ElseIf Cls_OneTableInfro.Cls_TextBox(IntCountC).SetNumericUpDown IsNot Nothing Then
-                                    If Cls_AllTextBox.SetInputCheckObject <> Cls_OneTableInfro.Cls_TextBox(IntCountC).SetNumericUpDown.Value Then
+                                ElseIf Cls_OneTableInfo.Cls_TextBox(IntCountC).SetNumericUpDown IsNot Nothing Then
+                                    If Cls_AllTextBox.SetInputCheckObject <> Cls_OneTableInfo.Cls_TextBox(IntCountC).SetNumericUpDown.Value Then
                                         BlnWrite = True
-                                        BlnTemp = True
+                                        BlnTableChanged = True
                                         Exit For
                                     End If
                                 End If
@@ -140,7 +140,7 @@ Partial Public Class SFrm_MessageMain
 
                             If Cls_AllCheckBox.SetInputCheckObject <> Cls_AllCheckBox.SetCheckBox.Checked Then
                                 BlnWrite = True
-                                BlnTemp = True
+                                BlnTableChanged = True
                                 Exit For
                             End If
                             Cls_AllCheckBox = Nothing
@@ -152,9 +152,9 @@ Partial Public Class SFrm_MessageMain
                 ' runs to the end it holds the last table's value. A stored record number other
                 ' than 0 sets it even when nothing was edited, but it never sets BlnWrite, and
                 ' the later tables are still checked for edits.
-                If BlnTemp OrElse Cls_MainCtrlInfo.Int64_DataRecodeNo(IntCountT) <> 0 Then
+                If BlnTableChanged OrElse Cls_MainCtrlInfo.Int64_DataRecodeNo(IntCountT) <> 0 Then
                     BlnWriteTable = True
-                    If BlnTemp Then Exit For
+                    If BlnTableChanged Then Exit For
                 End If
             Next
 
@@ -162,7 +162,7 @@ Partial Public Class SFrm_MessageMain
             If BlnWrite Then
                 For IntCountT = 0 To Cls_MainCtrlInfo.Cls_OneTableInfo.Length() - 1
                     If BlnWriteTable Then
-                        Dim Cls_OneTableInfro As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
+                        Dim Cls_OneTableInfo As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
                         Dim IntTableNo As NSDSystemTable.TableNo = Cls_MainCtrlInfo.Int_TableNo(IntCountT)
 
                         Dim Int_TableMaxCount As Integer
@@ -190,15 +190,15 @@ Partial Public Class SFrm_MessageMain
                                     ' text.
                                     If (Cls_InputInfo.Int_Specially_InputStyle And NSDSystemTableWrite.NSD_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue) <> 0 Then
                                         ' コンボボックスコントロールの設定
-                                        If Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetComboBox Is Nothing OrElse _
-                                                Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetComboBox.SelectedIndex <> -1 Then
+                                        If Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetComboBox Is Nothing OrElse _
+                                                Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetComboBox.SelectedIndex <> -1 Then
                                             Continue For
                                         Else
                                             Mdl_Msg.NSDMsgBox("「" & Cls_InputInfo.Str_Name & "」を選択してください。", _
                                                               System.Windows.Forms.MessageBoxButtons.OK, Nothing, _
                                                               System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, Nothing)
                                             Me.Refresh()
-                                            Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetComboBox.Focus()
+                                            Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetComboBox.Focus()
                                             ' The first empty required field stops the write and
                                             ' receives focus, so the user sees one message at a
                                             ' time.
@@ -206,12 +206,12 @@ Partial Public Class SFrm_MessageMain
                                         End If
                                     Else
                                         ' テキストボックスコントロールの設定
-                                        If String.IsNullOrEmpty(Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetTextBox.Text) Then
+                                        If String.IsNullOrEmpty(Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetTextBox.Text) Then
                                             Mdl_Msg.NSDMsgBox("「" & Cls_InputInfo.Str_Name & "」を入力してください。", _
                                                               System.Windows.Forms.MessageBoxButtons.OK, Nothing, _
                                                               System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, Nothing)
                                             Me.Refresh()
-                                            Cls_OneTableInfro.Cls_TextBox(IntIndexNo).SetTextBox.Focus()
+                                            Cls_OneTableInfo.Cls_TextBox(IntIndexNo).SetTextBox.Focus()
                                             Exit Sub
                                         End If
                                     End If
@@ -240,18 +240,18 @@ Partial Public Class SFrm_MessageMain
                     Txt_SenderAddress.Focus()
                     Exit Try '処理を抜ける
                 Else
-                    Dim bln_ChekFlg As Boolean = False
+                    Dim bln_SenderDayChecked As Boolean = False
                     If Me.Chk_SenderDay01.Checked = True Then
-                        bln_ChekFlg = True
+                        bln_SenderDayChecked = True
                     End If
                     If Me.Chk_SenderDay02.Checked = True Then
-                        bln_ChekFlg = True
+                        bln_SenderDayChecked = True
                     End If
                     If Me.Chk_SenderDay03.Checked = True Then
-                        bln_ChekFlg = True
+                        bln_SenderDayChecked = True
                     End If
                     ' At least one of the three send day check boxes must be ticked.
-                    If bln_ChekFlg = False Then
+                    If bln_SenderDayChecked = False Then
                         Mdl_Msg.NSDMsgBox("期日が指定されていません。", _
                                       System.Windows.Forms.MessageBoxButtons.OK, Nothing, _
                                       System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1, Nothing)
@@ -501,8 +501,8 @@ Partial Public Class SFrm_MessageMain
             ' considered.
             For IntCountT As Integer = 0 To Cls_MainCtrlInfo.Cls_OneTableInfo.Length() - 1
                 If Cls_MainCtrlInfo.Bln_Used(IntCountT) Then
-                    Dim Cls_OneTableInfro As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
-                    With Cls_OneTableInfro
+                    Dim Cls_OneTableInfo As NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntCountT)
+                    With Cls_OneTableInfo
                         For IntCountC As Integer = 0 To .Cls_TextBox.Length() - 1
                             Dim BlnCountCChanged As Boolean = True
                             If Cls_MainCtrlInfo.Cls_LinkItemTextIndexNo(IntCountT) IsNot Nothing Then
@@ -520,8 +520,8 @@ Partial Public Class SFrm_MessageMain
                                 ' ends the function with the value reached so far.
                                 If Cls_AllTextBox.SetInputCheckObject Is Nothing Then
                                     ' 判定データがないときは、入力チェック用データがあるかだけで判定
-                                    If Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text Is Nothing OrElse _
-                                            String.IsNullOrEmpty(Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text) _
+                                    If Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text Is Nothing OrElse _
+                                            String.IsNullOrEmpty(Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text) _
                                             Then
 
                                     Else
@@ -530,7 +530,7 @@ Partial Public Class SFrm_MessageMain
                                     End If
                                 Else
                                     ' 入力チェック用と変更があれば対象とする
-                                    If Cls_AllTextBox.SetInputCheckObject.ToString = Cls_OneTableInfro.Cls_TextBox(IntCountC).SetTextBox.Text Then
+                                    If Cls_AllTextBox.SetInputCheckObject.ToString = Cls_OneTableInfo.Cls_TextBox(IntCountC).SetTextBox.Text Then
                                     Else
                                         Is_WriteOkData = True
                                         Exit For
@@ -784,7 +784,7 @@ Partial Public Class SFrm_MessageMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    ''' <remarks>フォーカスが当たったときにGB_SearchのBorderColor属性を変更してGrounBoxの表示を更新します<br/>
+    ''' <remarks>フォーカスが当たったときにGB_SearchのBorderColor属性を変更してGroupBoxの表示を更新します<br/>
     ''' (この処理をしないとボタンが白に塗りつぶされるため)</remarks>
     Private Sub Btn_SearchData_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_FirstData.GotFocus, Btn_NextData.GotFocus, Btn_BeforeData.GotFocus, Btn_LastData.GotFocus, Btn_HelpList.GotFocus
         Try
