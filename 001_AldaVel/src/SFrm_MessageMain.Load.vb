@@ -372,11 +372,11 @@ Partial Public Class SFrm_MessageMain
                         .TcpClientSendTimeout = .TimeOut
                         .SendStyle = Convert.ToString(0)
                         .SmtpClientAttestationType = Convert.ToString(0)
-                        .SmtpClientSSL = Convert.ToString("False")
-                        .SmtpClientSTARTTLS = Convert.ToString("False")
+                        .SmtpClientSSL = "False"
+                        .SmtpClientSTARTTLS = "False"
                         .TcpClientAttestationType = Convert.ToString(0)
-                        .TcpClientSSL = Convert.ToString("False")
-                        .TcpClientSTARTTLS = Convert.ToString("False")
+                        .TcpClientSSL = "False"
+                        .TcpClientSTARTTLS = "False"
                         .TcpClientReceiveBufferSize = "8192"
                         .TcpClientSendBufferSize = "8192"
                     End With
