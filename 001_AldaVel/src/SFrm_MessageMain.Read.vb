@@ -38,11 +38,8 @@ Partial Public Class SFrm_MessageMain
 
             Dim BlnP_Result As Boolean
             Dim InfInp_SearchKey As NSDDataFile.NSD_SEARCH_DATA_NAME_INFO = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo)
-            Dim InfOut_Data As NSDDataFile.NSD_SEARCH_GET_DATA_RESULT = NSDDataFile.NSD_SEARCH_GET_DATA_RESULT.RESULT_UNKNOWN
 
             Dim IntP_RecodeNo As Long = 0
-            Dim BlnP_SearchKeyListUse As Boolean = False
-            Dim BlnP_DataRidden As Boolean = False
 
             ' When a search key list is loaded, the record comes from the list by position and
             ' IntVal_SearchStyle is ignored. Otherwise the data file is searched with the
@@ -289,9 +286,7 @@ Partial Public Class SFrm_MessageMain
                 Cls_SystemTableWrite.Init_InputInfo(Nothing, -1, -1)
             End If
 
-            Dim CtrlInfo As NSD_PG_CtrlTableInfo = NSD_PG_CtrlTableInfo.Table_Unknown
-            CtrlInfo = NSD_PG_CtrlTableInfo.Table_MessageInfo
-            Call Init_MessageInfoControl(CtrlInfo)
+            Call Init_MessageInfoControl(NSD_PG_CtrlTableInfo.Table_MessageInfo)
 
             Dim IntL_CheckNo As Integer
             ' Scanned from the end, so the highest filled slot becomes the last input box. If
