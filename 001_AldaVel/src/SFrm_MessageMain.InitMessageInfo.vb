@@ -97,8 +97,7 @@ Partial Public Class SFrm_MessageMain
                 If ClsSub_SystemTableWrite.Items(item_row).Int_ControlKind <> NSDSystemTableWrite.NSD_INPUT_CONTROL_KIND.Kind_TextBox Then Continue For
                 Dim IntLowKeyLength As Integer = 0 '0で入力制限無し
                 Dim CST_BaseTextWidth As Integer = 0
-                Dim TSMI_Output As NSDTextBox.NSD_TEXT_INPUT_STYLE = NSDTextBox.NSD_TEXT_INPUT_STYLE.INPUT_NORMAL
-                Dim CTS_MultiLine As Boolean = False
+                Dim CST_MultiLine As Boolean = False
                 Dim InputCustomMsg As Label = Nothing
                 If ClsSub_AddChangeText(item_row) Is Nothing Then ClsSub_AddChangeText(item_row) = New ArrayList
                 ' The table's own item number and the position in Cls_TextBox differ, so the index
@@ -110,8 +109,8 @@ Partial Public Class SFrm_MessageMain
                 ' Every item starts out required. Only the optional and display-only Cases below
                 ' set this to False.
                 CST_MustInput = True
-                Dim AutoSizeSetting As Boolean = False
-                Dim DataKind As Boolean = False
+                Dim BlnMoneyFormat As Boolean = False
+                Dim BlnDispOnly As Boolean = False
                 Select Case item_row
                     ' This item binds no form control but still runs the shared steps below, with
                     ' whatever group and label carried over.
@@ -144,7 +143,7 @@ Partial Public Class SFrm_MessageMain
                             .RunButtonHelpOnOff = False
                             .InputTextChangeWidth = False
                         End With
-                        CTS_MultiLine = True
+                        CST_MultiLine = True
                         Cst_AddLabel = Lbl_Text_Help_Msg
                         Cls_Text_TextBox = ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_DeadlineStyle
@@ -231,19 +230,19 @@ Partial Public Class SFrm_MessageMain
                             .SetLabel = Lbl_Next_SenderYMD
                             .SetEqualValueLabel = Lbl_Next_SenderYMD_Value
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Next_SenderMonth
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                             .SetTextBox = Txt_Next_SenderMonth
                             .InputCustomMsg = "次回送信年月日を表示します。"
                             CST_MustInput = False
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Next_SenderDay
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                             .SetTextBox = Txt_Next_SenderDay
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_SenderAddress
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                             .SetTextBox = Txt_SenderAddress
@@ -257,13 +256,13 @@ Partial Public Class SFrm_MessageMain
                         CST_AddCtrl = Nothing
                         Cst_AddLabel = Nothing
                         CST_AddCtrl = GB_Main
-                        CTS_MultiLine = True
+                        CST_MultiLine = True
                         Cls_Address_TextBox = ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_SenderName
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                             .SetTextBox = Txt_SenderName
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Before_SenderYMD
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                             .SetTextBox = Txt_Before_SenderYMD
@@ -272,7 +271,7 @@ Partial Public Class SFrm_MessageMain
                             .InputCustomMsg = "前回送信済み年月日を表示します。"
                             CST_MustInput = False
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                         Cls_Before_SenderYMD_TextBox = ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_Memo
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
@@ -283,8 +282,8 @@ Partial Public Class SFrm_MessageMain
                             .RunButtonHelpOnOff = False
                             .InputTextChangeWidth = False
                         End With
-                        CTS_MultiLine = True
-                        DataKind = True
+                        CST_MultiLine = True
+                        BlnDispOnly = True
                     Case NSDSystemTableWrite.NSD_MessageInfo_TextIndex.Txt_UseKind
                         'メッセージ使用区分
                         With ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
@@ -306,7 +305,7 @@ Partial Public Class SFrm_MessageMain
                             .InputCustomMsg = "更新日を表示します。"
                             CST_MustInput = False
                         End With
-                        DataKind = True
+                        BlnDispOnly = True
                         Cls_DataInputLastDay_TextBox = ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo)
                     Case Else
                         Exit For
@@ -324,20 +323,20 @@ Partial Public Class SFrm_MessageMain
                     HelpLbl.AutoSizeRefresh()
                     Cls_HelpLabelList.Add(HelpLbl)
                 End If
-                If AutoSizeSetting Then
+                If BlnMoneyFormat Then
                     ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).LostFocusDataChange = True
                     ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).MoneySetKanma = True
                 End If
                 InitControl_TextBox_SetStdInfo(ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo))
                 ' The buffer applies the table definition for the field: whether it is required,
                 ' whether it is multi-line, and its base width.
-                ClsEdit_TextBoxBuffer.InitControl_OneTextBoxItem(IntRecordNo, item_row, CST_MustInput, CTS_MultiLine, CST_BaseTextWidth)
+                ClsEdit_TextBoxBuffer.InitControl_OneTextBoxItem(IntRecordNo, item_row, CST_MustInput, CST_MultiLine, CST_BaseTextWidth)
                 InitControl_Button_SetStdInfo(ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo))
 
                 ' Display-only fields get ReadOnly and a light grey background (241,241,241). RGB
                 ' gives an OLE colour, so FromOle is used to convert it.
-                If DataKind AndAlso ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).SetTextBox IsNot Nothing Then
-                    ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).SetTextBox.ReadOnly = DataKind
+                If BlnDispOnly AndAlso ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).SetTextBox IsNot Nothing Then
+                    ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).SetTextBox.ReadOnly = BlnDispOnly
                     ClsSub_OneTableInfo.Cls_TextBox(IntRecordNo).SetTextBox.BackColor = ColorTranslator.FromOle(RGB(241, 241, 241))
                 End If
 
