@@ -469,8 +469,6 @@ Partial Public Class SFrm_MessageMain
     ''' <remarks></remarks>
     Private Sub Init_DataReadWriteInfo(ByRef ClsRef_DataReadWriteInfo As NSD_PG_DataReadWriteInfo)
         Try
-            '新規作成時カレンダー年度
-            Dim InfOut_CalenNoList As Integer = -1
             Dim CtrlTableInfoList As NSD_PG_CtrlTableInfo = NSD_PG_CtrlTableInfo.Table_MessageInfo
             ' Because the parameter is ByRef, the caller's variable receives this new instance and
             ' any object passed in is dropped.
@@ -478,7 +476,7 @@ Partial Public Class SFrm_MessageMain
             With ClsRef_DataReadWriteInfo
                 CtrlTableInfoList = NSD_PG_CtrlTableInfo.Table_MessageInfo
                 'データ書込必要テーブル領域をクリアする
-                InfOut_CalenNoList = SetNewWriteDataInfo(.Obj_ClsData, .Int_TableFileNoList, CtrlTableInfoList, .Int_CtrlTableInfoList)
+                SetNewWriteDataInfo(.Obj_ClsData, .Int_TableFileNoList, CtrlTableInfoList, .Int_CtrlTableInfoList)
             End With
         Catch ex As Exception
 
@@ -537,7 +535,7 @@ Partial Public Class SFrm_MessageMain
     ''' <param name="ObjRef_Object">設定するオブジェクート関数</param>
     ''' <param name="ObjRef_Ctrl">設定されるオブジェクート関数</param>
     ''' <remarks></remarks>
-    Private Sub SetObjCtrol(ByRef ObjRef_Object As Object, ByRef ObjRef_Ctrl As Object)
+    Private Sub SetObjCtrl(ByRef ObjRef_Object As Object, ByRef ObjRef_Ctrl As Object)
         Try
             ' The caller's variable ends up holding the same reference as ObjRef_Ctrl, because the
             ' parameter is ByRef.
@@ -608,12 +606,12 @@ Partial Public Class SFrm_MessageMain
     ''' </summary>
     ''' <param name="ClsRef_LinkInfo"></param>
     ''' <param name="IntVal_LinkTableNo"></param>
-    ''' <param name="StrVal_LinkFiledName"></param>
+    ''' <param name="StrVal_LinkFieldName"></param>
     ''' <param name="ClsVal_Label"></param>
     ''' <remarks></remarks>
     Private Sub Add_HelpList_LinkLabelInfo(ByRef ClsRef_LinkInfo As NSD_PG_Text_LinkInfo, _
                                            ByVal IntVal_LinkTableNo As TableNo, _
-                                           ByVal StrVal_LinkFiledName As String, _
+                                           ByVal StrVal_LinkFieldName As String, _
                                            ByVal ClsVal_Label As Label)
         Try
             With ClsRef_LinkInfo
@@ -625,7 +623,7 @@ Partial Public Class SFrm_MessageMain
                 Dim InfVal_LinkLabelInfo As New NSD_PG_LINK_LABEL_INFO()
                 With InfVal_LinkLabelInfo
                     .LinkTableNo = IntVal_LinkTableNo
-                    .LinkFieldName = StrVal_LinkFiledName
+                    .LinkFieldName = StrVal_LinkFieldName
                     .Label = ClsVal_Label
                 End With
                 .Cls_LinkLabelList.Add(InfVal_LinkLabelInfo)
@@ -648,8 +646,8 @@ Partial Public Class SFrm_MessageMain
             ' This call does nothing until the main control info has been set.
             If (Cls_MainCtrlInfo Is Nothing = True) Then Exit Sub ' データバッファー未設定の場合抜ける
             ' Using disposes the converter after each transfer.
-            Using ClsCal_CtrlToBuffer As New NSD_ControlToBuffer_Info()
-                With ClsCal_CtrlToBuffer
+            Using ClsLoc_CtrlToBuffer As New NSD_ControlToBuffer_Info()
+                With ClsLoc_CtrlToBuffer
                     .SetTableNo = Cls_MainCtrlInfo.Int_TableNo(IntVal_TableInfo)
                     .DataStyleNo = IntCls_DataStyleNo
                     .CtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntVal_TableInfo)
