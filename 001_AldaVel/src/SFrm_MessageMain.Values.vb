@@ -719,7 +719,7 @@ Partial Public Class SFrm_MessageMain
     End Sub
 
     '''=========================================================================
-    ''' <summary>テキストボックスにフォーカスが自生した時の処理</summary>
+    ''' <summary>テキストボックスにフォーカスが発生した時の処理</summary>
     ''' <param name="sender">呼び出し元のオブジェクト情報</param>
     ''' <param name="e">フォーカス発生イベント情報</param>
     '''=========================================================================
@@ -737,7 +737,7 @@ Partial Public Class SFrm_MessageMain
                 StrCls_NoInputTextBoxGotFocusText = Cls_MainCtrlInfo.Cls_OneTableInfo(0).Cls_TextBox(Cls_SpeciallyIndexInfo.IntCls_TextIndex_NoInput).SetTextBox.Text
             End If
 
-            ' In the address and title boxes, the HELP key is enabled in addition to the keys set
+            ' In the address and body boxes, the HELP key is enabled in addition to the keys set
             ' above.
             If sender Is Cls_Address_TextBox Then
                 'HELPのみファンクションキー対象とする
