@@ -442,7 +442,6 @@ Partial Public Class SFrm_MessageMain
 
                     Dim strAdd As String = Txt_SenderAddress.Text
                     If Not NSDIsNullOrEmpty(strAdd) Then strAdd = strAdd.Trim
-                    If Not NSDIsNullOrEmpty(strAdd) Then strAdd = strAdd.Trim
 
                     Dim strDiv As String = Nothing
                     CheckAndCutLastString(strAdd, ";", strDiv)
@@ -452,14 +451,14 @@ Partial Public Class SFrm_MessageMain
 
                     If NSDIsNullOrEmpty(strDiv) = False Then
                         Using cls_Smtp As New NSDSmtp
-                            cls_Smtp.GetDivisionAddress(strDiv, strNameArr, strAddArr)
+                            cls_Smtp.GetDivisionAddress(strDiv, strAddArr, strNameArr)
                         End Using
-                        If strNameArr IsNot Nothing Then
+                        If strAddArr IsNot Nothing Then
                             Dim int As Integer
-                            For int = 0 To strNameArr.Length - 1
-                                If String.IsNullOrEmpty(strNameArr(int)) Then
+                            For int = 0 To strAddArr.Length - 1
+                                If String.IsNullOrEmpty(strAddArr(int)) Then
                                 Else
-                                    strNameArr(int) = strNameArr(int).ToUpper
+                                    strAddArr(int) = strAddArr(int).ToUpper
                                 End If
                             Next
                         End If
@@ -481,12 +480,12 @@ Partial Public Class SFrm_MessageMain
                         AddStr = AddStr.ToUpper
                         Dim bln_Disp As Boolean = True
                         ' A selection is left out when its upper-cased address equals an
-                        ' upper-cased entry of strNameArr.
-                        If strNameArr IsNot Nothing Then
+                        ' upper-cased entry of strAddArr.
+                        If strAddArr IsNot Nothing Then
                             Dim int_Get As Integer
-                            For int_Get = 0 To strNameArr.Length - 1
-                                If String.IsNullOrEmpty(strNameArr(int_Get)) Then
-                                ElseIf strNameArr(int_Get) = AddStr Then
+                            For int_Get = 0 To strAddArr.Length - 1
+                                If String.IsNullOrEmpty(strAddArr(int_Get)) Then
+                                ElseIf strAddArr(int_Get) = AddStr Then
                                     bln_Disp = False
                                     Exit For
                                 End If
