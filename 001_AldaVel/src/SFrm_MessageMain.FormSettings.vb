@@ -61,7 +61,7 @@ Partial Public Class SFrm_MessageMain
                 ' Four slots, indices 0 to 3.
                 ReDim Cls_OtherForm(3)
                 Dim tblNo As NSDSystemTable.TableNo
-                For tblNo = NSDSystemTable.TableNo.Tbl_ServerKanri To CType(3, NSDSystemTable.TableNo)
+                For tblNo = NSDSystemTable.TableNo.Tbl_ServerKanri To NSDSystemTable.TableNo.MaxIndex
                     Select Case tblNo
                         Case NSDSystemTable.TableNo.Tbl_ServerKanri
                             Continue For
