@@ -196,7 +196,7 @@ Partial Public Class SFrm_MessageMain
 							blnVal_NextSenderDaySet = True
 						End If
 
-						' Only the deadline boxes (day count, month, day) recompute the next send
+						' Only the deadline boxes (date, month, day) recompute the next send
 						' day; any other changed box just enables saving.
 						If blnVal_NextSenderDaySet = True Then
 							SetNextSenderDay()
@@ -535,14 +535,14 @@ Partial Public Class SFrm_MessageMain
 			Try
 				Dim ClsRef_Cmb As ComboBox = DirectCast(sender, ComboBox)
 
-				' 0 shows the day count panel; 1 shows month and day; 2 shows day only, with the
+				' 0 shows the date panel; 1 shows month and day; 2 shows day only, with the
 				' day box moved to where the month box sits. Both panels share the position
 				' 117,45, and only one is visible at a time.
 				Select Case ClsRef_Cmb.SelectedIndex
 					Case 0
 						With P_Day01
-							.Left = 117
-							.Top = 45
+							.Left = NSD_Deadline_XY.X
+							.Top = NSD_Deadline_XY.Y
 
 							.Enabled = True
 							.Visible = True
@@ -560,32 +560,32 @@ Partial Public Class SFrm_MessageMain
 						Select Case ClsRef_Cmb.SelectedIndex
 							Case 1
 								With Lbl_Day02_Month
-									.Left = 32
-									.Top = 5
+									.Left = NSD_Deadline_XY.Month_Lbl_X
+									.Top = NSD_Deadline_XY.Month_Lbl_Y
 
 									.Enabled = True
 									.Visible = True
 								End With
 
 								With Txt_Day02_Month
-									.Left = 3
-									.Top = 1
+									.Left = NSD_Deadline_XY.Month_Txt_X
+									.Top = NSD_Deadline_XY.Month_Txt_Y
 
 									.Enabled = True
 									.Visible = True
 								End With
 
 								With Lbl_Day02_Day
-									.Left = 84
-									.Top = 5
+									.Left = NSD_Deadline_XY.Day1_Lbl_X
+									.Top = NSD_Deadline_XY.Day1_Lbl_Y
 
 									.Enabled = True
 									.Visible = True
 								End With
 
 								With Txt_Day02_Day
-									.Left = 59
-									.Top = 1
+									.Left = NSD_Deadline_XY.Day1_Txt_X
+									.Top = NSD_Deadline_XY.Day1_Txt_Y
 
 									.Enabled = True
 									.Visible = True
@@ -603,16 +603,16 @@ Partial Public Class SFrm_MessageMain
 								End With
 
 								With Lbl_Day02_Day
-									.Left = 32
-									.Top = 5
+									.Left = NSD_Deadline_XY.Day2_Lbl_X
+									.Top = NSD_Deadline_XY.Day2_Lbl_Y
 
 									.Enabled = True
 									.Visible = True
 								End With
 
 								With Txt_Day02_Day
-									.Left = 3
-									.Top = 1
+									.Left = NSD_Deadline_XY.Day2_Txt_X
+									.Top = NSD_Deadline_XY.Day2_Txt_Y
 
 									.Enabled = True
 									.Visible = True
@@ -620,8 +620,8 @@ Partial Public Class SFrm_MessageMain
 						End Select
 
 						With P_Day02
-							.Left = 117
-							.Top = 45
+							.Left = NSD_Deadline_XY.X
+							.Top = NSD_Deadline_XY.Y
 
 							.Enabled = True
 							.Visible = True
@@ -632,7 +632,7 @@ Partial Public Class SFrm_MessageMain
 							.Visible = False
 						End With
 
-						' Focus is not moved while data is being cleared or read; the day count
+						' Focus is not moved while data is being cleared or read; the date
 						' case always takes focus.
 						If BlnCls_ClearOrReadData = False Then
 							Select Case ClsRef_Cmb.SelectedIndex
