@@ -170,13 +170,13 @@ Partial Public Class SFrm_MessageMain
 					'何もエラー番号がセットされていない時だけ
 					ClsRef_NsdTextBox.SetCheckObject = CstIntCls_ConditionsCheck
 
-					Dim ClsRef_Txt As TextBox = CType(sender, NSDCtrl.NSDTextBox).SetTextBox
+					Dim ClsRef_Txt As TextBox = ClsRef_NsdTextBox.SetTextBox
 
 
 					Dim strInputCheckText As String = Nothing
 
-					If CType(sender, NSDCtrl.NSDTextBox).SetInputCheckObject IsNot Nothing Then
-						strInputCheckText = CType(sender, NSDCtrl.NSDTextBox).SetInputCheckObject.ToString
+					If ClsRef_NsdTextBox.SetInputCheckObject IsNot Nothing Then
+						strInputCheckText = ClsRef_NsdTextBox.SetInputCheckObject.ToString
 
 					End If
 
@@ -208,16 +208,16 @@ Partial Public Class SFrm_MessageMain
 
 					End If
 
-					TextBox_BorderColor(CType(sender, NSDCtrl.NSDTextBox), False)
+					TextBox_BorderColor(ClsRef_NsdTextBox, False)
 
 					' The linked lookup runs only when the text changed between focus and leave
 					' and the box is tied to a table; that table becomes the main table for the
 					' search.
 					If ClsRef_NsdTextBox.GotLostTextChange = True _
-					AndAlso CType(sender, NSDCtrl.NSDTextBox).TableInfo IsNot Nothing Then
+					AndAlso ClsRef_NsdTextBox.TableInfo IsNot Nothing Then
 						'該当テーブルのデータが入力された時
-						Cls_InpuCommon.MainTableNo = DirectCast(CType(sender, NSDCtrl.NSDTextBox).TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
-						Cls_InpuCommon.SearchLinkData(CType(sender, NSDCtrl.NSDTextBox), -1)
+						Cls_InpuCommon.MainTableNo = DirectCast(ClsRef_NsdTextBox.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
+						Cls_InpuCommon.SearchLinkData(ClsRef_NsdTextBox, -1)
 					End If
 
 					' Leaving the record number box normalises the number and may load an existing
