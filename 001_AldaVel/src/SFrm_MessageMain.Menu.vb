@@ -84,7 +84,7 @@ Partial Public Class SFrm_MessageMain
                         Case 4
                             Obj_DispGrp_InfoX(IntCnt) = P_Day02
                     End Select
-                    ' Only a CYRIBEXGroupBox has its GBBackColor and BackColor saved and set to
+                    ' Only an NSDGroupBox has its GBBackColor and BackColor saved and set to
                     ' red. The restore loop in Finally uses the same type test, so it never writes
                     ' back a colour that was not saved. The elements are typed Object, so these
                     ' members are bound at run time.
@@ -348,7 +348,7 @@ Partial Public Class SFrm_MessageMain
     ''' <remarks></remarks>
     Private Sub TSMI_InputTxtSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSMI_InputTxtSize_01.Click, TSMI_InputTxtSize_02.Click, TSMI_InputTxtSize_03.Click, TSMI_InputTxtSize_04.Click, TSMI_InputTxtSize_05.Click, TSMI_InputTxtSize_06.Click
         ' All six size items share this handler. Each item's Tag must convert to
-        ' CYRIBEX_TEXT_INPUT_TEXT_SIZE. Otherwise the cast throws, nothing is written and the
+        ' NSD_TEXT_INPUT_TEXT_SIZE. Otherwise the cast throws, nothing is written and the
         ' fonts stay as they were.
         Try
             'プログラム・システム設定を取得する
@@ -736,7 +736,7 @@ Partial Public Class SFrm_MessageMain
             'メモダイアログを開く
             Using FrmMemo As New Dialog_Memo
                 With FrmMemo
-                    ' The memo control is found by its special index and cast to CYRIBEXTextBox.
+                    ' The memo control is found by its special index and cast to NSDTextBox.
                     ' If the cast fails, the dialog never opens and no message is shown.
                     Dim NSDTBX As NSDTextBox = CType(Me.Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo).Cls_CtrlList(Cls_SpeciallyIndexInfo.IntCls_TextIndex_Memo), NSDTextBox)
                     .MemoText = NSDTBX.SetTextBox.Text
