@@ -372,7 +372,7 @@ Partial Public Class SFrm_MessageMain
     Private Sub ChangeDispFontSize()
         Try
             ' One size is computed once and applied to every text box below.
-            Dim SngFontSize As Single = GetTextFontSize(CType(-1, NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE), CType(-1, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))
+            Dim SngFontSize As Single = GetTextFontSize(NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.CONTROL_STATE_STYLE_NONE, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.TEXT_INPUT_TEXT_SIZE_NONE)
             ' The table entry, each text box entry and its SetTextBox may each be Nothing.
             ' InputTextSize is still set when only SetTextBox is missing.
             If (Not (Me.Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo) Is Nothing)) Then
