@@ -650,9 +650,9 @@ Partial Public Class SFrm_MessageMain
                     .RecodeNoS = Me.Int64Cls_ReadDataID
                     .RecodeNo = Me.Int64Cls_ReadDataID(0)
                     .TableNo = Me.IntCls_MainTableNo
-                    Dim ClsPub_InputCtrlInfo_XX As New NSD_PG_DataReadWriteInfo
-                    Call Me.Init_DataReadWriteInfo(ClsPub_InputCtrlInfo_XX)
-                    .FileNoS = ClsPub_InputCtrlInfo_XX.Int_TableFileNoList
+                    Dim ClsDataReadWriteInfo As New NSD_PG_DataReadWriteInfo
+                    Call Me.Init_DataReadWriteInfo(ClsDataReadWriteInfo)
+                    .FileNoS = ClsDataReadWriteInfo.Int_TableFileNoList
                     .FileInfo = Me.Cls_FileInfo
                     .ChangeDataStyle = Dialog_ChangeNo.NSD_ChangeDataStyle.Style_OneTableData
                     If (.ShowDialog() = Windows.Forms.DialogResult.OK) Then
