@@ -97,11 +97,11 @@ Partial Public Class SFrm_MessageMain
                     Call TextBox_LostFocus_Sub(CType(ClsRef_DInfo.Cls_CtrlList(IntVal_ChangeNo), NSDTextBox))
                 End With
             ElseIf TypeOf ObjCtrl Is NSDCheckBox Then
-                Dim UOBln As New NSDClass.NSD_CalcInfo
+                Dim ClsCalc As New NSDClass.NSD_CalcInfo
                 With CType(ClsRef_DInfo.Cls_CtrlList(IntVal_ChangeNo), NSDCheckBox)
                     ' The string is converted to a Boolean for check boxes. Control types other
                     ' than text box and check box are left untouched.
-                    .SetCheckBox.Checked = UOBln.CBoolean(StrVal_ChangeValue)
+                    .SetCheckBox.Checked = ClsCalc.CBoolean(StrVal_ChangeValue)
                 End With
             End If
         Catch ex As Exception
