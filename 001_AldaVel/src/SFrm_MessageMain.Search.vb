@@ -245,8 +245,8 @@ Partial Public Class SFrm_MessageMain
                     ' The start key for every field is "10" followed by the typed text, and the
                     ' end key is "11" alone. Together they keep the search inside keys that carry
                     ' the "10" prefix.
-                    StrUse(0) = Convert.ToString(10).PadLeft(2, "0"c)
-                    StrUse(1) = Convert.ToString(11).PadLeft(2, "0"c)
+                    StrUse(0) = Convert.ToString(CInt(NSDDataFile.NSD_DATA_USE_KIND.USE_OK)).PadLeft(2, "0"c)
+                    StrUse(1) = Convert.ToString(CInt(NSDDataFile.NSD_DATA_USE_KIND.USE_OK) + 1).PadLeft(2, "0"c)
 
                     'データクラスの設定
                     ReDim Cls_InputData(1)
