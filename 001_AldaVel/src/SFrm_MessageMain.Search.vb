@@ -371,7 +371,7 @@ Partial Public Class SFrm_MessageMain
                         Use_Kind = NSDDataFile.NSD_DATA_USE_KIND.USE_DELETE
                 End Select
                 ' The key is the use kind's integer padded to two digits, followed by the value. A
-                ' kind value of 3 with the value "15" gives "0315", and every key field receives
+                ' kind value of 30 with the value "15" gives "3015", and every key field receives
                 ' the same string.
                 Str_Data = Convert.ToString(CInt(Use_Kind)).PadLeft(2, "0"c)
                 Cls_InputData = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
@@ -467,10 +467,10 @@ Partial Public Class SFrm_MessageMain
                     End Select
 
                     ReDim Str_Data(1)
-                    ' The start key is the next use kind's two-digit prefix and the end key is
-                    ' this kind's own prefix, with less-than style on every field, so the search
-                    ' begins just below the next kind's range. For a kind value of 2 the keys are
-                    ' "03" and "02".
+                    ' The start key is this kind's two-digit prefix plus one and the end key is this
+                    ' kind's own prefix, with less-than style on every field, so the search begins
+                    ' at the top of this kind's range. For USE_DELETE (90) the keys are "91" and
+                    ' "90".
                     Str_Data(0) = Convert.ToString(CInt(IntUseKind) + 1).PadLeft(2, "0"c)
                     Str_Data(1) = Convert.ToString(CInt(IntUseKind)).PadLeft(2, "0"c)
 
