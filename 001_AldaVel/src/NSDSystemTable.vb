@@ -1286,7 +1286,7 @@ Public Class NSDSystemTable
                 ' Entries shorter than seven items never set SearchKeyDataStyle, so it becomes
                 ' the text "0".
                 If Me.SearchKeyDataStyle Is Nothing Then
-                    Me.SearchKeyDataStyle = Convert.ToInt32(0).ToString
+                    Me.SearchKeyDataStyle = "0"
                 End If
             Catch ex As Exception
             End Try
@@ -1516,7 +1516,7 @@ Public Class NSDSystemTable
                                 Me.ExcelFormat = "@"
                             End If
                         Case 9
-                            Me.DefaultOnOff = IsBool(IsBool(Obj_Data(IntCount)))
+                            Me.DefaultOnOff = IsBool(Obj_Data(IntCount))
                         Case 10
                             If IsNumeric(Obj_Data(IntCount)) = True Then
                                 Me.ConnectedTableNo = CType(CInt(Obj_Data(IntCount)), NSDSystemTable.TableNo)
@@ -1535,7 +1535,7 @@ Public Class NSDSystemTable
                         Case 12
                             If IsNumeric(Obj_Data(IntCount)) = True Then
                                 Try
-                                    Me.StyleNo = CType(CInt(Obj_Data(IntCount)), Integer)
+                                    Me.StyleNo = CInt(Obj_Data(IntCount))
                                 Catch ex As Exception
                                 End Try
                             End If

@@ -481,7 +481,7 @@ Public Class NSDSystemTableWrite
                         'システムデータの入力用フィールド定義ファイル名
                         For CntDataStyle As Integer = StyleStartIndex To StyleMaxIndex
                             Dim StrSysDataInputInfoFileName As String = _
-                               StrWork_Folder.Clone & Mdl_FileFolder.GetFileNameOnly(ClsWork_NSD_DataFileInfo.FileName) & "_InputInfo_" & CntDataStyle.ToString & StrExtension & StrExtension2
+                               StrWork_Folder & Mdl_FileFolder.GetFileNameOnly(ClsWork_NSD_DataFileInfo.FileName) & "_InputInfo_" & CntDataStyle.ToString & StrExtension & StrExtension2
                             If IntVal_InitTableNo = -1 Then
                                 If Cls_TableInputInfo(CntTable) Is Nothing Then
                                     Cls_TableInputInfo(CntTable) = New NSDTableItemListInputInfoList
@@ -534,7 +534,7 @@ Public Class NSDSystemTableWrite
                                 ' count, so the array holds one entry per field. For example,
                                 ' the message table's MaxIndex of 27 gives 28 entries,
                                 ' Txt_MessageKind through Txt_DataInputLastDay.
-                                ReDim Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All) - 0)
+                                ReDim Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All))
                                 For CntField As Integer = 0 To Cls_TableInputInfo(CntTable).List(CntDataStyle).Items.Length - 1
                                     '初期化
                                     Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(CntField) = New NSDTableItemInputInfo_Entry
@@ -549,7 +549,7 @@ Public Class NSDSystemTableWrite
                                     With Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(CntField)
                                         ' An empty default name leaves Str_Name as Nothing.
                                         If String.IsNullOrEmpty(ClsWork_NSD_PG_TableFieldInfo.Str_Name) = False Then
-                                            .Str_Name = ClsWork_NSD_PG_TableFieldInfo.Str_Name.Clone
+                                            .Str_Name = ClsWork_NSD_PG_TableFieldInfo.Str_Name
                                         End If
                                         .Str_InsideName = ClsWork_NSD_PG_TableFieldInfo.Str_InsideName
                                         .Txt_IMEMode = ClsWork_NSD_PG_TableFieldInfo.Txt_IMEMode
@@ -618,7 +618,7 @@ Public Class NSDSystemTableWrite
                             ' Txt_SenderDay01 (field 10) gets text index 9. This ends at 24
                             ' text and 4 check indexes, which matches TextBoxCount and
                             ' CheckBoxCount.
-                            ReDim Cls_TableInputInfo(CntTable).CtrlIndexNo(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All) - 0)
+                            ReDim Cls_TableInputInfo(CntTable).CtrlIndexNo(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All))
                             For CntField As Integer = 0 To Cls_TableInputInfo(CntTable).List(CntDataStyle).Items.Length - 1
                                 ' The index follows the control kind stored in the list, which
                                 ' may come from a saved file. Kind_NumericUpDown entries get
@@ -641,7 +641,7 @@ Public Class NSDSystemTableWrite
                         'システムデータの入力用フィールド定義ファイル名
                         For CntDataStyle As Integer = StyleStartIndex To StyleMaxIndex
                             Dim StrSysDataInputInfoFileName As String = _
-                               StrWork_Folder.Clone & Mdl_FileFolder.GetFileNameOnly(ClsWork_NSD_DataFileInfo.FileName) & "_InputInfo_" & CntDataStyle.ToString & StrExtension & StrExtension2
+                               StrWork_Folder & Mdl_FileFolder.GetFileNameOnly(ClsWork_NSD_DataFileInfo.FileName) & "_InputInfo_" & CntDataStyle.ToString & StrExtension & StrExtension2
                             If IntVal_InitTableNo = -1 Then
                                 If Cls_TableInputInfo(CntTable) Is Nothing Then
                                     Cls_TableInputInfo(CntTable) = New NSDTableItemListInputInfoList
@@ -683,7 +683,7 @@ Public Class NSDSystemTableWrite
                             If FgFind = False Then
                                 '無ければ初期設定の内容で生成する
                                 Cls_TableInputInfo(CntTable).List(CntDataStyle) = New NSDTableItemInputInfo
-                                ReDim Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All) - 0)
+                                ReDim Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All))
                                 For CntField As Integer = 0 To Cls_TableInputInfo(CntTable).List(CntDataStyle).Items.Length - 1
                                     '初期化
                                     Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(CntField) = New NSDTableItemInputInfo_Entry
@@ -693,7 +693,7 @@ Public Class NSDSystemTableWrite
                                     GetTableFieldName(CntTable, CntField, ClsWork_NSD_PG_TableFieldInfo, CntDataStyle)
                                     With Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(CntField)
                                         If String.IsNullOrEmpty(ClsWork_NSD_PG_TableFieldInfo.Str_Name) = False Then
-                                            .Str_Name = ClsWork_NSD_PG_TableFieldInfo.Str_Name.Clone
+                                            .Str_Name = ClsWork_NSD_PG_TableFieldInfo.Str_Name
                                         End If
                                         .Str_InsideName = ClsWork_NSD_PG_TableFieldInfo.Str_InsideName
                                         .Txt_IMEMode = ClsWork_NSD_PG_TableFieldInfo.Txt_IMEMode
@@ -745,7 +745,7 @@ Public Class NSDSystemTableWrite
                             Cls_TableInputInfo(CntTable).CtrlIndexNo(CntDataStyle) = New NSDTableItemIndexInfo
                             Dim tbIndex As Integer = 0
                             Dim cbxIndex As Integer = 0
-                            ReDim Cls_TableInputInfo(CntTable).CtrlIndexNo(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All) - 0)
+                            ReDim Cls_TableInputInfo(CntTable).CtrlIndexNo(CntDataStyle).Items(GetTableFieldMaxCount(CntTable, CntDataStyle, NSD_MAX_INDEX_STYLE.Style_All))
                             For CntField As Integer = 0 To Cls_TableInputInfo(CntTable).List(CntDataStyle).Items.Length - 1
                                 Select Case Cls_TableInputInfo(CntTable).List(CntDataStyle).Items(CntField).Int_ControlKind
                                     Case NSD_INPUT_CONTROL_KIND.Kind_TextBox
