@@ -179,7 +179,6 @@ Public Class NSDSystemTable
             Try
                 Dim IntCount As Integer = 0
                 Dim ListStyle As NSDSearch_ItemName.NSDDispListStyle = NSDSearch_ItemName.NSDDispListStyle.Style_All
-                Dim NonListStyle As NSDSearch_ItemName.NSDDispListStyle = NSDSearch_ItemName.NSDDispListStyle.Style_Unknown
                 ' The loop runs until IntCount reaches a number no case handles, so case
                 ' numbers must run without gaps. A gap ends the list early, and entries after
                 ' it are never built.
@@ -420,9 +419,7 @@ Public Class NSDSystemTable
         Public Sub New()
             Try
                 Dim IntCount As Integer = 0
-                Dim ColNo As Integer = 0
 
-                Dim InfoItemInfo As New NSDOut_ItemNameInfo
                 While True
                     Dim Arr_Obj As Object() = Nothing
 
@@ -500,8 +497,6 @@ Public Class NSDSystemTable
 
                     IntCount += 1
                 End While
-
-                InfoItemInfo = Nothing
 
             Catch ex As Exception
             End Try
@@ -707,9 +702,7 @@ Public Class NSDSystemTable
         Public Sub New()
             Try
                 Dim IntCount As Integer = 0
-                Dim ColNo As Integer = 0
 
-                Dim InfoItemInfo As New NSDOut_ItemNameInfo
                 While True
                     Dim Arr_Obj As Object() = Nothing
 
@@ -749,7 +742,6 @@ Public Class NSDSystemTable
                     Me.Items(IntCount) = New NSDWrite_ItemName(Arr_Obj)
                     IntCount += 1
                 End While
-                InfoItemInfo = Nothing
             Catch ex As Exception
             End Try
         End Sub
