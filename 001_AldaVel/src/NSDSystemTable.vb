@@ -904,7 +904,7 @@ Public Class NSDSystemTable
                                       ByVal IntVal_DataStyleNo As Integer, _
                             Optional StrVal_FileName As String = Nothing, _
                             Optional ByVal BlnVal_GetFileNameOrFolderName As Boolean = True) As String
-        Dim StrPattenLibraryPath As String = Nothing
+        Dim StrPatternPath As String = Nothing
         Try
             ' A separator is appended only when missing, so "Data" and "Data\" both lead to
             ' "Data\OutInfo".
@@ -947,12 +947,12 @@ Public Class NSDSystemTable
                 End If
             End If
 
-            StrPattenLibraryPath = StrStylePath
+            StrPatternPath = StrStylePath
         Catch ex As Exception
         End Try
-        ' StrPattenLibraryPath is assigned only after the whole path is built, so any
+        ' StrPatternPath is assigned only after the whole path is built, so any
         ' exception returns Nothing rather than a partial path.
-        Return StrPattenLibraryPath
+        Return StrPatternPath
     End Function
 
     ''' <summary>
@@ -1788,7 +1788,7 @@ Public Class NSDSystemTable
         ''' 0:指定なし 1:-あり　2:-なし　対応情報
         ''' </summary>
         ''' <remarks></remarks>
-        Public Function GetItemNameValueInfo_NotingOnOffInfo(ByVal StrVal_FirstString As String) As NSDOut_ItemName_ValueInfo
+        Public Function GetItemNameValueInfo_NothingOnOffInfo(ByVal StrVal_FirstString As String) As NSDOut_ItemName_ValueInfo
             Dim InfoValueInfo As New NSDOut_ItemName_ValueInfo
             Try
                 With InfoValueInfo
@@ -1810,10 +1810,10 @@ Public Class NSDSystemTable
         ''' リンク先のデータを取得してくる 関連付いているテーブル情報を取得
         ''' </summary>
         ''' <param name="IntVal_TableNo"></param>
-        ''' <param name="StrVal_FiledName"></param>
+        ''' <param name="StrVal_FieldName"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetItemNameValueInfo_LinkData(ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal StrVal_FiledName As String) As NSDOut_ItemName_ValueInfo
+        Public Function GetItemNameValueInfo_LinkData(ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal StrVal_FieldName As String) As NSDOut_ItemName_ValueInfo
             Dim InfoValueInfo As New NSDOut_ItemName_ValueInfo
             Try
                 With InfoValueInfo
@@ -1826,7 +1826,7 @@ Public Class NSDSystemTable
                     ' Assigned directly, so the table number keeps its sign, unlike numbers
                     ' passed through the ValueEntry array constructor, which negates them.
                     .ValueEntry(0).LinkTableNo = CInt(IntVal_TableNo)
-                    .ValueEntry(0).LinkFieldName = StrVal_FiledName
+                    .ValueEntry(0).LinkFieldName = StrVal_FieldName
                 End With
             Catch ex As Exception
             End Try
