@@ -963,7 +963,7 @@ Public Class NSDSystemTable
         Const BlnError As Boolean = False
         Try
             '配列の初期化
-            ReDim ClsPub_WriteTableItemListInfo(3)
+            ReDim ClsPub_WriteTableItemListInfo(TableNo.MaxIndex)
 
             ' ClsPub_WriteTableItemListInfo is sized to four slots, 0 to 3, so the slot index
             ' equals the TableNo value up to MaxIndex. Slots 0 and 1 stay Nothing because no

@@ -397,7 +397,7 @@ Public Class NSDSystemTableWrite
             If IntVal_InitTableNo = -1 Then
                 ' The table array is created only on a full build, with slots 0 to 3. A call
                 ' with a table number relies on an earlier full build having created it.
-                ReDim Cls_TableInputInfo(3)
+                ReDim Cls_TableInputInfo(NSDSystemTable.TableNo.MaxIndex)
             End If
 
             '保存先指定
