@@ -2030,7 +2030,7 @@ Public Class NSDSystemTable
         ''' <summary>
         ''' These values, 0 to 2, are what Int_DeadlineStyle holds and what the deadline-style
         ''' search column compares against by index, so reordering the members changes the
-        ''' meaning of stored records. In this record, only Str_ListColor is written to XML.
+        ''' meaning of stored records. Of the two list colours, only Str_ListColor is written to XML.
         ''' Color_ListColor is XmlIgnore and starts as White after a read, whatever the string
         ''' says. Order values jump to 900, 901 and 1001, leaving room for new fields before the
         ''' memo.
