@@ -179,7 +179,6 @@ Public Class NSDSystemTable
             Try
                 Dim IntCount As Integer = 0
                 Dim ListStyle As NSDSearch_ItemName.NSDDispListStyle = NSDSearch_ItemName.NSDDispListStyle.Style_All
-                Dim NonListStyle As NSDSearch_ItemName.NSDDispListStyle = NSDSearch_ItemName.NSDDispListStyle.Style_Unknown
                 ' The loop runs until IntCount reaches a number no case handles, so case
                 ' numbers must run without gaps. A gap ends the list early, and entries after
                 ' it are never built.
@@ -420,9 +419,7 @@ Public Class NSDSystemTable
         Public Sub New()
             Try
                 Dim IntCount As Integer = 0
-                Dim ColNo As Integer = 0
 
-                Dim InfoItemInfo As New NSDOut_ItemNameInfo
                 While True
                     Dim Arr_Obj As Object() = Nothing
 
@@ -500,8 +497,6 @@ Public Class NSDSystemTable
 
                     IntCount += 1
                 End While
-
-                InfoItemInfo = Nothing
 
             Catch ex As Exception
             End Try
@@ -707,9 +702,7 @@ Public Class NSDSystemTable
         Public Sub New()
             Try
                 Dim IntCount As Integer = 0
-                Dim ColNo As Integer = 0
 
-                Dim InfoItemInfo As New NSDOut_ItemNameInfo
                 While True
                     Dim Arr_Obj As Object() = Nothing
 
@@ -749,7 +742,6 @@ Public Class NSDSystemTable
                     Me.Items(IntCount) = New NSDWrite_ItemName(Arr_Obj)
                     IntCount += 1
                 End While
-                InfoItemInfo = Nothing
             Catch ex As Exception
             End Try
         End Sub
@@ -912,7 +904,7 @@ Public Class NSDSystemTable
                                       ByVal IntVal_DataStyleNo As Integer, _
                             Optional StrVal_FileName As String = Nothing, _
                             Optional ByVal BlnVal_GetFileNameOrFolderName As Boolean = True) As String
-        Dim StrPattenLibraryPath As String = Nothing
+        Dim StrPatternPath As String = Nothing
         Try
             ' A separator is appended only when missing, so "Data" and "Data\" both lead to
             ' "Data\OutInfo".
@@ -955,12 +947,12 @@ Public Class NSDSystemTable
                 End If
             End If
 
-            StrPattenLibraryPath = StrStylePath
+            StrPatternPath = StrStylePath
         Catch ex As Exception
         End Try
-        ' StrPattenLibraryPath is assigned only after the whole path is built, so any
+        ' StrPatternPath is assigned only after the whole path is built, so any
         ' exception returns Nothing rather than a partial path.
-        Return StrPattenLibraryPath
+        Return StrPatternPath
     End Function
 
     ''' <summary>
@@ -971,7 +963,7 @@ Public Class NSDSystemTable
         Const BlnError As Boolean = False
         Try
             '配列の初期化
-            ReDim ClsPub_WriteTableItemListInfo(3)
+            ReDim ClsPub_WriteTableItemListInfo(TableNo.MaxIndex)
 
             ' ClsPub_WriteTableItemListInfo is sized to four slots, 0 to 3, so the slot index
             ' equals the TableNo value up to MaxIndex. Slots 0 and 1 stay Nothing because no
@@ -1286,7 +1278,7 @@ Public Class NSDSystemTable
                 ' Entries shorter than seven items never set SearchKeyDataStyle, so it becomes
                 ' the text "0".
                 If Me.SearchKeyDataStyle Is Nothing Then
-                    Me.SearchKeyDataStyle = Convert.ToInt32(0).ToString
+                    Me.SearchKeyDataStyle = "0"
                 End If
             Catch ex As Exception
             End Try
@@ -1516,7 +1508,7 @@ Public Class NSDSystemTable
                                 Me.ExcelFormat = "@"
                             End If
                         Case 9
-                            Me.DefaultOnOff = IsBool(IsBool(Obj_Data(IntCount)))
+                            Me.DefaultOnOff = IsBool(Obj_Data(IntCount))
                         Case 10
                             If IsNumeric(Obj_Data(IntCount)) = True Then
                                 Me.ConnectedTableNo = CType(CInt(Obj_Data(IntCount)), NSDSystemTable.TableNo)
@@ -1535,7 +1527,7 @@ Public Class NSDSystemTable
                         Case 12
                             If IsNumeric(Obj_Data(IntCount)) = True Then
                                 Try
-                                    Me.StyleNo = CType(CInt(Obj_Data(IntCount)), Integer)
+                                    Me.StyleNo = CInt(Obj_Data(IntCount))
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -1796,7 +1788,7 @@ Public Class NSDSystemTable
         ''' 0:指定なし 1:-あり　2:-なし　対応情報
         ''' </summary>
         ''' <remarks></remarks>
-        Public Function GetItemNameValueInfo_NotingOnOffInfo(ByVal StrVal_FirstString As String) As NSDOut_ItemName_ValueInfo
+        Public Function GetItemNameValueInfo_NothingOnOffInfo(ByVal StrVal_FirstString As String) As NSDOut_ItemName_ValueInfo
             Dim InfoValueInfo As New NSDOut_ItemName_ValueInfo
             Try
                 With InfoValueInfo
@@ -1818,10 +1810,10 @@ Public Class NSDSystemTable
         ''' リンク先のデータを取得してくる 関連付いているテーブル情報を取得
         ''' </summary>
         ''' <param name="IntVal_TableNo"></param>
-        ''' <param name="StrVal_FiledName"></param>
+        ''' <param name="StrVal_FieldName"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetItemNameValueInfo_LinkData(ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal StrVal_FiledName As String) As NSDOut_ItemName_ValueInfo
+        Public Function GetItemNameValueInfo_LinkData(ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal StrVal_FieldName As String) As NSDOut_ItemName_ValueInfo
             Dim InfoValueInfo As New NSDOut_ItemName_ValueInfo
             Try
                 With InfoValueInfo
@@ -1834,7 +1826,7 @@ Public Class NSDSystemTable
                     ' Assigned directly, so the table number keeps its sign, unlike numbers
                     ' passed through the ValueEntry array constructor, which negates them.
                     .ValueEntry(0).LinkTableNo = CInt(IntVal_TableNo)
-                    .ValueEntry(0).LinkFieldName = StrVal_FiledName
+                    .ValueEntry(0).LinkFieldName = StrVal_FieldName
                 End With
             Catch ex As Exception
             End Try
@@ -2038,7 +2030,7 @@ Public Class NSDSystemTable
         ''' <summary>
         ''' These values, 0 to 2, are what Int_DeadlineStyle holds and what the deadline-style
         ''' search column compares against by index, so reordering the members changes the
-        ''' meaning of stored records. In this record, only Str_ListColor is written to XML.
+        ''' meaning of stored records. Of the two list colours, only Str_ListColor is written to XML.
         ''' Color_ListColor is XmlIgnore and starts as White after a read, whatever the string
         ''' says. Order values jump to 900, 901 and 1001, leaving room for new fields before the
         ''' memo.
