@@ -24,7 +24,7 @@ L1:
     ''' Shows a message box and pads the prompt with full-width spaces so the caption shows in full.
     ''' Without a Title, the assembly title is both the caption and the length reference.
     ''' </summary>
-    Public Function NSDMsgBox(ByVal Prompt As Object, Optional ByVal Buttons As System.Windows.Forms.MessageBoxButtons = System.Windows.Forms.MessageBoxButtons.OK, Optional ByVal Title As Object = Nothing, Optional ByVal IconNo As System.Windows.Forms.MessageBoxIcon = System.Windows.Forms.MessageBoxIcon.None, Optional ByVal DefaultButton As System.Windows.Forms.MessageBoxDefaultButton = System.Windows.Forms.MessageBoxDefaultButton.Button1, Optional ByVal W_onwer As System.Windows.Forms.IWin32Window = Nothing) As System.Windows.Forms.DialogResult
+    Public Function NSDMsgBox(ByVal Prompt As Object, Optional ByVal Buttons As System.Windows.Forms.MessageBoxButtons = System.Windows.Forms.MessageBoxButtons.OK, Optional ByVal Title As Object = Nothing, Optional ByVal IconNo As System.Windows.Forms.MessageBoxIcon = System.Windows.Forms.MessageBoxIcon.None, Optional ByVal DefaultButton As System.Windows.Forms.MessageBoxDefaultButton = System.Windows.Forms.MessageBoxDefaultButton.Button1, Optional ByVal W_Owner As System.Windows.Forms.IWin32Window = Nothing) As System.Windows.Forms.DialogResult
         If Title = Nothing Then
             Dim Message As String = CStr(Prompt)
             Dim MessageWk As String = CStr(Prompt)
@@ -56,10 +56,10 @@ L1:
                     Next
                 End If
             End If
-            If W_onwer Is Nothing Then
+            If W_Owner Is Nothing Then
                 NSDMsgBox = MessageBox.Show(Message, GetMyAppTitle, Buttons, IconNo, DefaultButton)
             Else
-                NSDMsgBox = MessageBox.Show(W_onwer, Message, GetMyAppTitle, Buttons, IconNo, DefaultButton)
+                NSDMsgBox = MessageBox.Show(W_Owner, Message, GetMyAppTitle, Buttons, IconNo, DefaultButton)
             End If
         Else
             ' This uses the same padding as above, measured against the given Title.
@@ -86,10 +86,10 @@ L1:
                     Next
                 End If
             End If
-            If W_onwer Is Nothing Then
+            If W_Owner Is Nothing Then
                 NSDMsgBox = MessageBox.Show(Message, CStr(Title), Buttons, IconNo, DefaultButton)
             Else
-                NSDMsgBox = MessageBox.Show(W_onwer, Message, CStr(Title), Buttons, IconNo, DefaultButton)
+                NSDMsgBox = MessageBox.Show(W_Owner, Message, CStr(Title), Buttons, IconNo, DefaultButton)
             End If
         End If
     End Function
