@@ -110,10 +110,10 @@ SUB_00:
             End Select
             '1.8.9.0 Moved
             Dim DataFileInfo As New NSDDataFile.NSD_DataFileInfo
-            Dim ExtensionName As String = Nothing          '拡張子
-            Dim UniqueField As String = "CYRIBEX"              '重複データチェック時のフィールド名（暗黙的なフィールド）
-            Dim UniqueFieldInfoType(0) As Type             '重複データチェック時のフィールド名（暗黙的なフィールド）
-            Dim UniqueFieldInfoTypeIndex As Integer = 0    '重複データチェック時のフィールド名（暗黙的なフィールド）
+            Dim BaseFileName As String = Nothing           '拡張子を除くファイル名
+            Dim FileExtension As String = "CYRIBEX"        'データファイル拡張子
+            Dim FileTypes(0) As Type                       'レコードクラスの型
+            Dim FileTypeIndex As Integer = 0               'レコードクラスの型の位置
             Dim SetUniqueInfoSw As Boolean = True          '重複データチェック
             DataFileInfo.Name = ClsPub_Table.TableName.GetTableName(TB_Index)
             DataFileInfo.TableNo = CInt(TB_Index)
@@ -125,7 +125,7 @@ SUB_00:
             ' the only way out of the loop.
             Select Case TB_Index
                 Case NSDSystemTable.TableNo.Tbl_ZipCode
-                    ExtensionName = "ZipCode01"
+                    BaseFileName = "ZipCode01"
                     DataFileInfo.Folder = GetSystemInfoFolder(NSD_SystemInfoFolder_No.Info_Zip)    'データの入っているフォルダ
                     DataFileInfo.DataTableStyle = NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER
                     DataFileInfo.CountSpecifyFieldName = ""
@@ -136,8 +136,8 @@ SUB_00:
                     DataFileInfo.SetMasterDefaltFileNo()  'マスタのみ設定
 
 
-                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(NSDSystemTable.NSDTbl_ZipCode)
-                    DataFileInfo.FileType = UniqueFieldInfoType
+                    FileTypes(FileTypeIndex) = GetType(NSDSystemTable.NSDTbl_ZipCode)
+                    DataFileInfo.FileType = FileTypes
                     DataFileInfo.FileClass = New NSDSystemTable.NSDTbl_ZipCode
 
                     ' The postal-code table gets no duplicate check, so UniqueDataFieldInfo is set
@@ -145,7 +145,7 @@ SUB_00:
                     SetUniqueInfoSw = False
                     '1.8.7.0 End
                 Case NSDSystemTable.TableNo.Tbl_MessageInfo
-                    ExtensionName = "MessageInfo01"
+                    BaseFileName = "MessageInfo01"
                     DataFileInfo.Folder = GetSystemInfoFolder(NSD_SystemInfoFolder_No.Info_Message)    'データの入っているフォルダ
                     DataFileInfo.DataTableStyle = NSDDataFile.NSD_DATA_TABLE_STYLE.STYLE_MASTER_SOURCE
                     DataFileInfo.CountSpecifyFieldName = StrPub_Field_Name_No
@@ -155,8 +155,8 @@ SUB_00:
                     DataFileInfo.FileNo = NSDDataFile.NSD_FILE_NO.File_Master_03
                     DataFileInfo.SetMasterDefaltFileNo()  'マスタのテーブルのみ設定
 
-                    UniqueFieldInfoType(UniqueFieldInfoTypeIndex) = GetType(NSDSystemTable.NSDTbl_MessageInfo)
-                    DataFileInfo.FileType = UniqueFieldInfoType
+                    FileTypes(FileTypeIndex) = GetType(NSDSystemTable.NSDTbl_MessageInfo)
+                    DataFileInfo.FileType = FileTypes
                     DataFileInfo.FileClass = New NSDSystemTable.NSDTbl_MessageInfo
 
                     ' The message text field may hold line breaks, and records use a larger block
@@ -173,19 +173,19 @@ SUB_00:
                     GoTo SUB_00
             End Select
 
-            '拡張子除く物理ネーム
-            DataFileInfo.FileName = ExtensionName & StrTemp & UniqueField
+            '拡張子付きの物理ネーム
+            DataFileInfo.FileName = BaseFileName & StrTemp & FileExtension
 
-            ' UniqueField acts as the file extension here. For example, "ZipCode01" gives
+            ' For example, the base name "ZipCode01" gives
             ' "ZipCode01.CYRIBEX" and "ZipCode01_SManagement.CYRIBEX".
-            DataFileInfo.SearchManagementFileName = ExtensionName & "_SManagement" & StrTemp & UniqueField
+            DataFileInfo.SearchManagementFileName = BaseFileName & "_SManagement" & StrTemp & FileExtension
 
             'Get User Command and Help Information
-            Dim ClientSearchInfo As NSDSystemTable.NSDSearch_ItemName() = ClsPub_Table.GetSearchInfoNameItem(CType(TB_Index, NSDSystemTable.TableNo), UniqueFieldInfoTypeIndex)
+            Dim ClientSearchInfo As NSDSystemTable.NSDSearch_ItemName() = ClsPub_Table.GetSearchInfoNameItem(TB_Index, FileTypeIndex)
 
             Dim ClientMemorySearchInfo As NSDDataFile.NSD_MEMORY_SEARCH_INFO = New NSDDataFile.NSD_MEMORY_SEARCH_INFO
             Dim UniqueDataFieldInfo As New NSDDataFile.NSD_UNIQUEDATA_FIELD_INFO
-            SetSearchAndHelpInfo(DataFileInfo, ExtensionName, ClientSearchInfo, ClientMemorySearchInfo)
+            SetSearchAndHelpInfo(DataFileInfo, BaseFileName, ClientSearchInfo, ClientMemorySearchInfo)
 
             DataFileInfo.SearchInfo = ClientMemorySearchInfo.SearchNameInfo
             DataFileInfo.SearchHelpDispInfo = ClientMemorySearchInfo.SearchDispNameInfo
@@ -212,14 +212,14 @@ SUB_00:
                 If DataFileInfo.FileType.Length = 1 Then
                     ' FileType always holds one Type here (the array is declared with bound 0), so
                     ' this single-entry branch is the one taken.
-                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, NSDSystemTable.TableNo), 0))
+                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_Table.GetOutInfoName(TB_Index, 0))
                 Else
                     Dim IndexFileType As Integer
-                    Dim ClsPub_OutInfoClass As New ArrayList
+                    Dim ClsLoc_OutInfoClass As New ArrayList
                     For IndexFileType = 0 To DataFileInfo.FileType.Length - 1
-                        ClsPub_OutInfoClass.Add(ClsPub_Table.GetOutInfoName(CType(TB_Index, NSDSystemTable.TableNo), IndexFileType))
+                        ClsLoc_OutInfoClass.Add(ClsPub_Table.GetOutInfoName(TB_Index, IndexFileType))
                     Next
-                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsPub_OutInfoClass)
+                    ClsPub_Table.ClsPub_OutInfoClassList.Add(ClsLoc_OutInfoClass)
                     '1.8.7.0 End
                 End If
             End If
@@ -391,7 +391,7 @@ SUB_OUTINFO:
                         StrAryTemp_Info = ClsVal_Item(Ind).InsideName.Split(CChar(","))
                         Dim FieldInfoIndex As Integer = 0
                         .FieldNames(ArrayIndex) = StrAryTemp_Info(FieldInfoIndex)
-                        .Width(ArrayIndex) = CInt(ClsVal_Item(Ind).DispWidth)
+                        .Width(ArrayIndex) = ClsVal_Item(Ind).DispWidth
                         If ClsVal_Item(Ind).MainDispName IsNot Nothing Then .MainDispNames(ArrayIndex) = CStr(ClsVal_Item(Ind).MainDispName.Clone)
                         If ClsVal_Item(Ind).SubDispName IsNot Nothing Then .SubDispNames(ArrayIndex) = CStr(ClsVal_Item(Ind).SubDispName.Clone)
                         .DispListStyle(ArrayIndex) = CInt(ClsVal_Item(Ind).DispListStyle)
@@ -414,9 +414,9 @@ SUB_OUTINFO:
                                 .DispNames(ArrayIndex) = CStr(ClsVal_Item(ItemIndex).DispName.Clone)
                                 StrAryTemp_Info = ClsVal_Item(ItemIndex).InsideName.Split(CChar(","))
                                 .FieldNames(ArrayIndex) = StrAryTemp_Info(0)
-                                .Width(ArrayIndex) = CInt(ClsVal_Item(ItemIndex).DispWidth)
+                                .Width(ArrayIndex) = ClsVal_Item(ItemIndex).DispWidth
                                 .DispListStyle(ArrayIndex) = CInt(ClsVal_Item(ItemIndex).DispListStyle)
-                                .HelpReturnValueField(ArrayIndex) = CStr(ClsVal_Item(ItemIndex).HelpReturnValueField)
+                                .HelpReturnValueField(ArrayIndex) = ClsVal_Item(ItemIndex).HelpReturnValueField
                                 .DispDataStyle(ArrayIndex) = CInt(ClsVal_Item(ItemIndex).DispDataStyle)
                                 '1.8.0.0 以下２行追加
                                 .SettingLength(ArrayIndex) = ClsVal_Item(ItemIndex).SettingLength
