@@ -133,7 +133,7 @@ SUB_00:
 
                     '1.8.7.0 Changed
                     DataFileInfo.FileNo = NSDDataFile.NSD_FILE_NO.File_ZipCode01
-                    DataFileInfo.SetMasterDefaltFileNo()  'マスタのみ設定
+                    DataFileInfo.SetMasterDefaultDenpyouStyle()  'マスタのみ設定
 
 
                     FileTypes(FileTypeIndex) = GetType(NSDSystemTable.NSDTbl_ZipCode)
@@ -153,7 +153,7 @@ SUB_00:
 
                     '1.8.7.0 Changed
                     DataFileInfo.FileNo = NSDDataFile.NSD_FILE_NO.File_Master_03
-                    DataFileInfo.SetMasterDefaltFileNo()  'マスタのテーブルのみ設定
+                    DataFileInfo.SetMasterDefaultDenpyouStyle()  'マスタのテーブルのみ設定
 
                     FileTypes(FileTypeIndex) = GetType(NSDSystemTable.NSDTbl_MessageInfo)
                     DataFileInfo.FileType = FileTypes

@@ -731,7 +731,7 @@ Namespace Global
             Public MemoryOrFileSearch As Boolean
             Public UniqueDataFieldInfo As NSD_UNIQUEDATA_FIELD_INFO
             ''' <summary>A master table holds one record layout.</summary>
-            Public Sub SetMasterDefaltFileNo()
+            Public Sub SetMasterDefaultDenpyouStyle()
                 DataTableDenpyouStyle = NSD_DENPYOU_DATA_STYLE.STYLE_ONE_DATA
             End Sub
             Public Enum NSD_DATAFILE_INIT_FOLDER_STYLE
