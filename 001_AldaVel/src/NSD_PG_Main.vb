@@ -45,14 +45,14 @@ Public Class NSD_PG_Main
             Dim IntLoc_Month As Integer = 99
             Dim IntLoc_Day As Integer = 99
             Select Case ClsRef_Message.Int_DeadlineStyle
-                Case 0
+                Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_SelectDay
                     '指定日
                     If ClsLoc_NSDDate.IsDateNothing(ClsRef_Message.Date_Day01) Then GoTo L01
                     IntLoc_Year = ClsLoc_NSDDate.GetYear(ClsRef_Message.Date_Day01) : IntLoc_Month = ClsRef_Message.Date_Day01.Month : IntLoc_Day = ClsRef_Message.Date_Day01.Day
                     StrLoc_D_Year = IntLoc_Year.ToString
                     StrLoc_D_Month = IntLoc_Month.ToString.PadLeft(2, "0")
                     StrLoc_D_Day = IntLoc_Day.ToString.PadLeft(2, "0")
-                Case 1
+                Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_MonthDay
                     '下１桁指定月
                     '日
                     If ClsRef_Message.Int_Day02_Day >= 1 AndAlso ClsRef_Message.Int_Day02_Day <= 31 Then
@@ -88,7 +88,7 @@ Public Class NSD_PG_Main
                         ' back, not even the "00" parts.
                         StrLoc_D_Month = "00"
                     End If
-                Case 2
+                Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_Day
                     '日のみ指定月
                     '日
                     StrLoc_D_Year = "0000" : StrLoc_D_Month = "00"
@@ -155,10 +155,10 @@ Public Class NSD_PG_Main
                                 ' retry one year later and monthly ones one month later, until
                                 ' the date falls after today.
                                 Select Case ClsRef_Message.Int_DeadlineStyle
-                                    Case 0
-                                    Case 1
+                                    Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_SelectDay
+                                    Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_MonthDay
                                         IntLoc_Year_Cnt += 1 : BlnLoc_LoopExec = True 'ループ処理の必要性識別）
-                                    Case 2
+                                    Case NSDSystemTable.NSDTbl_MessageInfo.NSD_Deadline_Style.Style_Day
                                         IntLoc_Month_Cnt += 1 : BlnLoc_LoopExec = True 'ループ処理の必要性識別）
                                 End Select
                                 If BlnLoc_LoopExec Then 'ループ処理が必要なら
@@ -185,7 +185,7 @@ Public Class NSD_PG_Main
                 If DtmLoc_WorkNextD <> DateTime.MaxValue Then
                     ' The next send date is stored only when Int_UseKind is 10. For any other
                     ' value the unset next-send values are written instead.
-                    If ClsRef_Message.Int_UseKind = 10 Then
+                    If ClsRef_Message.Int_UseKind = NSDDataFile.NSD_DATA_USE_KIND.USE_OK Then
                         '次回発信日
                         StrLoc_NextD = ClsLoc_NSDDate.DateFormat(DtmLoc_WorkNextD, "yyyy/MM/dd") : StrLoc_NextD_Month = DtmLoc_WorkNextD.Month.ToString.PadLeft(2, "0") : StrLoc_NextD_Day = DtmLoc_WorkNextD.Day.ToString.PadLeft(2, "0")
                     End If
