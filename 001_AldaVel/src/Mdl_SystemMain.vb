@@ -78,7 +78,7 @@ Module Mdl_SystemMain
     ''' <summary>キー説明ファイル名：プログラム・管理台帳共通キー説明名称</summary>
     Private StrMdl_KeyListHelp As String = "KeyHelp.NSD"
 
-    ''' <summary>FAX送信プロブラム名称</summary>
+    ''' <summary>メール送信プログラム名称</summary>
     Private StrMdl_ProgramName_SenderPg As String = "DDSender.exe"
 
 #End Region
@@ -106,7 +106,7 @@ Module Mdl_SystemMain
         Info_Message = 7
         ''' <summary>住所録</summary>
         Info_Address = 8
-        ''' <summary>FAX情報</summary>
+        ''' <summary>メール情報</summary>
         Info_Mail = 9
     End Enum
 #End Region
@@ -374,8 +374,8 @@ Module Mdl_SystemMain
         Try
             Dim TmpStrFileName As String = StrVal_PgInfoFileName
             Dim TmpStrFolderName As String
-            Dim TmpIntTmpStrCutSt As Integer
-            Dim TmpFstFile As System.Xml.Serialization.XmlSerializer = Nothing '情報書込用ストリームデータ
+            Dim TmpIntLastSeparatorPos As Integer
+            Dim TmpXmlSerializer As System.Xml.Serialization.XmlSerializer = Nothing '情報書込用シリアライザー
 
             If (String.IsNullOrEmpty(TmpStrFileName)) Then
                 TmpStrFileName = StrPub_ProgramIniFileName
@@ -384,9 +384,9 @@ Module Mdl_SystemMain
             ' The folder is the text before the last separator, so "C:\Data\App.In2" gives
             ' "C:\Data". It is created before any write, since FileStream does not create
             ' folders.
-            TmpIntTmpStrCutSt = TmpStrFolderName.LastIndexOf(System.IO.Path.DirectorySeparatorChar)
-            If (TmpIntTmpStrCutSt <> -1) Then
-                TmpStrFolderName = TmpStrFolderName.Substring(0, TmpIntTmpStrCutSt)
+            TmpIntLastSeparatorPos = TmpStrFolderName.LastIndexOf(System.IO.Path.DirectorySeparatorChar)
+            If (TmpIntLastSeparatorPos <> -1) Then
+                TmpStrFolderName = TmpStrFolderName.Substring(0, TmpIntLastSeparatorPos)
             End If
 
             If Not IO.Directory.Exists(TmpStrFolderName) Then
@@ -405,10 +405,10 @@ Module Mdl_SystemMain
                 ' attempt. After the last failure the loop ends without any report.
                 Do
                     BlnNeedRetry = False
-                    TmpFstFile = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgInfo))
+                    TmpXmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgInfo))
                     Try
                         Using TmpFs As New IO.FileStream(TmpStrFileName, IO.FileMode.Create)
-                            TmpFstFile.Serialize(TmpFs, ClsVal_PgInfo)
+                            TmpXmlSerializer.Serialize(TmpFs, ClsVal_PgInfo)
                             TmpFs.Close()
                         End Using
                     Catch ex As Exception
@@ -420,7 +420,7 @@ Module Mdl_SystemMain
                     Finally
 
                     End Try
-                    TmpFstFile = Nothing
+                    TmpXmlSerializer = Nothing
                 Loop While (BlnNeedRetry)
             End If
             ' A caller that omits StrVal_SystemInfoFileName never writes the system file, even
@@ -439,11 +439,11 @@ Module Mdl_SystemMain
                 Dim IntTryCou As Integer = 0 '書き込みを試みた回数
                 Do
                     BlnNeedRetry = False
-                    TmpFstFile = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgSystemInfo))
+                    TmpXmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgSystemInfo))
                     Try
 
                         Using TmpFs As New IO.FileStream(TmpStrFileName, IO.FileMode.Create)
-                            TmpFstFile.Serialize(TmpFs, ClsVal_PgInfo.Cls_SystemInfo)
+                            TmpXmlSerializer.Serialize(TmpFs, ClsVal_PgInfo.Cls_SystemInfo)
                             TmpFs.Close()
                         End Using
                     Catch ex As Exception
@@ -455,7 +455,7 @@ Module Mdl_SystemMain
                     Finally
 
                     End Try
-                    TmpFstFile = Nothing
+                    TmpXmlSerializer = Nothing
                 Loop While (BlnNeedRetry)
             End If
 
@@ -472,11 +472,11 @@ Module Mdl_SystemMain
                 Dim IntTryCou As Integer = 0 '書き込みを試みた回数
                 Do
                     BlnNeedRetry = False
-                    TmpFstFile = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgSystemCliantInfo))
+                    TmpXmlSerializer = New System.Xml.Serialization.XmlSerializer(GetType(ClsSystemMain.NSDPgSystemCliantInfo))
                     Try
 
                         Using TmpFs As New IO.FileStream(TmpStrFileName, IO.FileMode.Create)
-                            TmpFstFile.Serialize(TmpFs, ClsVal_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo)
+                            TmpXmlSerializer.Serialize(TmpFs, ClsVal_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo)
                             TmpFs.Close()
                         End Using
                     Catch ex As Exception
@@ -488,7 +488,7 @@ Module Mdl_SystemMain
                     Finally
 
                     End Try
-                    TmpFstFile = Nothing
+                    TmpXmlSerializer = Nothing
                 Loop While (BlnNeedRetry)
             End If
 
@@ -874,7 +874,7 @@ Module Mdl_SystemMain
                     GetSystemInfoFolder = "Message"
                 Case NSD_SystemInfoFolder_No.Info_Address '----住所録
                     GetSystemInfoFolder = "Address"
-                Case NSD_SystemInfoFolder_No.Info_Mail '----FAX情報
+                Case NSD_SystemInfoFolder_No.Info_Mail '----メール情報
                     GetSystemInfoFolder = "Mail"
 
             End Select
@@ -1020,7 +1020,7 @@ Module Mdl_SystemMain
 
                     Dim StrTmpAf As String       '数値後文字
                     Dim StrTmpBf As String = Nothing        '分割前文字
-                    Dim StrTmpBt As String = Nothing        '分割後文字
+                    Dim StrTmpBt As String = Nothing        '数値文字
                     StrTmpAf = Nothing
 
                     'ユーザー設定の車両位置数よりも短い場合には空白位置に"0"をセットする
@@ -1087,8 +1087,8 @@ Module Mdl_SystemMain
 
         ''' <summary>値未設定(未チェック)</summary>
         Value_Unknown = 0
-        ''' <summary>Flase</summary>
-        Value_Flase = 1
+        ''' <summary>False</summary>
+        Value_False = 1
         ''' <summary>True</summary>
         Value_True = 2
 
