@@ -36,7 +36,7 @@ Public Class Account_Server
     'この画面を呼び出したﾌｫｰﾑが設定するｷｬｯｼｭ的なもの
     Private Cls_ParentForm As Object = Nothing
     '必要な情報
-    Private StrCls_FileName As String = Nothing         'iniﾌｧｲﾙ名
+    Private StrCls_FileName As String = Nothing         'ｱｶｳﾝﾄ情報ﾌｧｲﾙ名
     '情報ファイルクラス
     Private Cls_InfoF As NSDInfoFile = Nothing   '情報ﾌｧｲﾙクラス
     'NSDアカウント
@@ -383,9 +383,9 @@ Public Class Account_Server
                     Cmb_AttestationType.SelectedIndex = CInt(Cls_Account.SmtpClientAttestationType)
             End Select
 
-        Catch exOO As Exception
+        Catch ex As Exception
             '読込・設定に失敗した場合は、途中までの設定を書き戻さないように閉じる
-            Call NSDMsgBox("アカウント設定の読込に失敗しました。" & vbCrLf & exOO.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
+            Call NSDMsgBox("アカウント設定の読込に失敗しました。" & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
             Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Me.Close()
         End Try
@@ -473,8 +473,8 @@ Public Class Account_Server
             Dim intWk As Integer = 0
             Try
                 ' Blank or non-numeric text leaves 0, which the clamp below raises to 10 seconds.
-                If IsNumeric(Txt_TimeOut.Text.Trim.Trim) = True Then
-                    intWk = CInt(Txt_TimeOut.Text.Trim.Trim)
+                If IsNumeric(Txt_TimeOut.Text.Trim) = True Then
+                    intWk = CInt(Txt_TimeOut.Text.Trim)
                 End If
             Catch ex As Exception
                 'Ignore
@@ -526,7 +526,7 @@ Public Class Account_Server
             Cls_InfoF.Cryptography = True
             SetAccount = Cls_InfoF.WriteInfo(StrCls_FileName, Cls_Account, GetType(NSDSystemTable.NSDSTbl_Account), Nothing)
 
-        Catch exOO As Exception
+        Catch ex As Exception
 
         End Try
         If SetAccount = False Then
@@ -611,7 +611,7 @@ Public Class Account_Server
 
             End Select
 
-        Catch exOO As Exception
+        Catch ex As Exception
         End Try
     End Sub
 #End Region
@@ -646,7 +646,7 @@ Public Class Account_Server
 
             End Select
 
-        Catch exOO As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -672,7 +672,7 @@ Public Class Account_Server
 
             End Select
 
-        Catch exOO As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
