@@ -225,15 +225,15 @@ Public Class Dialog_Address
 
                     Dim IntCnt As Integer = Nothing
                     For IntCnt = 0 To TblList.List.Length - 1
-                        Dim AdressList_ As NSDSystemTable.NSDSTbl_MailAddress = TblList.List(IntCnt)
+                        Dim AddressInfo_ As NSDSystemTable.NSDSTbl_MailAddress = TblList.List(IntCnt)
                         Dim StrList(1) As String
-                        StrList(0) = AdressList_.Str_Name
-                        StrList(1) = AdressList_.Str_EAddress
+                        StrList(0) = AddressInfo_.Str_Name
+                        StrList(1) = AddressInfo_.Str_EAddress
 
                         'オートナンバーありで追加
                         Dim LvItem As ListViewItem = LV_Address.ItemAdd_StartAutoNo(StrList)
                         'Tagにアドレス情報を設定
-                        LvItem.Tag = AdressList_
+                        LvItem.Tag = AddressInfo_
                     Next
                 End If
 
@@ -322,7 +322,7 @@ Public Class Dialog_Address
 
                     If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                         If IntVal_Style = Dialog_AddressDetails.NSD_EDIT_STYLE.STYLE_ADD Then
-                            '複数選択の削除
+                            '複数選択の解除
                             If LV_Address.Items.Count <> 0 AndAlso LV_Address.SelectedItems IsNot Nothing AndAlso LV_Address.SelectedItems.Count <> 0 Then
                                 ' The existing selection is cleared so that only the new row ends
                                 ' up selected. Up and Down then act on that row.
@@ -413,9 +413,9 @@ Public Class Dialog_Address
                             'ファイルへの書き込み
                             WriteData()
 
-                            '自动序号更新
+                            '自動番号更新
                             .AutoNoRefresh()
-                            '邮件地址管理ボタンの状态设定
+                            'メールアドレス管理ボタンの状態設定
                             Button_Enabled()
 
                         End If
@@ -497,7 +497,7 @@ Public Class Dialog_Address
         End Try
     End Sub
 
-    '項目のの選択時の処理
+    '項目の選択時の処理
     Private Sub LV_Address_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Address.SelectedIndexChanged
         ' Up is disabled when the selection includes the first row, and Down when it includes the
         ' last. For example, with 5 rows and rows 2 and 5 selected, Up stays enabled and Down is

@@ -348,7 +348,7 @@ Public Class Dialog_AddressDetails
             '------------------------------------------------------------------------------------------------------------
             'フォームタイトル
             '------------------------------------------------------------------------------------------------------------
-            If BlnVal_Set = Nothing Then
+            If BlnVal_Set = False Then
                 Exit Sub
             ElseIf BlnVal_Set = BlnConst_Default Then
                 Dim StrLS_Info As String = "メールアドレス"
@@ -398,7 +398,6 @@ Public Class Dialog_AddressDetails
             Select Case IntCls_EditStyle
                 Case NSD_EDIT_STYLE.STYLE_ADD
                 Case NSD_EDIT_STYLE.STYLE_EDIT
-                    Dim BlnLS_Exists As Boolean = False
                     If EM_LV IsNot Nothing Then
                         If EM_LV.SelectedItems IsNot Nothing Then
                             ' A nonzero Count converts to True.
