@@ -307,13 +307,13 @@ Public Class Dialog_Calender
             ' The grid sizes give 1, 3, 6 (3×2) and 12 (3×4) months; any other index keeps the
             ' current dimensions but still resizes the form.
             Select Case Cmb_DispMonth.SelectedIndex
-                Case 0
+                Case NSD_CALENDER_MONTH_COUNT.COUNT_1
                     MC_1.CalendarDimensions = New Drawing.Size(1, 1)
-                Case 1
+                Case NSD_CALENDER_MONTH_COUNT.COUNT_3
                     MC_1.CalendarDimensions = New Drawing.Size(3, 1)
-                Case 2
+                Case NSD_CALENDER_MONTH_COUNT.COUNT_6
                     MC_1.CalendarDimensions = New Drawing.Size(3, 2)
-                Case 3
+                Case NSD_CALENDER_MONTH_COUNT.COUNT_12
                     MC_1.CalendarDimensions = New Drawing.Size(3, 4)
             End Select
             Call Me.MyFormSizeRefresh()
@@ -346,7 +346,7 @@ Public Class Dialog_Calender
                         ' Ticks count 100 ns units and DoubleClickTime is in milliseconds, so
                         ' ×10000 converts it; a 500 ms setting allows 5,000,000 ticks between
                         ' presses.
-                        If Now.Ticks - IntCls64_LastClickTime <= System.Windows.Forms.SystemInformation.DoubleClickTime * 10000 Then
+                        If Now.Ticks - IntCls64_LastClickTime <= System.Windows.Forms.SystemInformation.DoubleClickTime * TimeSpan.TicksPerMillisecond Then
                             If IsInDoubleClickArea(Cls_LastClickPosition, Cursor.Position) Then
                                 OK_Button.PerformClick()
                                 BlnCls_LastClickRaisedDoubleClick = True
