@@ -153,7 +153,7 @@ Public Class Dialog_HelpListColor
     End Sub
 
     '========================================================================================
-    '   [  機能 ]   フォームクロース処理
+    '   [  機能 ]   フォームクローズ処理
     '   [注意点]
     '========================================================================================
     Private Sub Dialog_HelpListColor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed

@@ -10,7 +10,7 @@ Public Class Dialog_InputCode
     ' **********************************************************************************
     '   概　要  ：コード入力処理
     '   機能説明：
-    '   備　考  ：NSDSystemDITailFhDataから使用する
+    '   備　考  ：Dialog_ChangeNoから使用する
     '               コードINDEX(旧№)を入力し、同一のものが存在するかどうか判定する
     ' **********************************************************************************
 
@@ -246,7 +246,7 @@ Public Class Dialog_InputCode
     End Sub
 
     '================================================================================
-    '   [機能]  フォームクロース処理
+    '   [機能]  フォームクローズ処理
     '   [戻値]
     '   [機能説明]
     '================================================================================
@@ -337,7 +337,7 @@ Public Class Dialog_InputCode
                 'コードの長さが設定.マスタI/Oテーブル情報より小さい場合
                 StrFieldCodeString = StrFieldCodeString.PadLeft(ClsPub_PgInfo.Cls_SystemInfo.Int_MasterTable_MasterCountNo(Me.IntCls_TableNo), "0"c)
             End If
-            'コードの長さが設定.マスタI/Oテーブル情報(マスタコードINDEX桁数)より小さい場合
+            'テキストボックスに戻す
             Me.Txt_Code.Text = StrFieldCodeString
 
             ' エラー

@@ -143,7 +143,7 @@ Public Class Dialog_Memo
         Try
             ' If the object has no Refresh member, the late-bound call throws and the error is
             ' swallowed.
-            If Not Cls_ParentForm Is Nothing Then       '移動前のフォーカスを戻す
+            If Not Cls_ParentForm Is Nothing Then       '親フォームを再描画する
                 Cls_ParentForm.Refresh()
             End If
         Catch ex As Exception
