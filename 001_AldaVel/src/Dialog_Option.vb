@@ -138,7 +138,7 @@ Public Class Dialog_Option
     ''' <remarks></remarks>
     Private Sub Dialog_Option_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move
         Try
-            If Not Cls_ParentForm Is Nothing Then       '移動前のフォーカスを戻す
+            If Not Cls_ParentForm Is Nothing Then       '親フォームを再描画する
                 Cls_ParentForm.Refresh()
             End If
 
@@ -253,11 +253,11 @@ Public Class Dialog_Option
     Private Sub Chk_Log_CheckedChanged()
         Try
 
-            Dim Bln As Boolean = Chk_Log.Checked
+            Dim BlnLogEnabled As Boolean = Chk_Log.Checked
 
-            Txt_Log.Enabled = Bln
-            Btn_Open_Log.Enabled = Bln
-            Btn_Reference.Enabled = Bln
+            Txt_Log.Enabled = BlnLogEnabled
+            Btn_Open_Log.Enabled = BlnLogEnabled
+            Btn_Reference.Enabled = BlnLogEnabled
 
         Catch ex As Exception
         End Try
