@@ -152,7 +152,7 @@ Public Class NSDCheckBox
 			' The original BackColor is captured only on the first assignment, so LostFocus can
 			' restore it. Setting LostFocusColor afterwards overrides it.
 			If Cls_CheckBox Is Nothing Then
-				Cls_LostFocusColor = CType(value, CheckBox).BackColor
+				Cls_LostFocusColor = value.BackColor
 			Else
 				' A box assigned before is detached first, so no handler is left on it or added twice.
 				RemoveHandler Cls_CheckBox.GotFocus, AddressOf CheckBox_GotFocus
@@ -181,7 +181,7 @@ Public Class NSDCheckBox
 			Return Cls_Label
 		End Get
 		Set(ByVal value As Label)
-			Cls_Label = CType(value, Label)
+			Cls_Label = value
 		End Set
 	End Property
 	''' -----------------------------------------------------------------------------
@@ -239,7 +239,7 @@ Public Class NSDCheckBox
 			Return Cls_ToolStripStatusLabel
 		End Get
 		Set(ByVal value As ToolStripStatusLabel)
-			Cls_ToolStripStatusLabel = CType(value, ToolStripStatusLabel)
+			Cls_ToolStripStatusLabel = value
 		End Set
 	End Property
 	''' -----------------------------------------------------------------------------
@@ -252,7 +252,7 @@ Public Class NSDCheckBox
 			Return Cls_ToolStripStatusLabel2
 		End Get
 		Set(ByVal value As ToolStripStatusLabel)
-			Cls_ToolStripStatusLabel2 = CType(value, ToolStripStatusLabel)
+			Cls_ToolStripStatusLabel2 = value
 		End Set
 	End Property
 	''' -----------------------------------------------------------------------------
