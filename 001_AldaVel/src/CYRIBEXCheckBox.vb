@@ -541,32 +541,32 @@ Public Class NSDCheckBox
 	Private Sub CheckBox_Paint(ByVal sender As System.Object, ByVal e As PaintEventArgs)
 		Try
 			If BlnCls_PaintBorder = True Then
-				Dim CYRIBEX_TextBoxBorderStyle As CYRIBEX_CheckBox_BorderStyle = CType(CYRIBEX_CheckBox_BorderStyle.None, CYRIBEX_CheckBox_BorderStyle)
+				Dim IntLoc_BorderStyle As CYRIBEX_CheckBox_BorderStyle = CYRIBEX_CheckBox_BorderStyle.None
 				' BlnCls_FocusOn is set by the focus handlers, so the style used here follows the
 				' focus state at the last repaint.
 				If BlnCls_FocusOn = True Then
-					CYRIBEX_TextBoxBorderStyle = IntCls_GotFocusBorderStyle
+					IntLoc_BorderStyle = IntCls_GotFocusBorderStyle
 				Else
-					CYRIBEX_TextBoxBorderStyle = IntCls_LostFocusBorderStyle
+					IntLoc_BorderStyle = IntCls_LostFocusBorderStyle
 				End If
 				' A None style draws nothing for that focus state.
-				If CYRIBEX_TextBoxBorderStyle <> CType(CYRIBEX_CheckBox_BorderStyle.None, CYRIBEX_CheckBox_BorderStyle) Then
+				If IntLoc_BorderStyle <> CYRIBEX_CheckBox_BorderStyle.None Then
 					' A new pen is created and disposed on each paint, so changes to BorderColor
 					' and BorderWidth apply at the next repaint.
-					Using drawPenB As New Pen(Cls_BorderColor, SngCls_BorderWidth)
-						drawPenB.DashStyle = ConvertToDashStyle(CYRIBEX_TextBoxBorderStyle)
-						Dim rect2 As New Rectangle(Cls_CheckBox.ClientRectangle.X, Cls_CheckBox.ClientRectangle.Y, Cls_CheckBox.ClientRectangle.Width, Cls_CheckBox.ClientRectangle.Height)
+					Using drawPen As New Pen(Cls_BorderColor, SngCls_BorderWidth)
+						drawPen.DashStyle = ConvertToDashStyle(IntLoc_BorderStyle)
+						Dim rect As New Rectangle(Cls_CheckBox.ClientRectangle.X, Cls_CheckBox.ClientRectangle.Y, Cls_CheckBox.ClientRectangle.Width, Cls_CheckBox.ClientRectangle.Height)
 						' ClientRectangle always starts at 0,0, so this moves the origin in by
 						' half the pen width, rounded down. With width 3 the offset is Floor(1.5)
 						' = 1, and with width 1 it is 0.
-						rect2.X = rect2.X + (rect2.X + CInt(Math.Floor(SngCls_BorderWidth / 2.0F)))
-						rect2.Y = rect2.Y + (rect2.Y + CInt(Math.Floor(SngCls_BorderWidth / 2.0F)))
+						rect.X = rect.X + (rect.X + CInt(Math.Floor(SngCls_BorderWidth / 2.0F)))
+						rect.Y = rect.Y + (rect.Y + CInt(Math.Floor(SngCls_BorderWidth / 2.0F)))
 						' Converting Single to Integer rounds to the nearest value, with halves
 						' going to the even number. A client width of 100 with pen width 1.5 gives
 						' 98.5, which becomes 98.
-						rect2.Width = CType(rect2.Width - SngCls_BorderWidth, Integer)
-						rect2.Height = CType(rect2.Height - SngCls_BorderWidth, Integer)
-						e.Graphics.DrawRectangle(drawPenB, rect2)
+						rect.Width = CType(rect.Width - SngCls_BorderWidth, Integer)
+						rect.Height = CType(rect.Height - SngCls_BorderWidth, Integer)
+						e.Graphics.DrawRectangle(drawPen, rect)
 					End Using
 				End If
 			End If
@@ -686,12 +686,12 @@ Public Class NSDCheckBox
 			If Cls_CheckedEnabledCtrlList IsNot Nothing Then
 				' If no checkbox is assigned, this throws and the Catch leaves every listed
 				' control unchanged.
-				Dim B As Boolean = Cls_CheckBox.Checked
+				Dim BlnLoc_Checked As Boolean = Cls_CheckBox.Checked
 				For i As Integer = 0 To Cls_CheckedEnabledCtrlList.Count - 1
 					' The list holds Object, so Enabled is resolved at run time. The first item
 					' without an Enabled member throws, the Catch swallows it, and the items after
 					' it keep their old state.
-					Cls_CheckedEnabledCtrlList(i).Enabled = B
+					Cls_CheckedEnabledCtrlList(i).Enabled = BlnLoc_Checked
 				Next
 			End If
 		Catch ex As Exception
