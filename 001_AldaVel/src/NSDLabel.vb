@@ -15,12 +15,12 @@ Public Class NSDLabel
 	Private IntCls_MarginHeight As Integer = 0
 
 	''' <param name="Lbl">the label whose text and place are taken over</param>
-	''' <param name="IntVal_A">extra width added to the text width</param>
-	''' <param name="IntVal_B">extra height added to the text height</param>
-	Public Sub New(ByVal Lbl As Label, ByVal IntVal_A As Integer, ByVal IntVal_B As Integer)
+	''' <param name="IntVal_MarginWidth">extra width added to the text width</param>
+	''' <param name="IntVal_MarginHeight">extra height added to the text height</param>
+	Public Sub New(ByVal Lbl As Label, ByVal IntVal_MarginWidth As Integer, ByVal IntVal_MarginHeight As Integer)
 		MyBase.New()
-		IntCls_MarginWidth = IntVal_A
-		IntCls_MarginHeight = IntVal_B
+		IntCls_MarginWidth = IntVal_MarginWidth
+		IntCls_MarginHeight = IntVal_MarginHeight
 		Me.AutoSize = False
 		If Lbl IsNot Nothing Then
 			Me.Text = Lbl.Text
