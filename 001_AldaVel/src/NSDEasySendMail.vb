@@ -417,22 +417,22 @@ Public Class NSDEasySendMail
 
                 '       ToAddress, CcAddress, BccAddress
                 For IntEnm_To_Cc_Bcc As MAIL_SMTP_RECIPIENTTYPE = MAIL_SMTP_RECIPIENTTYPE.SmtpTo To MAIL_SMTP_RECIPIENTTYPE.SmtpBcc
-                    Dim StrVal_RcpTAdd As String = Nothing
+                    Dim StrLoc_RcptAddress As String = Nothing
                     'SmtpTo, SmtpCc, SmtpBCc
                     Select Case IntEnm_To_Cc_Bcc
                         Case MAIL_SMTP_RECIPIENTTYPE.SmtpTo
-                            StrVal_RcpTAdd = StrVal_ToAddress
+                            StrLoc_RcptAddress = StrVal_ToAddress
                         Case MAIL_SMTP_RECIPIENTTYPE.SmtpCc
-                            StrVal_RcpTAdd = StrVal_CcAddress
+                            StrLoc_RcptAddress = StrVal_CcAddress
                         Case MAIL_SMTP_RECIPIENTTYPE.SmtpBcc
-                            StrVal_RcpTAdd = StrVal_BCcAddress
+                            StrLoc_RcptAddress = StrVal_BCcAddress
                     End Select
                     ' Only Nothing skips a recipient type; an empty string is still split and
                     ' passed to SetAddress.
-                    If StrVal_RcpTAdd Is Nothing = False Then
+                    If StrLoc_RcptAddress Is Nothing = False Then
                         ' Reuses the arrays from the From step. The SetAddress call receives
                         ' whatever GetDivisionAddress leaves in them.
-                        Call SmtpObj.GetDivisionAddress(StrVal_RcpTAdd, StrAryVal_Address, StrAryVal_DisPlayName)
+                        Call SmtpObj.GetDivisionAddress(StrLoc_RcptAddress, StrAryVal_Address, StrAryVal_DisPlayName)
                         Call SmtpObj.SetAddress(StrAryVal_Address, StrAryVal_DisPlayName, IntEnm_To_Cc_Bcc)
                     End If
                 Next
