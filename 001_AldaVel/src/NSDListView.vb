@@ -47,7 +47,7 @@ Public Class NSDListView
 
 	''' <summary>
 	''' Sets the text alignment of one column (LV_COL_VAL: the column's value alignment). Windows
-	''' keeps the first column left-aligned through ColumnHeader, so there the format is also set
+	''' keeps the first column left-aligned through ColumnHeader, so the format is also set
 	''' on the native column (LVM_SETCOLUMN with LVCF_FMT).
 	''' </summary>
 	Public Function ColumnTextAlign(ByVal IntVal_GetValue As NSD_LV_GETVALUE, ByVal IntVal_Column As Integer, ByVal IntVal_Fmt As NSD_LVCFMT) As Boolean

@@ -135,7 +135,7 @@ Public Class NSDTextBox
 
 #Region "コントロール"
 	''' <summary>
-	''' The original BackColor, font and width are captured on the first assignment, so LostFocus
+	''' The original BackColor and font are captured on the first assignment, so LostFocus
 	''' and ResetStdFont can restore them. Setting LostFocusColor afterwards overrides the colour.
 	''' </summary>
 	Public Property SetTextBox() As TextBox
