@@ -120,15 +120,15 @@ Namespace Global.NSDClass
         ''' <summary>
         ''' テキストボックスに登録したキー（FKeyInfoのCls_Enabled_True_List）の使用可否を切り替える
         ''' </summary>
-        ''' <param name="BlnVal_A">テキストボックスのキー一覧を使う</param>
-        ''' <param name="BlnVal_B">True：入った時（使用可にする） False：抜けた時（Int_KeyBuffに戻す）</param>
-        Public Sub SetKeyEnabled(ByVal ClsVal_TextBox As Global.NSDCtrl.NSDTextBox, ByVal BlnVal_A As Boolean, ByVal BlnVal_B As Boolean)
-            If ClsVal_TextBox Is Nothing OrElse BlnVal_A = False Then Exit Sub
+        ''' <param name="BlnVal_UseTextBoxKeys">テキストボックスのキー一覧を使う</param>
+        ''' <param name="BlnVal_Enter">True：入った時（使用可にする） False：抜けた時（Int_KeyBuffに戻す）</param>
+        Public Sub SetKeyEnabled(ByVal ClsVal_TextBox As Global.NSDCtrl.NSDTextBox, ByVal BlnVal_UseTextBoxKeys As Boolean, ByVal BlnVal_Enter As Boolean)
+            If ClsVal_TextBox Is Nothing OrElse BlnVal_UseTextBoxKeys = False Then Exit Sub
             Dim ClsInfo As NSD_ControlFKeyInfo_EnabledInfo = TryCast(ClsVal_TextBox.FKeyInfo, NSD_ControlFKeyInfo_EnabledInfo)
             If ClsInfo Is Nothing OrElse ClsInfo.Cls_Enabled_True_List Is Nothing Then Exit Sub
             For Each ObjKey As Object In ClsInfo.Cls_Enabled_True_List
                 Dim IntKey As Keys = CType(ObjKey, Keys)
-                Item(IntKey) = If(BlnVal_B, True, Int_KeyBuff(IntKey))
+                Item(IntKey) = If(BlnVal_Enter, True, Int_KeyBuff(IntKey))
             Next
         End Sub
 
