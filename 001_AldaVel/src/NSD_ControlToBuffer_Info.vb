@@ -171,15 +171,15 @@ Namespace Global.NSDClass
         ''' <summary>
         ''' テキストボックス一項目にテーブル定義の入力設定を行う（入力文字種・IME・最大文字数・読取専用・説明文・特定項目）
         ''' </summary>
-        ''' <param name="IntVal_RecordNo">Cls_TextBoxのインデックス</param>
+        ''' <param name="IntVal_TextBoxIndex">Cls_TextBoxのインデックス</param>
         ''' <param name="IntVal_ItemRow">項目番号</param>
         ''' <param name="BlnVal_MustInput">必須入力の項目か（必須の判定は書込み時に定義のInt_NecessaryInputで行うため、ここでは使わない）</param>
         ''' <param name="BlnVal_MultiLine">複数行入力の項目か（複数行かどうかは画面の設計どおりとし、ここでは変えない）</param>
         ''' <param name="IntVal_BaseTextWidth">テキストボックスの幅（0は変更なし）</param>
-        Public Function InitControl_OneTextBoxItem(ByVal IntVal_RecordNo As Integer, ByVal IntVal_ItemRow As Integer, ByVal BlnVal_MustInput As Boolean, ByVal BlnVal_MultiLine As Boolean, ByVal IntVal_BaseTextWidth As Integer) As Boolean
+        Public Function InitControl_OneTextBoxItem(ByVal IntVal_TextBoxIndex As Integer, ByVal IntVal_ItemRow As Integer, ByVal BlnVal_MustInput As Boolean, ByVal BlnVal_MultiLine As Boolean, ByVal IntVal_BaseTextWidth As Integer) As Boolean
             Try
                 Dim ObjEntry As Object = SystemTableWrite.TableInputInfo(SetTableNo, DataStyleNo).Items(IntVal_ItemRow)
-                Dim ClsText As Global.NSDCtrl.NSDTextBox = CtrlInfo.Cls_TextBox(IntVal_RecordNo)
+                Dim ClsText As Global.NSDCtrl.NSDTextBox = CtrlInfo.Cls_TextBox(IntVal_TextBoxIndex)
                 If ObjEntry Is Nothing OrElse ClsText Is Nothing Then Return False
                 With ClsText
                     .InputString = CType(CInt(ObjEntry.Txt_InputString), Global.NSDCtrl.NSDTextBox.INPUT_STRING)
@@ -197,7 +197,7 @@ Namespace Global.NSDClass
                     ' The number box is looked up in Cls_TextBox, the memo and the combo value box in
                     ' Cls_CtrlList (by field index).
                     Dim IntSpecially As Integer = CInt(ObjEntry.Int_Specially_InputStyle)
-                    If (IntSpecially And CstInt_Style_CodeNo) <> 0 Then SpeciallyIndexInfo.IntCls_TextIndex_NoInput = IntVal_RecordNo
+                    If (IntSpecially And CstInt_Style_CodeNo) <> 0 Then SpeciallyIndexInfo.IntCls_TextIndex_NoInput = IntVal_TextBoxIndex
                     If (IntSpecially And CstInt_Style_Memo) <> 0 Then SpeciallyIndexInfo.IntCls_TextIndex_Memo = IntVal_ItemRow
                     If (IntSpecially And CstInt_Style_SetComboBoxValue) <> 0 Then SpeciallyIndexInfo.IntCls_CmbValue_TextIndex = IntVal_ItemRow
                 End If
