@@ -201,7 +201,7 @@ Module Mdl_Main
 
             Try
                 ''FileInfo の SearchInfoを取得
-                IntCls_SearchInfoNo = 5
+                IntCls_SearchInfoNo = NSDSystemTable.NSDSearch_MessageInfo.NSD_SearchIndexNo.Index_Next_SenderYMD
 
                 ' The upper bound ends at today, so schedules dated today are included.
                 Dim StrVal_NowYMD As String = Cls_Date.DateFormat(Now, "yyyy/MM/dd")
@@ -223,7 +223,7 @@ Module Mdl_Main
                 Next
 
                 ''検索設定
-                Dim AryStrVal_CompareString() As String = New String() {Convert.ToString(10).PadLeft(2, "0"), Convert.ToString(10).PadLeft(2, "0")}
+                Dim AryStrVal_CompareString() As String = New String() {Convert.ToString(CInt(NSDDataFile.NSD_DATA_USE_KIND.USE_OK)).PadLeft(2, "0"), Convert.ToString(CInt(NSDDataFile.NSD_DATA_USE_KIND.USE_OK)).PadLeft(2, "0")}
 
                 ' Index 0 is the lower bound and index 1 is the upper bound. They are passed in
                 ' that order below.
@@ -413,7 +413,7 @@ Module Mdl_Main
 
                                 With ObjVal_ReadTable
                                     ''不要データ以外を検索
-                                    If .Int_UseKind = 10 Then
+                                    If .Int_UseKind = NSDDataFile.NSD_DATA_USE_KIND.USE_OK Then
                                         ''単発送信(10)に一致する場合
                                         ''送信可能データ数をプラス
                                         IntVal_SendMailDataCount += 1
