@@ -501,7 +501,7 @@ Public Class Account
                     ' Cls_Account now holds the values SetAccount just wrote, merged with the
                     ' re-read file, rather than the raw text boxes.
                     .AccountInfo = Cls_Account                                                  ' アカウント設定
-                    .SetFormAddress(Cls_Account.EMailAddress, Cls_Account.UserName)             ' 送信者のアドレス設定
+                    .SetFromAddress(Cls_Account.EMailAddress, Cls_Account.UserName)             ' 送信者のアドレス設定
                     ' The same address and name serve as both the From header and the envelope
                     ' sender, so errors return to the account being tested.
                     .SetSenderAddress(Cls_Account.EMailAddress, Cls_Account.UserName)           ' 送信者のアドレス(エンベロープFrom,Errorのアドレス)設定

@@ -260,7 +260,7 @@ SUB_OUTINFO:
                     End Select
                     Dim IntMaxFileType As Integer = ClsPub_DataFile(CType(IntFileNo, NSDDataFile.NSD_FILE_NO)).FileType.Length - 1
                     For IndexType As Integer = 0 To IntMaxFileType
-                        Dim StrPatternFile As String = ClsPub_Table.GetPattenFileName(IntFileNo, IndexType, Nothing, True)
+                        Dim StrPatternFile As String = ClsPub_Table.GetPatternFileName(IntFileNo, IndexType, Nothing, True)
                         ' Existing pattern files are never overwritten, so only missing ones get
                         ' defaults.
                         If Not IsFile(StrPatternFile) Then
@@ -298,7 +298,7 @@ SUB_OUTINFO:
                                 Next
                                 ' The item file is named after CstClsStr_OutInfo_FileName plus
                                 ' "0001", and the pattern list file points to it as "パターン1".
-                                ClsPub_Table.Write_OutInfo(ClsPub_Table.GetPattenFileName(IntFileNo, IndexType, StrOutFileName, True), ClsOutItemNames)
+                                ClsPub_Table.Write_OutInfo(ClsPub_Table.GetPatternFileName(IntFileNo, IndexType, StrOutFileName, True), ClsOutItemNames)
                                 ClsOutPattern.AddItem("パターン1", StrOutFileName, ClsOutItem.Length)
                                 ClsOutPattern.Write_PatternList(StrPatternFile, ClsOutPattern)
                             End Using

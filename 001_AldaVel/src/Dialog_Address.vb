@@ -206,7 +206,7 @@ Public Class Dialog_Address
                     LstCols_2.Width = 200
                     LstCols_3.Width = 250
                     LstCols_1.TextAlign = HorizontalAlignment.Right
-                    .ColumnTextAlign(NSDListView.NSD_LV_GETVALUE.LV_COL_VAL, 0, NSDListView.NSD_LVCFMT.LVCFMT_RITGHT)
+                    .ColumnTextAlign(NSDListView.NSD_LV_GETVALUE.LV_COL_VAL, 0, NSDListView.NSD_LVCFMT.LVCFMT_RIGHT)
 
                 End With
 

@@ -385,14 +385,14 @@ Namespace Global
         ''' key, which is included; IntVal_Limit (0 = no limit) counts hits along the walk. The
         ''' hits come back ascending (STYLE_SMALL) or descending (STYLE_LARGE). False = no hit.
         ''' </summary>
-        Public Function GetInputSearchKeyData(ByVal ClsVal_Arg As NSD_SEARCH_ARGUMENT_INFO, ByVal IntVal_GetStyle() As NSD_SEARCH_GET_STYLE, ByVal ClsVal_SearchInfo As NSD_SEARCH_DATA_NAME_INFO, ByVal IntVal_SearchInfoNo As Integer, ByRef ClsRef_DataList() As NSD_DATA_SearchKeyInfo, ByVal IntVal_Limit As Integer, ByVal IntVal_LargeSmall As NSD_SEARCH_GET_STYLE_LARGE_SAMLL, ByVal BlnVal_X As Boolean) As Boolean
+        Public Function GetInputSearchKeyData(ByVal ClsVal_Arg As NSD_SEARCH_ARGUMENT_INFO, ByVal IntVal_GetStyle() As NSD_SEARCH_GET_STYLE, ByVal ClsVal_SearchInfo As NSD_SEARCH_DATA_NAME_INFO, ByVal IntVal_SearchInfoNo As Integer, ByRef ClsRef_DataList() As NSD_DATA_SearchKeyInfo, ByVal IntVal_Limit As Integer, ByVal IntVal_LargeSmall As NSD_SEARCH_GET_STYLE_LARGE_SMALL, ByVal BlnVal_X As Boolean) As Boolean
             Dim IntEndStyle As NSD_SEARCH_GET_STYLE = NSD_SEARCH_GET_STYLE.GET_LT_EQUAL
             If IsDownStyle(IntVal_GetStyle(0)) Then IntEndStyle = NSD_SEARCH_GET_STYLE.GET_GT_EQUAL
             Return GetInputSearchKeyData(ClsVal_Arg, IntVal_GetStyle, New NSD_SEARCH_GET_STYLE() {IntEndStyle}, ClsVal_SearchInfo, IntVal_SearchInfoNo, ClsRef_DataList, IntVal_Limit, IntVal_LargeSmall, BlnVal_X)
         End Function
 
         ''' <summary>As above, with the comparison of the end key given (DDSender: start GT, end LT_EQUAL).</summary>
-        Public Function GetInputSearchKeyData(ByVal ClsVal_Arg As NSD_SEARCH_ARGUMENT_INFO, ByVal IntVal_StartStyle() As NSD_SEARCH_GET_STYLE, ByVal IntVal_EndStyle() As NSD_SEARCH_GET_STYLE, ByVal ClsVal_SearchInfo As NSD_SEARCH_DATA_NAME_INFO, ByVal IntVal_SearchInfoNo As Integer, ByRef ClsRef_DataList() As NSD_DATA_SearchKeyInfo, ByVal IntVal_Limit As Integer, ByVal IntVal_LargeSmall As NSD_SEARCH_GET_STYLE_LARGE_SAMLL, ByVal BlnVal_X As Boolean) As Boolean
+        Public Function GetInputSearchKeyData(ByVal ClsVal_Arg As NSD_SEARCH_ARGUMENT_INFO, ByVal IntVal_StartStyle() As NSD_SEARCH_GET_STYLE, ByVal IntVal_EndStyle() As NSD_SEARCH_GET_STYLE, ByVal ClsVal_SearchInfo As NSD_SEARCH_DATA_NAME_INFO, ByVal IntVal_SearchInfoNo As Integer, ByRef ClsRef_DataList() As NSD_DATA_SearchKeyInfo, ByVal IntVal_Limit As Integer, ByVal IntVal_LargeSmall As NSD_SEARCH_GET_STYLE_LARGE_SMALL, ByVal BlnVal_X As Boolean) As Boolean
             GetInputSearchKeyData = False
             ClsRef_DataList = Nothing
             Try
@@ -408,7 +408,7 @@ Namespace Global
                     ClsHits.Add(ClsLine)
                     If IntVal_Limit > 0 AndAlso ClsHits.Count >= IntVal_Limit Then Exit For
                 Next
-                If BlnDown <> (IntVal_LargeSmall = NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_LARGE) Then ClsHits.Reverse()
+                If BlnDown <> (IntVal_LargeSmall = NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_LARGE) Then ClsHits.Reverse()
                 If ClsHits.Count = 0 Then Exit Try
                 ClsRef_DataList = ToSearchKeyInfo(ClsHits)
                 GetInputSearchKeyData = True
@@ -446,7 +446,7 @@ Namespace Global
             For Each IntKind As NSD_DATA_USE_KIND In IntVal_UseKinds
                 Dim ClsArg As NSD_SEARCH_ARGUMENT_INFO = GetArgumentInfo(ClsVal_FileInfo, 0, 0, CInt(IntKind).ToString("00") & StrVal_Data, Nothing, Nothing, -1)
                 Dim ClsList() As NSD_DATA_SearchKeyInfo = Nothing
-                If GetInputSearchKeyData(ClsArg, New NSD_SEARCH_GET_STYLE() {NSD_SEARCH_GET_STYLE.GET_EQUAL}, Nothing, 0, ClsList, IntVal_Count, NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False) Then
+                If GetInputSearchKeyData(ClsArg, New NSD_SEARCH_GET_STYLE() {NSD_SEARCH_GET_STYLE.GET_EQUAL}, Nothing, 0, ClsList, IntVal_Count, NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, False) Then
                     ClsFound.AddRange(ClsList)
                 End If
             Next
@@ -890,7 +890,7 @@ Namespace Global
             GET_LT
             GET_LT_EQUAL
         End Enum
-        Public Enum NSD_SEARCH_GET_STYLE_LARGE_SAMLL
+        Public Enum NSD_SEARCH_GET_STYLE_LARGE_SMALL
             STYLE_SMALL
             STYLE_LARGE
         End Enum

@@ -57,7 +57,7 @@ Public Class NSDListView
 		Select Case IntVal_Fmt
 			Case NSD_LVCFMT.LVCFMT_LEFT
 				Me.Columns(IntVal_Column).TextAlign = HorizontalAlignment.Left
-			Case NSD_LVCFMT.LVCFMT_RITGHT
+			Case NSD_LVCFMT.LVCFMT_RIGHT
 				Me.Columns(IntVal_Column).TextAlign = HorizontalAlignment.Right
 			Case NSD_LVCFMT.LVCFMT_CENTER
 				Me.Columns(IntVal_Column).TextAlign = HorizontalAlignment.Center
@@ -144,11 +144,11 @@ Public Class NSDListView
 		LV_COL_VAL
 	End Enum
 	''' <summary>
-	''' The values of the Win32 LVCFMT flags (the spelling RITGHT is the callers').
+	''' The values of the Win32 LVCFMT flags.
 	''' </summary>
 	Public Enum NSD_LVCFMT
 		LVCFMT_LEFT = 0
-		LVCFMT_RITGHT = 1
+		LVCFMT_RIGHT = 1
 		LVCFMT_CENTER = 2
 	End Enum
 	Public Enum NSD_LV_ITEM_MOVE_STYLE

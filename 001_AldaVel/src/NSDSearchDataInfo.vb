@@ -5,7 +5,7 @@ Namespace Global
     Public Class NSDSearchDataInfo
 
         ''' <summary>ヘルプ（一覧）で選択する検索キーの表示情報（コンボボックスの項目）</summary>
-        Public Class NSD_HelpSelsectDispInfo
+        Public Class NSD_HelpSelectDispInfo
             ''' <summary>表示名</summary>
             Public Name As String
             ''' <summary>検索キー番号</summary>

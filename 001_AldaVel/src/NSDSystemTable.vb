@@ -900,7 +900,7 @@ Public Class NSDSystemTable
     ''' </param>
     ''' <returns>取得されるファイルパス</returns>
     ''' <remarks></remarks>
-    Public Function GetPattenFileName(ByVal IntVal_FileNo As Integer, _
+    Public Function GetPatternFileName(ByVal IntVal_FileNo As Integer, _
                                       ByVal IntVal_DataStyleNo As Integer, _
                             Optional StrVal_FileName As String = Nothing, _
                             Optional ByVal BlnVal_GetFileNameOrFolderName As Boolean = True) As String

@@ -47,7 +47,7 @@ Namespace Global.NSDClass
         End Property
 
         ''' <summary>テキストボックスを抜けた時に戻す使用可否</summary>
-        Public Property Int_KeyBuff(ByVal IntVal_Key As System.Windows.Forms.Keys) As Boolean
+        Public Property Bln_KeyBuff(ByVal IntVal_Key As System.Windows.Forms.Keys) As Boolean
             Get
                 Dim BlnVal As Boolean = False
                 Cls_KeyBuff.TryGetValue(IntVal_Key, BlnVal)
@@ -62,12 +62,12 @@ Namespace Global.NSDClass
         Public WriteOnly Property SetEnabled(ByVal IntVal_Key As System.Windows.Forms.Keys) As Boolean
             Set(ByVal value As Boolean)
                 Item(IntVal_Key) = value
-                Int_KeyBuff(IntVal_Key) = value
+                Bln_KeyBuff(IntVal_Key) = value
             End Set
         End Property
 
         ''' <summary>キーを登録する（使用可で登録）</summary>
-        Public Sub SeyKeyInfo(ByVal IntVal_Key As System.Windows.Forms.Keys, ByVal StrVal_Name As String)
+        Public Sub SetKeyInfo(ByVal IntVal_Key As System.Windows.Forms.Keys, ByVal StrVal_Name As String)
             If IntVal_Key = Keys.None Then Exit Sub
             If Not Cls_KeyList.Contains(IntVal_Key) Then Cls_KeyList.Add(IntVal_Key)
             Cls_KeyName(IntVal_Key) = StrVal_Name
@@ -121,14 +121,14 @@ Namespace Global.NSDClass
         ''' テキストボックスに登録したキー（FKeyInfoのCls_Enabled_True_List）の使用可否を切り替える
         ''' </summary>
         ''' <param name="BlnVal_UseTextBoxKeys">テキストボックスのキー一覧を使う</param>
-        ''' <param name="BlnVal_Enter">True：入った時（使用可にする） False：抜けた時（Int_KeyBuffに戻す）</param>
+        ''' <param name="BlnVal_Enter">True：入った時（使用可にする） False：抜けた時（Bln_KeyBuffに戻す）</param>
         Public Sub SetKeyEnabled(ByVal ClsVal_TextBox As Global.NSDCtrl.NSDTextBox, ByVal BlnVal_UseTextBoxKeys As Boolean, ByVal BlnVal_Enter As Boolean)
             If ClsVal_TextBox Is Nothing OrElse BlnVal_UseTextBoxKeys = False Then Exit Sub
             Dim ClsInfo As NSD_ControlFKeyInfo_EnabledInfo = TryCast(ClsVal_TextBox.FKeyInfo, NSD_ControlFKeyInfo_EnabledInfo)
             If ClsInfo Is Nothing OrElse ClsInfo.Cls_Enabled_True_List Is Nothing Then Exit Sub
             For Each ObjKey As Object In ClsInfo.Cls_Enabled_True_List
                 Dim IntKey As Keys = CType(ObjKey, Keys)
-                Item(IntKey) = If(BlnVal_Enter, True, Int_KeyBuff(IntKey))
+                Item(IntKey) = If(BlnVal_Enter, True, Bln_KeyBuff(IntKey))
             Next
         End Sub
 

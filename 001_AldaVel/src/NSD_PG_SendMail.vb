@@ -62,11 +62,11 @@ Public Class NSD_PG_SendMail
         End Set
     End Property
 
-    Friend Function SetFormAddress(ByVal StrVal_MailAddress As String, ByVal StrVal_DispName As String) As Boolean
-        SetFormAddress = False
+    Friend Function SetFromAddress(ByVal StrVal_MailAddress As String, ByVal StrVal_DispName As String) As Boolean
+        SetFromAddress = False
         Try
             If Cls_Smtp Is Nothing Then Exit Try
-            SetFormAddress = Cls_Smtp.SetFromAddress(StrVal_MailAddress, StrVal_DispName)
+            SetFromAddress = Cls_Smtp.SetFromAddress(StrVal_MailAddress, StrVal_DispName)
         Catch ex As Exception
         End Try
     End Function

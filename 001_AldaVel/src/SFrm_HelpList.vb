@@ -260,7 +260,7 @@ Public Class SFrm_HelpList
         '範囲 例) 使用区分10の時 "10"～"11"
         Dim ClsArg As NSDDataFile.NSD_SEARCH_ARGUMENT_INFO = ClsPub_DataFile.GetArgumentInfo(Me.FileInfo, Me.SearchInfoNo, 0, CInt(EnmVal_UseKind).ToString("00"), ClsSearch, (CInt(EnmVal_UseKind) + 1).ToString("00"), -1)
         Dim ClsList() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
-        If ClsPub_DataFile.GetInputSearchKeyData(ClsArg, {NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL}, ClsSearch, Me.SearchInfoNo, ClsList, 0, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False) = True Then
+        If ClsPub_DataFile.GetInputSearchKeyData(ClsArg, {NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL}, ClsSearch, Me.SearchInfoNo, ClsList, 0, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, False) = True Then
             GetSearchKeyList = ClsList
         End If
     End Function

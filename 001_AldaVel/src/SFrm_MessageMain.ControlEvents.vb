@@ -148,7 +148,7 @@ Partial Public Class SFrm_MessageMain
 	Private Sub TextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
 		Try
 			' Skips all leave handling while the form is closing.
-			If BlnCls_Form1_FormClosing = True Then Exit Sub
+			If BlnCls_FormClosing = True Then Exit Sub
 
 			'フォーカスを抜けた時の処理
 			Cls_KeyInfo.SetKeyEnabled(CType(sender, NSDCtrl.NSDTextBox), True, False)
@@ -216,8 +216,8 @@ Partial Public Class SFrm_MessageMain
 					If ClsRef_NsdTextBox.GotLostTextChange = True _
 					AndAlso ClsRef_NsdTextBox.TableInfo IsNot Nothing Then
 						'該当テーブルのデータが入力された時
-						Cls_InpuCommon.MainTableNo = DirectCast(ClsRef_NsdTextBox.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
-						Cls_InpuCommon.SearchLinkData(ClsRef_NsdTextBox, -1)
+						Cls_InputCommon.MainTableNo = DirectCast(ClsRef_NsdTextBox.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
+						Cls_InputCommon.SearchLinkData(ClsRef_NsdTextBox, -1)
 					End If
 
 					' Leaving the record number box normalises the number and may load an existing

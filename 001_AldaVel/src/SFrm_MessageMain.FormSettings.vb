@@ -180,11 +180,11 @@ Partial Public Class SFrm_MessageMain
                     ' caught, and nothing is set.
                     With CType(sender, SFrm_HelpList)
                         tbl = .TableNo
-                        Cls_InpuCommon.MainTableNo = tbl
+                        Cls_InputCommon.MainTableNo = tbl
                         ' A LinkSourceTableNo other than -1 takes precedence as the main table.
                         ' SetData_AnyCtrl still receives the list's own table.
                         If .LinkSourceTableNo <> -1 Then
-                            Cls_InpuCommon.MainTableNo = .LinkSourceTableNo
+                            Cls_InputCommon.MainTableNo = .LinkSourceTableNo
                         End If
                         ' Only the first search key is used; the lists are created with
                         ' MultiSelect False.
@@ -193,9 +193,9 @@ Partial Public Class SFrm_MessageMain
                         int_Style = CType(.Caller, NSDTextBox).StyleNo
                         ' A StyleNo of -1 is treated as style 0.
                         If int_Style = -1 Then int_Style = 0
-                        Cls_InpuCommon.OneCtrlInfo = CType(CType(.Caller, NSDTextBox).ParentInfo, NSD_OneTableCtrlInfo)
+                        Cls_InputCommon.OneCtrlInfo = CType(CType(.Caller, NSDTextBox).ParentInfo, NSD_OneTableCtrlInfo)
                     End With
-                    Cls_InpuCommon.SetData_AnyCtrl(int64, tbl, int_Style, int_Index, -1, Nothing)
+                    Cls_InputCommon.SetData_AnyCtrl(int64, tbl, int_Style, int_Index, -1, Nothing)
                 Case SFrm_HelpList.NSD_HELPLIST_RESULT_STYLE.Style_Cancel
             End Select
             ' Caller is cleared for both OK and Cancel. This line is skipped if anything above

@@ -74,7 +74,7 @@ Partial Public Class SFrm_MessageMain
             '再起動用のデータを設定・取得
             BlnCls_Restart = False
 
-            Me.BlnCls_Form1_FormClosing = False
+            Me.BlnCls_FormClosing = False
             'プログラム起動時に設定する設定（PerformAutoScaleで使用しているフォントをGoシステムの入力フォントに変えるため、印刷時は位置がずれないように注意する）
             Init_PGControl(Me)
 
@@ -225,10 +225,10 @@ Partial Public Class SFrm_MessageMain
                 .DispStyle = NSDClass.NSD_ControlFKeyInfo.NSD_FKey_Disp_Style.Style_Name_FKey
                 .KeyPanel = Me.P_KeyInfo
 
-                .SeyKeyInfo(Cls_FKey.Int_Key_HELPList, "支援")    '支援
-                .SeyKeyInfo(Cls_FKey.Int_Key_NEWData, "新規")          '新規
-                .SeyKeyInfo(Cls_FKey.Int_Key_Write, "登録")      '登録
-                .SeyKeyInfo(Cls_FKey.Int_Key_LookFolder, "コピー") 'コピー
+                .SetKeyInfo(Cls_FKey.Int_Key_HELPList, "支援")    '支援
+                .SetKeyInfo(Cls_FKey.Int_Key_NEWData, "新規")          '新規
+                .SetKeyInfo(Cls_FKey.Int_Key_Write, "登録")      '登録
+                .SetKeyInfo(Cls_FKey.Int_Key_LookFolder, "コピー") 'コピー
                 'F10
                 Dim StrButtonName As String = Nothing
                 If BlnCls_CallDenpyouInput = False Then
@@ -238,7 +238,7 @@ Partial Public Class SFrm_MessageMain
                 End If
                 ' The END key reads "終了" in standalone mode and "閉じる" when called from payment
                 ' input.
-                .SeyKeyInfo(Cls_FKey.Int_Key_END, StrButtonName)
+                .SetKeyInfo(Cls_FKey.Int_Key_END, StrButtonName)
                 .SetKeyPanel()
 
                 '使用できない項目に設定
@@ -262,13 +262,13 @@ Partial Public Class SFrm_MessageMain
             Call Init_Control()
 
 
-            If Cls_InpuCommon Is Nothing Then
-                Cls_InpuCommon = New NSDInputCommon
+            If Cls_InputCommon Is Nothing Then
+                Cls_InputCommon = New NSDInputCommon
             End If
 
-            Cls_InpuCommon.MainTableNo = IntCls_MainTableNo
-            Cls_InpuCommon.SystemTableWrite = ClsPub_SystemTableWrite
-            Cls_InpuCommon.OneCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo)
+            Cls_InputCommon.MainTableNo = IntCls_MainTableNo
+            Cls_InputCommon.SystemTableWrite = ClsPub_SystemTableWrite
+            Cls_InputCommon.OneCtrlInfo = Cls_MainCtrlInfo.Cls_OneTableInfo(IntPrv_MainCtrlInfoNo)
 
             '■■■コントロールのサイズを最新のサイズにする■■■
             Using cCtrlState As New NSDClass.NSD_ControlStateInfo
@@ -498,7 +498,7 @@ Partial Public Class SFrm_MessageMain
                         ' combo. Keys that are not help keys leave Nothing gaps. Int_Index keeps
                         ' the SearchInfo position for items taken from the combo.
                         ReDim Preserve Cls_HelpComboBoxList(ii)
-                        Cls_HelpComboBoxList(ii) = New NSD_HelpSelsectDispInfo
+                        Cls_HelpComboBoxList(ii) = New NSD_HelpSelectDispInfo
 
                         Cls_HelpComboBoxList(ii).Cls_SearchDataNameInfo = .SearchInfo(ii)
 
@@ -649,7 +649,7 @@ Partial Public Class SFrm_MessageMain
         Try
             ' The flag is raised only while closing runs and is always cleared in Finally,
             ' including on cancel or exception.
-            Me.BlnCls_Form1_FormClosing = True
+            Me.BlnCls_FormClosing = True
             If Me.BlnCls_CallDenpyouInput = False Then
 
                 ' The confirmation appears only in standalone mode, when the end-message setting
@@ -672,7 +672,7 @@ Partial Public Class SFrm_MessageMain
         Catch ex As Exception
 
         Finally
-            Me.BlnCls_Form1_FormClosing = False
+            Me.BlnCls_FormClosing = False
         End Try
     End Sub
 

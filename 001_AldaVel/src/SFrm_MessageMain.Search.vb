@@ -12,7 +12,7 @@ Partial Public Class SFrm_MessageMain
     Private Sub NumericUpDown_GotFocus(ByVal sender As Object, ByVal e As EventArgs)
         Try
             ' The help-list key is switched off while this field has focus.
-            Cls_KeyInfo.Int_KeyBuff(Cls_FKey.Int_Key_HELPList) = False
+            Cls_KeyInfo.Bln_KeyBuff(Cls_FKey.Int_Key_HELPList) = False
             Call NumericUpDown_BorderColor(sender, True)
             ToolStripStatusLabel1.Text = "期日の何日前に送信するかの日数を入力します。"
         Catch ex As Exception
@@ -40,7 +40,7 @@ Partial Public Class SFrm_MessageMain
         Try
             ' Once the form is closing the border is left alone. Otherwise this call would refresh
             ' the whole form during shutdown.
-            If BlnCls_Form1_FormClosing = False Then
+            If BlnCls_FormClosing = False Then
                 NumericUpDown_BorderColor(sender, False, True)
             End If
         Catch ex As Exception
@@ -154,7 +154,7 @@ Partial Public Class SFrm_MessageMain
             ' leaves no stale search info behind. In that case ClearData and SetBeforeSearchText
             ' are skipped.
             Cls_SearchInfo = Nothing
-            With CType(Cmb_SearchKeyName.SelectedItem, NSDSearchDataInfo.NSD_HelpSelsectDispInfo)
+            With CType(Cmb_SearchKeyName.SelectedItem, NSDSearchDataInfo.NSD_HelpSelectDispInfo)
                 Cls_SearchInfo = .Cls_SearchDataNameInfo
                 IntCls_SearchInfoNo = .Int_Index
             End With
@@ -304,7 +304,7 @@ Partial Public Class SFrm_MessageMain
                                                                         Cls_SearchInfo, _
                                                                         IntCls_SearchInfoNo, _
                                                                         DataList, _
-                                                                        RecordLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False)
+                                                                        RecordLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, False)
 
                     ' With a limit of 1 only the first hit is used, and its record number becomes
                     ' the return value. 0 means nothing was searched or nothing was found.
@@ -402,7 +402,7 @@ Partial Public Class SFrm_MessageMain
                                                                     Cls_SearchInfo, _
                                                                     IntLoop, _
                                                                     DataList, _
-                                                                    RecodeLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False)
+                                                                    RecodeLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, False)
                 If Bln_GetData Then
                     If (DataList Is Nothing) = False Then
                         Cls_SearchKey = Nothing
@@ -512,7 +512,7 @@ Partial Public Class SFrm_MessageMain
                                                                         Cls_SearchInfo, _
                                                                         IntLoop, _
                                                                         DataList, _
-                                                                        RecodeLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False)
+                                                                        RecodeLimit, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, False)
 
                     If (Bln_GetData = True) Then
                         If (DataList Is Nothing) = False Then

@@ -145,9 +145,9 @@ Partial Public Class SFrm_MessageMain
 			Call SetHelpList(False)
 			Call SetOtherFormInfo(False)
 
-			If (Not Cls_InpuCommon Is Nothing) Then
-				Cls_InpuCommon.Dispose()
-				Cls_InpuCommon = Nothing
+			If (Not Cls_InputCommon Is Nothing) Then
+				Cls_InputCommon.Dispose()
+				Cls_InputCommon = Nothing
 			End If
 
 			' 各コントロールの情報内をクリアする

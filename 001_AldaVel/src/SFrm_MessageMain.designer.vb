@@ -151,7 +151,7 @@ Partial Class SFrm_MessageMain
     Private Cls_MainCtrlInfo As NSD_DenpyoDataInfo.NSD_AnyTableOneCtrlInfo = Nothing
     Private IntPrv_MainCtrlInfoNo As NSD_PG_CtrlTableInfo = NSD_PG_CtrlTableInfo.Table_MessageInfo
     Private Cls_SystemTableWrite As NSDSystemTableWrite = Nothing
-    Private Cls_InpuCommon As NSDInputCommon = Nothing
+    Private Cls_InputCommon As NSDInputCommon = Nothing
     Private Cls_TabManager As NSDTabPageManager = Nothing
     Private Cls_CmbBoxList As ArrayList = Nothing
     Private Cls_ButtonList As ArrayList = Nothing
@@ -174,7 +174,7 @@ Partial Class SFrm_MessageMain
     Private Int32Cls_ReadDataID_MaxCount As Integer = 0
     Private Int64Cls_ReadDataID As Long() = Nothing
     Private BlnCls_NUD_DispData_ValueChanged_Flag As Boolean = False
-    Private Cls_HelpComboBoxList As NSDSearchDataInfo.NSD_HelpSelsectDispInfo() = Nothing
+    Private Cls_HelpComboBoxList As NSDSearchDataInfo.NSD_HelpSelectDispInfo() = Nothing
     Private Cls_HelpList As SFrm_HelpList() = Nothing
     Private Cls_OtherForm As NSD_PG_CtrlInfo.NSD_PG_OtherFormInfo() = Nothing
     Private IntCls_MainTableNo As NSDSystemTable.TableNo = NSDSystemTable.TableNo.Tbl_Unknown
@@ -188,7 +188,7 @@ Partial Class SFrm_MessageMain
     Private BlnCls_CheckRun_ClearData As Boolean = False
     Private BlnCls_Restart As Boolean = False
     Private BlnCls_WriteProgramIni_NotSave As Boolean = False
-    Private BlnCls_Form1_FormClosing As Boolean = False
+    Private BlnCls_FormClosing As Boolean = False
     Private BlnCls_Start As Boolean = False
     Private BlnCls_SetInitData As Boolean = False
     Private Cls_InitGoodsInfo As Object() = Nothing

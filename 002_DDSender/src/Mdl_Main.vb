@@ -287,7 +287,7 @@ Module Mdl_Main
                                                                                                           IntCls_SearchInfoNo, _
                                                                                                           Cls_SearchKeyList, _
                                                                                                           IntVal_LoadRecodeNO, _
-                                                                                                          NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, _
+                                                                                                          NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SMALL.STYLE_SMALL, _
                                                                                                           False)
 
                 ' A True result that comes with no list is treated as "no schedule".

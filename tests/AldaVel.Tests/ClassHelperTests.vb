@@ -32,9 +32,9 @@ Public Class ClassHelperTests
             Using Info As New NSDClass.NSD_ControlFKeyInfo
                 Info.ParentForm = Frm
                 Info.KeyPanel = Pnl
-                Info.SeyKeyInfo(Keys.F1, "支援")
-                Info.SeyKeyInfo(Keys.F2, "新規")
-                Info.SeyKeyInfo(Keys.F10, "終了")
+                Info.SetKeyInfo(Keys.F1, "支援")
+                Info.SetKeyInfo(Keys.F2, "新規")
+                Info.SetKeyInfo(Keys.F10, "終了")
                 Info.SetKeyPanel()
                 Info.SetEnabled(Keys.F1) = False
 

@@ -30,7 +30,7 @@ Public Class SmtpTests
             Dim send = Task.Run(Function()
                                     Using m As New NSD_PG_SendMail
                                         m.AccountInfo = acc
-                                        If Not m.SetFormAddress(acc.EMailAddress, acc.UserName) OrElse Not m.SetSenderAddress(acc.EMailAddress, acc.UserName) Then Return False
+                                        If Not m.SetFromAddress(acc.EMailAddress, acc.UserName) OrElse Not m.SetSenderAddress(acc.EMailAddress, acc.UserName) Then Return False
                                         Return m.SendMail(Subject, "一行目の本文です。" & vbCrLf & ".二行目はドットで始まります。",
                                                           "宛先 一郎 <to1@example.jp>; to2@example.jp", Nothing, "ひみつ <bcc@example.jp>",
                                                           NSD_PG_SendMail.EmailSendDataStyle.Regular_Data)
