@@ -568,7 +568,6 @@ Partial Public Class SFrm_MessageMain
         Dim j_Index As Integer
         Dim k_Index As Integer
         Dim l_Index As Integer
-        Dim m_Index As Integer
         Dim BlnLoc_Key_Enabled As Boolean
         Dim Int64_ReadDenpyoNo As Long
         Dim Txt_Cnt As Integer
