@@ -2,8 +2,8 @@
 # Builds AldaVel and DDSender and runs every test under Mono on a virtual display.
 set -euo pipefail
 cd "$(dirname "$0")"
-dotnet build 001_AldaVel/src/AldaVel.vbproj -nologo -v q
-dotnet build 002_DDSender/src/DDSender.vbproj -nologo -v q
+dotnet build AldaVel/src/AldaVel.vbproj -nologo -v q
+dotnet build DDSender/src/DDSender.vbproj -nologo -v q
 dotnet build tests/AldaVel.Tests/AldaVel.Tests.vbproj -nologo -v q
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 home=$(mktemp -d)

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class DDSenderTests
 
-    Private Shared ReadOnly StrCls_Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../001_AldaVel/src/bin/Debug/net48/DDSender.exe"))
+    Private Shared ReadOnly StrCls_Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../AldaVel/src/bin/Debug/net48/DDSender.exe"))
 
     <Fact>
     Public Sub SendsTheDueSchedulesOnceAndLogs()
