@@ -1,4 +1,3 @@
-Imports NSDClass
 Imports NSDCtrl
 
 Module Mdl_SystemMain

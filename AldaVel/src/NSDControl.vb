@@ -1,9 +1,6 @@
 Option Explicit On
 Option Infer Off
 
-Imports System.Drawing
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' The NSDTextBox colouring for any other input (combo box, check box): on focus the control
 ''' takes GotFocusColor (with BackColorChange) and its labels take GotFocus_LabelColor; on

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports System.Net.Sockets
 Imports NSDSmtp
 
 ''' <summary>

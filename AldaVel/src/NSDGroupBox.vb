@@ -1,9 +1,6 @@
 Option Explicit On
 Option Infer Off
 
-Imports System.Drawing
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' A group box that paints itself: the inside is filled with GBBackColor, the caption is drawn
 ''' without a header band (NO_Header), and the border is drawn in BorderColor with the given

@@ -1,9 +1,6 @@
 Option Explicit On
 Option Infer Off
 
-Imports System.Drawing
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' A help label made from a form label: it takes the label's text, font, colours and place in
 ''' its parent, and AutoSizeRefresh fits it to its text plus the given margins.

@@ -1,8 +1,6 @@
 Option Explicit On
 Option Infer Off
 
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' A list view with an automatic row-number column (SetAutoNo, SetAutoColumnsNo, StartNo),
 ''' column alignment and moving the selected rows up or down.

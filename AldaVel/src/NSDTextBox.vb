@@ -1,9 +1,6 @@
 Option Explicit On
 Option Infer Off
 
-Imports System.Drawing
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' This helper wraps one input assigned through SetTextBox (or SetNumericUpDown / SetComboBox) and
 ''' its list button (SetButton). It recolours the input and its labels on focus, fills the status

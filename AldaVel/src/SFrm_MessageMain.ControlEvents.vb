@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 Partial Public Class SFrm_MessageMain
 	Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,3 @@
-Imports NSDInputCommon
-Imports NSDCtrl.NSD_BasePageClass
 Imports NSD_DenpyoDataInfo
 Imports NSDClass
 

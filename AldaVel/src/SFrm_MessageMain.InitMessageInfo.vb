@@ -1,6 +1,5 @@
 Imports NSDCtrl
 Imports NSDClass
-Imports System.Net.NetworkInformation
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

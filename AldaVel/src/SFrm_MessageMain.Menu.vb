@@ -1,10 +1,6 @@
 Option Explicit On
 
-Imports System.Security.Permissions
-
-Imports NSDClass
 Imports NSDCtrl
-Imports NSDDataFile
 
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,5 @@
 Option Explicit On
 
-
 Partial Public Class SFrm_MessageMain
     Inherits System.Windows.Forms.Form
 

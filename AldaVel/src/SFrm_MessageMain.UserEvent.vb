@@ -1,5 +1,3 @@
-Imports NSDClass.NSD_ControlToBuffer_Info
-Imports NSDSearchDataInfo
 Imports NSDClass
 Imports AldaVel.NSD_PG_CtrlInfo
 
