@@ -197,7 +197,7 @@ Module Mdl_Main
             Dim BlnVal_FlgSearchNG As Boolean = True
 
             ''検索項目数
-            Dim IntVal_KeyColumCount As Integer = 0
+            Dim IntVal_KeyColumnCount As Integer = 0
 
             Try
                 ''FileInfo の SearchInfoを取得
@@ -209,10 +209,10 @@ Module Mdl_Main
                 Dim CYRIBEX_SearchInfo As NSDDataFile.NSD_SEARCH_DATA_NAME_INFO = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo)
 
                 ''項目数を取得
-                IntVal_KeyColumCount = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames.Length
+                IntVal_KeyColumnCount = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames.Length
 
-                Dim AryVal_CompareStyleGThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
-                Dim AryVal_CompareStyleLThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumCount - 1) {}
+                Dim AryVal_CompareStyleGThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumnCount - 1) {}
+                Dim AryVal_CompareStyleLThan() As NSDDataFile.NSD_SEARCH_GET_STYLE = New NSDDataFile.NSD_SEARCH_GET_STYLE(IntVal_KeyColumnCount - 1) {}
                 Dim IntCnt As Integer
                 ' Every field is compared greater-than at the lower bound and less-than-or-equal
                 ' at the upper bound, so the range is (lower, upper].
@@ -230,21 +230,21 @@ Module Mdl_Main
                 Dim Cls_SearchKeyInfo() As NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO(1) {}
 
                 Dim IntCntKey As Integer
-                Dim IntCntColum As Integer
+                Dim IntCntColumn As Integer
 
                 For IntCntKey = 0 To Cls_SearchKeyInfo.Length - 1
                     ''2段階の範囲指定で読み込むため、初期値は二組用意する必要がある。
 
                     ''CYRIBEX_SEARCH_KEY_FIELDS_INFO 項目
                     Cls_SearchKeyInfo(IntCntKey) = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
-                    Cls_SearchKeyInfo(IntCntKey).Item = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO(IntVal_KeyColumCount - 1) {}
+                    Cls_SearchKeyInfo(IntCntKey).Item = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO(IntVal_KeyColumnCount - 1) {}
 
                     ' Every key column gets the same combined string.
-                    For IntCntColum = 0 To IntVal_KeyColumCount - 1
-                        Cls_SearchKeyInfo(IntCntKey).Item(IntCntColum) = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO
-                        With Cls_SearchKeyInfo(IntCntKey).Item(IntCntColum)
+                    For IntCntColumn = 0 To IntVal_KeyColumnCount - 1
+                        Cls_SearchKeyInfo(IntCntKey).Item(IntCntColumn) = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO
+                        With Cls_SearchKeyInfo(IntCntKey).Item(IntCntColumn)
 
-                            .FieldName = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames(IntCntColum).Clone
+                            .FieldName = Cls_FileInfo.SearchInfo(IntCls_SearchInfoNo).FieldNames(IntCntColumn).Clone
                             .SearchData = New Object(0) {}
                             .SearchData(0) = AryStrVal_CompareString(IntCntKey)
 
